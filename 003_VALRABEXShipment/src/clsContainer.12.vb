@@ -7,8 +7,6 @@ Imports SAPbouiCOM
 
 Partial Public Class clsContainer
 
-    Private Property Form As Object
-    Private Property Matrix0 As SAPbouiCOM.Matrix
 
 
 #Region "For Screen container Shipped - VALRABEX_CNTSLP"

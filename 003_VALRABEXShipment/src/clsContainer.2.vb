@@ -4,8 +4,6 @@ Imports System.Globalization
 Imports VALRABEX.Globals
 
 Partial Public Class clsContainer
-    Private Property Form As Object
-    Private Property Matrix0 As SAPbouiCOM.Matrix
 
     Sub LoadData(ByVal pConatinerCode As String, ByVal pObjectType As String)
         Dim mItemCode As String

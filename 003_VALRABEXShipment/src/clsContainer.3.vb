@@ -6,7 +6,6 @@ Partial Public Class clsContainer
 
 #Region "Declarations"
 
-    Private WithEvents Form As Object
 
 #End Region
 

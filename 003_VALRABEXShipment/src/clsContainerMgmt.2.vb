@@ -4,7 +4,6 @@ Imports SAPbouiCOM.Framework.Application
 Partial Public Class clsContainerMgmt
 #Region "Variables"
 
-    Private Property oMatrix As SAPbouiCOM.Matrix
 
 #End Region
 

@@ -22,7 +22,7 @@ Partial Public Class clsCreateUserTables
             Dim cTable As String = "VALRABEX_CNTM_FILE"
 
             'Column Name,Description
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 ' User tables are addressed with the "@" prefix here, while CreateTable and AddUDF
                 ' receive the bare name held in cTable.
@@ -34,7 +34,7 @@ Partial Public Class clsCreateUserTables
             End With
             oCommon.AddUDF(oUserFieldsMD, cTable)
 
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_CNTM_FILE"
                 .Name = "FType"
@@ -44,7 +44,7 @@ Partial Public Class clsCreateUserTables
             End With
             oCommon.AddUDF(oUserFieldsMD, cTable)
 
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_CNTM_FILE"
                 .Name = "Path"
@@ -55,7 +55,7 @@ Partial Public Class clsCreateUserTables
             End With
             oCommon.AddUDF(oUserFieldsMD, cTable)
 
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_CNTM_FILE"
                 .Name = "SrcPath"
@@ -64,7 +64,7 @@ Partial Public Class clsCreateUserTables
             End With
             oCommon.AddUDF(oUserFieldsMD, cTable)
 
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_CNTM_FILE"
                 .Name = "Status"
@@ -101,7 +101,7 @@ Partial Public Class clsCreateUserTables
             If bIsCreated = False Then Exit Sub
             Dim cTable As String = "VALRABEX_CNTM_OIPF"
 
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_CNTM_OIPF"
                 ' The DI API stores this field as U_Code, which is a separate column from the
@@ -113,7 +113,7 @@ Partial Public Class clsCreateUserTables
             End With
             oCommon.AddUDF(oUserFieldsMD, cTable)
 
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_CNTM_OIPF"
                 .Name = "OhType"
@@ -123,7 +123,7 @@ Partial Public Class clsCreateUserTables
             End With
             oCommon.AddUDF(oUserFieldsMD, cTable)
 
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_CNTM_OIPF"
                 .Name = "CostSum"
@@ -136,7 +136,7 @@ Partial Public Class clsCreateUserTables
             End With
             oCommon.AddUDF(oUserFieldsMD, cTable)
 
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_CNTM_OIPF"
                 .Name = "Factor"
@@ -148,7 +148,7 @@ Partial Public Class clsCreateUserTables
 
 
             'For Customs Value
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_CNTM_OIPF"
                 .Name = "InCustCalc"
@@ -180,7 +180,7 @@ Partial Public Class clsCreateUserTables
             If bIsCreated = False Then Exit Sub
             Dim cTable As String = "VALRABEX_LANDEDBYCNTM"
 
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_LANDEDBYCNTM"
                 .Name = "LandedCode"
@@ -190,7 +190,7 @@ Partial Public Class clsCreateUserTables
             End With
             oCommon.AddUDF(oUserFieldsMD, cTable)
 
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_LANDEDBYCNTM"
                 .Name = "OhType"
@@ -200,7 +200,7 @@ Partial Public Class clsCreateUserTables
             End With
             oCommon.AddUDF(oUserFieldsMD, cTable)
 
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_LANDEDBYCNTM"
                 .Name = "CostSum"
@@ -210,7 +210,7 @@ Partial Public Class clsCreateUserTables
             End With
             oCommon.AddUDF(oUserFieldsMD, cTable)
 
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_LANDEDBYCNTM"
                 .Name = "Factor"
@@ -220,7 +220,7 @@ Partial Public Class clsCreateUserTables
             End With
             oCommon.AddUDF(oUserFieldsMD, cTable)
 
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_LANDEDBYCNTM"
                 .Name = "InCustCalc"
@@ -230,7 +230,7 @@ Partial Public Class clsCreateUserTables
             End With
             oCommon.AddUDF(oUserFieldsMD, cTable)
 
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_LANDEDBYCNTM"
                 .Name = "CntmNum"
@@ -241,7 +241,7 @@ Partial Public Class clsCreateUserTables
             End With
             oCommon.AddUDF(oUserFieldsMD, cTable)
 
-            oUserFieldsMD = VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            oUserFieldsMD = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             With oUserFieldsMD
                 .TableName = "@VALRABEX_LANDEDBYCNTM"
                 .Name = "ShipNum"

@@ -1842,7 +1842,7 @@ Public Class Menu
                         oSHPLIST = Nothing
                     End If
 
-                Case "VALRABEX_NPT"
+                Case "VALRABEX_NONPTIME"
                     If Not pVal.BeforeAction Then
                         ' Opens the table window through the ID that DefaultMenuItem stored under
                         ' VALRABEX_NONPTIME, so that name must be among the Q17 rows.

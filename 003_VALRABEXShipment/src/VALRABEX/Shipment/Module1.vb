@@ -9,6 +9,31 @@ Namespace VALRABEX.Shipment
 Module Module1
 
     Dim li_indexApp As Integer
+    Private Const package_for_SAP As String = "Shipment"
+
+    ''' <summary>
+    ''' Starts the add-on inside the client: connects to it (with the connection string the client
+    ''' passes, when there is one), runs the start-up, attaches this module's handlers to the
+    ''' client's events and runs until the client session ends.
+    ''' </summary>
+    <STAThread()>
+    Sub Main(ByVal args() As String)
+        Dim oApp As Application
+        If args.Length < 1 Then
+            oApp = New Application
+        Else
+            oApp = New Application(args(0))
+        End If
+        Dim oMenu As New Menu
+        oMenu.StartAddon()
+        AddHandler Application.SBO_Application.AppEvent, AddressOf SBO_Application_AppEvent
+        AddHandler Application.SBO_Application.ItemEvent, AddressOf SBO_Application_ItemEvent
+        AddHandler Application.SBO_Application.FormDataEvent, AddressOf SBO_Application_FormDataEvent
+        AddHandler Application.SBO_Application.RightClickEvent, AddressOf SBO_Application_RightClickEvent
+        AddHandler Application.SBO_Application.PrintEvent, AddressOf SBO_Application_PrintEvent
+        AddHandler Application.SBO_Application.StatusBarEvent, AddressOf SBO_Application_StatusBarEvent
+        oApp.Run()
+    End Sub
     Public Sub SBO_Application_AppEvent(ByVal EventType As SAPbouiCOM.BoAppEventTypes)
         Select Case EventType
             ' Forms.Item throws if the manufacturing order form is not open. That error is
