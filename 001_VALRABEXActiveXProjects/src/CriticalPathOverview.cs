@@ -7,7 +7,6 @@ using System.Windows.Forms;
 using DevExpress.XtraTreeList;
 using VALRABEX.ActiveXProjects.Entities;
 using VALRABEX.ActiveXProjects.Utilities;
-using VALRABEX.ActiveXProjects.Models.ModelDataAccess;
 using VALRABEX.ActiveXProjects.Design;
 using System.Text;
 

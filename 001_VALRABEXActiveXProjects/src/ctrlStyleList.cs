@@ -10,7 +10,6 @@ using System.Reflection;
 using System.Runtime.InteropServices;
 using VALRABEX.Globals;
 using VALRABEX.ActiveXProjects.Services;
-using VALRABEX.ActiveXProjects.Controllers;
 
 
 
