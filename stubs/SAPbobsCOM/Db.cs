@@ -49,10 +49,9 @@ namespace SAPbobsCOM
         {
             Path = path;
             bool isNew = !File.Exists(path);
-            conn = new SqliteConnection("Data Source=" + path + ";Version=3");
+            conn = new SqliteConnection("Data Source=" + path + ";Version=3;Journal Mode=WAL");
             conn.Open();
             Exec("PRAGMA busy_timeout = 10000");
-            Scalar("PRAGMA journal_mode = WAL");
             if (isNew || Convert.ToInt64(Scalar("SELECT COUNT(*) FROM sqlite_master WHERE type = 'table'")) == 0)
                 CreateSchema();
         }
