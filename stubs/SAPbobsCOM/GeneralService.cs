@@ -78,7 +78,15 @@ namespace SAPbobsCOM
 
         internal Db Db => company.Db;
         string KeyColumn => IsDocument ? "DocEntry" : "Code";
-        string ChildKey => IsDocument ? "DocEntry" : "Code";
+
+        bool Has(string table, string column) => Db.Column(table, column) != null;
+
+        /// <summary>A child row belongs to its header by DocEntry where the child table has one, else by Code.</summary>
+        KeyValuePair<string, object> ChildKey(string childTable, IDictionary<string, object> header)
+        {
+            string col = Has(childTable, "DocEntry") ? "DocEntry" : "Code";
+            return new KeyValuePair<string, object>(col, header.TryGetValue(col, out var v) ? v : null);
+        }
 
         /// <summary>Runs a write as one unit; a failure is raised as the SDK's services raise it.</summary>
         void Run(Action action)
@@ -122,6 +130,11 @@ namespace SAPbobsCOM
             return now.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture);
         }
 
+        void SetIfColumn(Dictionary<string, object> row, string column, object value)
+        {
+            if (Has(Table, column)) row[column] = value;
+        }
+
         public GeneralDataParams Add(GeneralData Data)
         {
             var data = (GeneralDataClass)Data;
@@ -131,49 +144,46 @@ namespace SAPbobsCOM
                 var row = new Dictionary<string, object>(data.Values, StringComparer.OrdinalIgnoreCase);
                 int docEntry = Convert.ToInt32(Db.Scalar("SELECT COALESCE(MAX(\"DocEntry\"), 0) + 1 FROM " + Db.Quote(Table)));
                 row["DocEntry"] = docEntry;
-                object key;
+                string code = row.TryGetValue("Code", out var c) ? Convert.ToString(c) : "";
                 if (IsDocument)
                 {
-                    if (!row.TryGetValue("DocNum", out var num) || num == null || Convert.ToString(num) == "" || Convert.ToString(num) == "0") row["DocNum"] = docEntry;
-                    key = docEntry;
+                    if (Has(Table, "DocNum") && (!row.TryGetValue("DocNum", out var num) || num == null || Convert.ToString(num) == "" || Convert.ToString(num) == "0"))
+                        row["DocNum"] = docEntry;
+                    if (Has(Table, "Code") && string.IsNullOrEmpty(code)) row["Code"] = code = docEntry.ToString(CultureInfo.InvariantCulture);
                 }
-                else
-                {
-                    string code = row.TryGetValue("Code", out var c) ? Convert.ToString(c) : "";
-                    if (string.IsNullOrEmpty(code)) throw new BobsException(BobsException.Invalid, "Code is missing");
-                    if (Db.Query("SELECT 1 FROM " + Db.Quote(Table) + " WHERE \"Code\" = ?", code).Rows.Count > 0)
-                        throw new BobsException(BobsException.AlreadyExists, "This entry already exists in the following tables (" + Table + "): " + code);
-                    key = code;
-                }
-                row["Object"] = Code;
-                row["CreateDate"] = Now(out int time);
-                row["CreateTime"] = time;
-                row["UserSign"] = company.UserSign;
+                else if (string.IsNullOrEmpty(code)) throw new BobsException(BobsException.Invalid, "Code is missing");
+                if (!string.IsNullOrEmpty(code) && Db.Query("SELECT 1 FROM " + Db.Quote(Table) + " WHERE \"Code\" = ?", code).Rows.Count > 0)
+                    throw new BobsException(BobsException.AlreadyExists, "This entry already exists in the following tables (" + Table + "): " + code);
+                SetIfColumn(row, "Object", Code);
+                SetIfColumn(row, "CreateDate", Now(out int time));
+                SetIfColumn(row, "CreateTime", time);
+                SetIfColumn(row, "UserSign", company.UserSign);
                 Db.Insert(Table, row);
-                SaveChildren(data, key);
-                data.Values["DocEntry"] = docEntry;
-                if (IsDocument) data.Values["DocNum"] = row["DocNum"];
+                SaveChildren(data, row);
+                foreach (var k in new[] { "DocEntry", "DocNum", "Code" })
+                    if (row.ContainsKey(k)) data.Values[k] = row[k];
                 result.SetProperty("DocEntry", docEntry);
-                if (!IsDocument) result.SetProperty("Code", key);
+                if (!IsDocument) result.SetProperty("Code", code);
             });
             return result;
         }
 
-        void SaveChildren(GeneralDataClass data, object key)
+        void SaveChildren(GeneralDataClass data, IDictionary<string, object> header)
         {
             foreach (var kv in data.Collections)
             {
                 string table = "@" + kv.Key;
-                Db.Exec("DELETE FROM " + Db.Quote(table) + " WHERE " + Db.Quote(ChildKey) + " = ?", key);
+                var key = ChildKey(table, header);
+                Db.Exec("DELETE FROM " + Db.Quote(table) + " WHERE " + Db.Quote(key.Key) + " = ?", key.Value);
                 int next = kv.Value.Rows.Select(r => r.Values.TryGetValue("LineId", out var id) && id != null ? Convert.ToInt32(id) : 0).DefaultIfEmpty(0).Max() + 1;
                 int visOrder = 0;
                 foreach (var child in kv.Value.Rows)
                 {
                     var row = new Dictionary<string, object>(child.Values, StringComparer.OrdinalIgnoreCase);
                     if (!row.TryGetValue("LineId", out var id) || id == null || Convert.ToInt32(id) <= 0) row["LineId"] = next++;
-                    row[ChildKey] = key;
-                    row["Object"] = Code;
-                    if (IsDocument) row["VisOrder"] = visOrder;
+                    row[key.Key] = key.Value;
+                    if (Has(table, "Object")) row["Object"] = Code;
+                    if (Has(table, "VisOrder")) row["VisOrder"] = visOrder;
                     visOrder++;
                     Db.Insert(table, row);
                     child.Values["LineId"] = row["LineId"];
@@ -192,6 +202,17 @@ namespace SAPbobsCOM
             throw new COMException("The key (" + KeyColumn + ") is missing", BobsException.Invalid);
         }
 
+        /// <summary>The header row's key columns (DocEntry, Code), as its children refer to it.</summary>
+        Dictionary<string, object> HeaderKeys(object key)
+        {
+            var rs = Db.Query("SELECT * FROM " + Db.Quote(Table) + " WHERE " + Db.Quote(KeyColumn) + " = ?", key);
+            if (rs.Rows.Count == 0) throw new BobsException(BobsException.NotFound, "No matching records found (" + Table + "): " + key);
+            var keys = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
+            foreach (var k in new[] { "DocEntry", "Code" })
+                if (rs.IndexOf(k) >= 0) keys[k] = rs.Rows[0][rs.IndexOf(k)];
+            return keys;
+        }
+
         public GeneralData GetByParams(GeneralDataParams DataParams)
         {
             object key = KeyOf((GeneralDataParamsClass)DataParams);
@@ -202,7 +223,8 @@ namespace SAPbobsCOM
             foreach (var child in Children)
             {
                 var coll = data.Collection(child);
-                var crs = Db.Query("SELECT * FROM " + Db.Quote("@" + child) + " WHERE " + Db.Quote(ChildKey) + " = ? ORDER BY \"LineId\"", key);
+                var ck = ChildKey("@" + child, data.Values);
+                var crs = Db.Query("SELECT * FROM " + Db.Quote("@" + child) + " WHERE " + Db.Quote(ck.Key) + " = ? ORDER BY \"LineId\"", ck.Value);
                 foreach (var r in crs.Rows)
                 {
                     var line = new GeneralDataClass(this, "@" + child, false);
@@ -221,13 +243,13 @@ namespace SAPbobsCOM
                 object key = IsDocument
                     ? (object)Convert.ToInt32(Db.ToStored(data.Values.TryGetValue("DocEntry", out var e) ? e : null, ColKind.Int) ?? 0L)
                     : (data.Values.TryGetValue("Code", out var c) ? Convert.ToString(c) : "");
+                var header = HeaderKeys(key);
                 var row = new Dictionary<string, object>(data.Values, StringComparer.OrdinalIgnoreCase);
-                row.Remove(KeyColumn);
-                row["UpdateDate"] = Now(out int time);
-                row["UpdateTime"] = time;
-                if (Db.Update(Table, row, new Dictionary<string, object> { [KeyColumn] = key }) == 0)
-                    throw new BobsException(BobsException.NotFound, "No matching records found (" + Table + "): " + key);
-                SaveChildren(data, key);
+                foreach (var k in header.Keys) row.Remove(k);
+                SetIfColumn(row, "UpdateDate", Now(out int time));
+                SetIfColumn(row, "UpdateTime", time);
+                Db.Update(Table, row, new Dictionary<string, object> { [KeyColumn] = key });
+                SaveChildren(data, header);
             });
         }
 
@@ -236,10 +258,13 @@ namespace SAPbobsCOM
             Run(() =>
             {
                 object key = KeyOf((GeneralDataParamsClass)DataParams);
-                if (Db.Exec("DELETE FROM " + Db.Quote(Table) + " WHERE " + Db.Quote(KeyColumn) + " = ?", key) == 0)
-                    throw new BobsException(BobsException.NotFound, "No matching records found (" + Table + "): " + key);
+                var header = HeaderKeys(key);
                 foreach (var child in Children)
-                    Db.Exec("DELETE FROM " + Db.Quote("@" + child) + " WHERE " + Db.Quote(ChildKey) + " = ?", key);
+                {
+                    var ck = ChildKey("@" + child, header);
+                    Db.Exec("DELETE FROM " + Db.Quote("@" + child) + " WHERE " + Db.Quote(ck.Key) + " = ?", ck.Value);
+                }
+                Db.Exec("DELETE FROM " + Db.Quote(Table) + " WHERE " + Db.Quote(KeyColumn) + " = ?", key);
             });
         }
 
@@ -248,8 +273,9 @@ namespace SAPbobsCOM
             Run(() =>
             {
                 object key = KeyOf((GeneralDataParamsClass)p);
-                if (Db.Update(Table, new Dictionary<string, object> { [column] = value }, new Dictionary<string, object> { [KeyColumn] = key }) == 0)
-                    throw new BobsException(BobsException.NotFound, "No matching records found (" + Table + "): " + key);
+                HeaderKeys(key);
+                if (!Has(Table, column)) throw new BobsException(BobsException.Invalid, "Table " + Table + " has no " + column + " column");
+                Db.Update(Table, new Dictionary<string, object> { [column] = value }, new Dictionary<string, object> { [KeyColumn] = key });
             });
         }
 
