@@ -10,7 +10,7 @@ Partial Public Class clsCreateUserTables
         Try
             ' When CreateTable returns False, the method leaves before any field is added, so the
             ' table can end up with none of these fields.
-            If CreateTable("VALRABEX_CNTM", "Valrabex Container Management", SAPbobsCOM.BoUTBTableType.bott_MasterData) = False Then
+            If CreateTable("VALRABEX_CNTM", "Valrabex Container Management", SAPbobsCOM.BoUTBTableType.bott_Document) = False Then
                 Exit Sub
             End If
 

@@ -16,7 +16,7 @@ Partial Public Class clsCreateUserTables
         Try
             ' If the table cannot be created, the method stops before adding any field. No field
             ' is ever added to a missing table.
-            If Not CreateTable("VALRABEX_CNTM_LINE", "Valrabex Container Line", SAPbobsCOM.BoUTBTableType.bott_MasterDataLines) Then Exit Sub
+            If Not CreateTable("VALRABEX_CNTM_LINE", "Valrabex Container Line", SAPbobsCOM.BoUTBTableType.bott_DocumentLines) Then Exit Sub
 
             ' The name is kept without the "@" prefix for AddUDF, while TableName below uses the
             ' prefixed form. Keep the two names in step if the table is renamed.

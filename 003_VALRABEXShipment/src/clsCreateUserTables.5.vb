@@ -16,7 +16,7 @@ Partial Public Class clsCreateUserTables
 
             ' The fields need the table to exist first. When CreateTable reports False, none of
             ' the fields below are added.
-            If CreateTable(sTable, "Valrabex Container Packaging Line", BoUTBTableType.bott_MasterDataLines) = False Then
+            If CreateTable(sTable, "Valrabex Container Packaging Line", BoUTBTableType.bott_DocumentLines) = False Then
                 Exit Sub
             End If
 
@@ -121,7 +121,7 @@ Partial Public Class clsCreateUserTables
         Dim sTable As String = "VALRABEX_CNTM_PKG1"
         Try
 
-            If CreateTable(sTable, "Valrabex Container Packing Line", BoUTBTableType.bott_MasterDataLines) = False Then
+            If CreateTable(sTable, "Valrabex Container Packing Line", BoUTBTableType.bott_DocumentLines) = False Then
                 Exit Sub
             End If
 
@@ -256,7 +256,7 @@ Partial Public Class clsCreateUserTables
 
             ' As with the other tables, a False result leaves the table with no fields from this
             ' method.
-            If CreateTable(sTable, "Valrabex Shipping Container", BoUTBTableType.bott_MasterDataLines) = False Then
+            If CreateTable(sTable, "Valrabex Shipping Container", BoUTBTableType.bott_DocumentLines) = False Then
                 Exit Sub
             End If
 
@@ -343,7 +343,7 @@ Partial Public Class clsCreateUserTables
         Dim sTable As String = "VALRABEX_CNTM_CPK1"
         Try
 
-            If CreateTable(sTable, "Valrabex Shipping Container Line", BoUTBTableType.bott_MasterDataLines) = False Then
+            If CreateTable(sTable, "Valrabex Shipping Container Line", BoUTBTableType.bott_DocumentLines) = False Then
                 Exit Sub
             End If
 
