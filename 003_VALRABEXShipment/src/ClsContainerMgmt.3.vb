@@ -226,7 +226,7 @@ Partial Public Class clsContainerMgmt
             oCombo.ExpandType = SAPbouiCOM.BoExpandType.et_ValueDescription
             LoadStatus(oCombo)
             Try
-                oCombo.SelectExclusive("P", SAPbouiCOM.BoSearchKey.psk_Index)
+                oCombo.SelectExclusive("P", SAPbouiCOM.BoSearchKey.psk_ByValue)
             Catch ex As Exception
                 SBO_Application.MessageBox("Please Check visual order in Container Status Master ")
             End Try

@@ -92,7 +92,7 @@ Partial Public Class clsContainerMgmt
             DocNum = CStr(GetScalar(String.Format(DbRes.GetString("ContainerMgmt07")), Nothing))
             Dim contStatus As SAPbouiCOM.ComboBox = oForm.Items.Item("22_U_Cb").Specific
             Try
-                contStatus.SelectExclusive("P", SAPbouiCOM.BoSearchKey.psk_Index)
+                contStatus.SelectExclusive("P", SAPbouiCOM.BoSearchKey.psk_ByValue)
             Catch ex As Exception
                 SAPbouiCOM.Framework.Application.SBO_Application.MessageBox("Please Check visual order in Container Status Master ", 1, "Ok", "", "")
             End Try
