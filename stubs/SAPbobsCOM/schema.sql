@@ -27,7 +27,7 @@ CREATE TABLE "OCRD" ("CardCode" NVARCHAR(15) PRIMARY KEY, "CardName" NVARCHAR(10
     "Currency" NVARCHAR(3), "ShipToDef" NVARCHAR(50), "validFor" NVARCHAR(1) DEFAULT 'Y', "frozenFor" NVARCHAR(1) DEFAULT 'N');
 CREATE TABLE "CRD1" ("CardCode" NVARCHAR(15), "Address" NVARCHAR(50), "AdresType" NVARCHAR(1), "Street" NVARCHAR(100),
     "City" NVARCHAR(100), "ZipCode" NVARCHAR(20), "Country" NVARCHAR(3), PRIMARY KEY ("CardCode", "Address", "AdresType"));
-CREATE TABLE "OCLG" ("ClgCode" INTEGER PRIMARY KEY, "CardCode" NVARCHAR(15), "Details" NVARCHAR(100), "Notes" NTEXT,
+CREATE TABLE "OCLG" ("ClgCode" INTEGER PRIMARY KEY, "Action" NVARCHAR(1), "CardCode" NVARCHAR(15), "Details" NVARCHAR(100), "Notes" NTEXT,
     "Recontact" DATE);
 CREATE TABLE "OCRN" ("CurrCode" NVARCHAR(3) PRIMARY KEY, "CurrName" NVARCHAR(20));
 CREATE TABLE "OWHS" ("WhsCode" NVARCHAR(8) PRIMARY KEY, "WhsName" NVARCHAR(100), "Inactive" NVARCHAR(1) DEFAULT 'N',
@@ -41,29 +41,29 @@ CREATE TABLE "OALC" ("AlcCode" NVARCHAR(20) PRIMARY KEY, "AlcName" NVARCHAR(100)
 -- Marketing documents: sales orders, purchase orders, deliveries, goods receipts
 CREATE TABLE "ORDR" ("DocEntry" INTEGER PRIMARY KEY, "DocNum" INTEGER, "ObjType" NVARCHAR(20) DEFAULT '17',
     "DocType" NVARCHAR(1) DEFAULT 'I', "CANCELED" NVARCHAR(1) DEFAULT 'N', "DocStatus" NVARCHAR(1) DEFAULT 'O',
-    "DocDate" DATE, "DocDueDate" DATE, "CardCode" NVARCHAR(15), "CardName" NVARCHAR(100), "DocCur" NVARCHAR(3),
+    "DocDate" DATE, "DocDueDate" DATE, "CardCode" NVARCHAR(15), "CardName" NVARCHAR(100), "NumAtCard" NVARCHAR(100), "DocCur" NVARCHAR(3),
     "DocTotal" DOUBLE DEFAULT 0, "Comments" NVARCHAR(254), "UserSign" INTEGER, "CreateDate" DATE, "UpdateDate" DATE);
 CREATE TABLE "RDR1" ("DocEntry" INTEGER, "LineNum" INTEGER, "VisOrder" INTEGER, "ObjType" NVARCHAR(20) DEFAULT '17',
     "LineStatus" NVARCHAR(1) DEFAULT 'O', "ItemCode" NVARCHAR(50), "Dscription" NVARCHAR(200), "Quantity" DOUBLE DEFAULT 0,
     "OpenQty" DOUBLE DEFAULT 0, "Price" DOUBLE DEFAULT 0, "Currency" NVARCHAR(3), "Rate" DOUBLE DEFAULT 0,
-    "LineTotal" DOUBLE DEFAULT 0, "WhsCode" NVARCHAR(8), "UomEntry" INTEGER DEFAULT -1, "TrnsCode" INTEGER,
+    "LineTotal" DOUBLE DEFAULT 0, "WhsCode" NVARCHAR(8), "OcrCode" NVARCHAR(8), "OcrCode2" NVARCHAR(8), "OcrCode3" NVARCHAR(8), "OcrCode4" NVARCHAR(8), "UomEntry" INTEGER DEFAULT -1, "TrnsCode" INTEGER,
     "ShipToCode" NVARCHAR(50), "ShipToDesc" NVARCHAR(254), "ShipDate" DATE, "BaseType" INTEGER DEFAULT -1,
     "BaseEntry" INTEGER, "BaseLine" INTEGER, "TargetType" INTEGER DEFAULT -1, "TrgetEntry" INTEGER,
     PRIMARY KEY ("DocEntry", "LineNum"));
 CREATE TABLE "OPOR" ("DocEntry" INTEGER PRIMARY KEY, "DocNum" INTEGER, "ObjType" NVARCHAR(20) DEFAULT '22',
     "DocType" NVARCHAR(1) DEFAULT 'I', "CANCELED" NVARCHAR(1) DEFAULT 'N', "DocStatus" NVARCHAR(1) DEFAULT 'O',
-    "DocDate" DATE, "DocDueDate" DATE, "CardCode" NVARCHAR(15), "CardName" NVARCHAR(100), "DocCur" NVARCHAR(3),
+    "DocDate" DATE, "DocDueDate" DATE, "TaxDate" DATE, "CardCode" NVARCHAR(15), "CardName" NVARCHAR(100), "NumAtCard" NVARCHAR(100), "DocCur" NVARCHAR(3),
     "DocTotal" DOUBLE DEFAULT 0, "Comments" NVARCHAR(254), "UserSign" INTEGER, "CreateDate" DATE, "UpdateDate" DATE);
 CREATE TABLE "POR1" ("DocEntry" INTEGER, "LineNum" INTEGER, "VisOrder" INTEGER, "ObjType" NVARCHAR(20) DEFAULT '22',
     "LineStatus" NVARCHAR(1) DEFAULT 'O', "ItemCode" NVARCHAR(50), "Dscription" NVARCHAR(200), "Quantity" DOUBLE DEFAULT 0,
     "OpenQty" DOUBLE DEFAULT 0, "Price" DOUBLE DEFAULT 0, "Currency" NVARCHAR(3), "Rate" DOUBLE DEFAULT 0,
-    "LineTotal" DOUBLE DEFAULT 0, "WhsCode" NVARCHAR(8), "UomEntry" INTEGER DEFAULT -1, "TrnsCode" INTEGER,
+    "LineTotal" DOUBLE DEFAULT 0, "WhsCode" NVARCHAR(8), "OcrCode" NVARCHAR(8), "OcrCode2" NVARCHAR(8), "OcrCode3" NVARCHAR(8), "OcrCode4" NVARCHAR(8), "UomEntry" INTEGER DEFAULT -1, "TrnsCode" INTEGER,
     "ShipToCode" NVARCHAR(50), "ShipToDesc" NVARCHAR(254), "ShipDate" DATE, "BaseType" INTEGER DEFAULT -1,
     "BaseEntry" INTEGER, "BaseLine" INTEGER, "TargetType" INTEGER DEFAULT -1, "TrgetEntry" INTEGER,
     PRIMARY KEY ("DocEntry", "LineNum"));
 CREATE TABLE "ODLN" ("DocEntry" INTEGER PRIMARY KEY, "DocNum" INTEGER, "ObjType" NVARCHAR(20) DEFAULT '15',
     "DocType" NVARCHAR(1) DEFAULT 'I', "CANCELED" NVARCHAR(1) DEFAULT 'N', "DocStatus" NVARCHAR(1) DEFAULT 'O',
-    "DocDate" DATE, "DocDueDate" DATE, "CardCode" NVARCHAR(15), "CardName" NVARCHAR(100), "DocCur" NVARCHAR(3),
+    "DocDate" DATE, "DocDueDate" DATE, "CardCode" NVARCHAR(15), "CardName" NVARCHAR(100), "NumAtCard" NVARCHAR(100), "DocCur" NVARCHAR(3),
     "DocTotal" DOUBLE DEFAULT 0, "Comments" NVARCHAR(254), "UserSign" INTEGER, "CreateDate" DATE, "UpdateDate" DATE);
 CREATE TABLE "DLN1" ("DocEntry" INTEGER, "LineNum" INTEGER, "VisOrder" INTEGER, "ObjType" NVARCHAR(20) DEFAULT '15',
     "LineStatus" NVARCHAR(1) DEFAULT 'O', "ItemCode" NVARCHAR(50), "Dscription" NVARCHAR(200), "Quantity" DOUBLE DEFAULT 0,
@@ -74,7 +74,7 @@ CREATE TABLE "DLN1" ("DocEntry" INTEGER, "LineNum" INTEGER, "VisOrder" INTEGER, 
     PRIMARY KEY ("DocEntry", "LineNum"));
 CREATE TABLE "OPDN" ("DocEntry" INTEGER PRIMARY KEY, "DocNum" INTEGER, "ObjType" NVARCHAR(20) DEFAULT '20',
     "DocType" NVARCHAR(1) DEFAULT 'I', "CANCELED" NVARCHAR(1) DEFAULT 'N', "DocStatus" NVARCHAR(1) DEFAULT 'O',
-    "DocDate" DATE, "DocDueDate" DATE, "CardCode" NVARCHAR(15), "CardName" NVARCHAR(100), "DocCur" NVARCHAR(3),
+    "DocDate" DATE, "DocDueDate" DATE, "CardCode" NVARCHAR(15), "CardName" NVARCHAR(100), "NumAtCard" NVARCHAR(100), "DocCur" NVARCHAR(3),
     "DocTotal" DOUBLE DEFAULT 0, "Comments" NVARCHAR(254), "UserSign" INTEGER, "CreateDate" DATE, "UpdateDate" DATE);
 CREATE TABLE "PDN1" ("DocEntry" INTEGER, "LineNum" INTEGER, "VisOrder" INTEGER, "ObjType" NVARCHAR(20) DEFAULT '20',
     "LineStatus" NVARCHAR(1) DEFAULT 'O', "ItemCode" NVARCHAR(50), "Dscription" NVARCHAR(200), "Quantity" DOUBLE DEFAULT 0,
