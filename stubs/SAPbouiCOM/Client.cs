@@ -253,6 +253,8 @@ namespace SAPbouiCOM
                     f.DS.DB.Find(c)?.Load(app.DI.Select("SELECT * FROM " + Fmt.Quote(c) + " WHERE " + Fmt.Quote(u.Key) + " = ? ORDER BY \"LineId\"", key));
                 ReloadMatrices(f, u);
                 f.SetModeQuiet(BoFormMode.fm_OK_MODE);
+                foreach (var it in f.ItemsList.List.Where(i => i.Type == BoFormItemTypes.it_MATRIX || i.Type == BoFormItemTypes.it_GRID).ToList())
+                    Raise(Ev(f, BoEventTypes.et_MATRIX_LOAD, false, it.UniqueID));
             }
             finally { LoadingDepth--; }
             FormData(f, BoEventTypes.et_FORM_DATA_LOAD, false);
@@ -613,6 +615,8 @@ namespace SAPbouiCOM
             f.ActiveItem = item.UniqueID;
             if (item.Specific is ComboBoxClass combo)
                 return Pair(f, BoEventTypes.et_COMBO_SELECT, item.UniqueID, "", -1, () => { combo.Select(value, BoSearchKey.psk_ByValue); return true; }, e => e.ItemChanged = true);
+            if (item.Specific is ButtonComboClass bcombo)
+                return Pair(f, BoEventTypes.et_COMBO_SELECT, item.UniqueID, "", -1, () => { bcombo.Select(value, BoSearchKey.psk_ByValue); return true; }, e => e.ItemChanged = true);
             if (item.Specific is CheckBoxClass || item.Specific is OptionBtnClass) return Press(f, item);
             Raise(Ev(f, BoEventTypes.et_GOT_FOCUS, false, item.UniqueID));
             bool changed = item.Value != Fmt.ToSource(value, item.Kind);
