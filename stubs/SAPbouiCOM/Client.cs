@@ -132,7 +132,10 @@ namespace SAPbouiCOM
                 if (byUser) { app.Print("Menu not found: " + uid); return; }
                 throw new ArgumentException("Menu - Not found: " + uid);
             }
-            if ((menu != null && !menu.Enabled) || (f != null && !f.MenuEnabled(uid)))
+            // An entry of the context menu last shown is chosen as it was shown.
+            bool shown = f != null && f.ShownContextMenu.Contains(uid);
+            if (f != null) f.ShownContextMenu.Clear();
+            if ((menu != null && !menu.Enabled) || (f != null && !shown && !f.MenuEnabled(uid)))
             {
                 app.Print("Menu disabled: " + uid);
                 return;
@@ -748,8 +751,10 @@ namespace SAPbouiCOM
             var info = new ContextMenuInfoClass { FormUID = f.UniqueID, ItemUID = item ?? "", Row = row, ColUID = col ?? "", BeforeAction = true };
             if (!app.RaiseRightClick(info)) return;
             var entries = ((MenusClass)f.Menu).List.Concat(((MenusClass)app.MenuRoot.Find("1280").SubMenus).List.Where(m => !m.UID.StartsWith("12")))
-                .Where(m => m.Enabled && f.MenuEnabled(m.UID)).Select(m => m.UID + " \"" + m.String + "\"");
-            app.Print("Context menu: " + string.Join(", ", entries));
+                .Where(m => m.Enabled && f.MenuEnabled(m.UID)).ToList();
+            f.ShownContextMenu.Clear();
+            f.ShownContextMenu.AddRange(entries.Select(m => m.UID));
+            app.Print("Context menu: " + string.Join(", ", entries.Select(m => m.UID + " \"" + m.String + "\"")));
             app.RaiseRightClick(new ContextMenuInfoClass { FormUID = f.UniqueID, ItemUID = item ?? "", Row = row, ColUID = col ?? "", BeforeAction = false, ActionSuccess = true });
         }
     }

@@ -119,6 +119,8 @@ namespace SAPbouiCOM
         internal readonly ItemsClass ItemsList;
         internal readonly DataSourcesClass DS;
         internal readonly Dictionary<string, bool> MenuStates = new Dictionary<string, bool>();
+        /// <summary>The entries of the context menu as last shown, which the user chooses from.</summary>
+        internal readonly List<string> ShownContextMenu = new List<string>();
         internal readonly BusinessObjectClass BO;
         internal bool Closing;
         /// <summary>The UserFormBase the form was made for, if any.</summary>
