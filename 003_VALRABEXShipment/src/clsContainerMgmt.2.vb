@@ -99,6 +99,7 @@ Partial Public Class clsContainerMgmt
             oContainerClosedDatasource = oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM_CPK1")
             If oContainerDatasource.Size > 0 Then
                 Dim oLineMatrix As SAPbouiCOM.Matrix
+                oForm.Items.Item("0_U_G").Specific.FlushToDataSource()
                 ' Walk backwards, because RemoveRecord shifts the later records down and a forward
                 ' index would skip the row after each removal.
                 For i As Integer = oContainerDatasource.Size - 1 To 0 Step -1
