@@ -1958,13 +1958,13 @@ Public Class Menu
                         oConMgmt = Nothing
                     End If
 
-                ' The VALRABEX_CNTM check runs on both the before and the after call. When that
-                ' form is active, the client's own action is cancelled and CancelMenuEvent
-                ' receives BubbleEvent already set to False.
                 Case "VALRABEX_OTBGRPS"
                     If Not pVal.BeforeAction Then
                         SBO_Application.ActivateMenuItem(arrayMenuItem("VALRABEX_OTBGRP"))
                     End If
+                ' Cancel: when VALRABEX_CNTM is active, the client's own action is cancelled and
+                ' CancelMenuEvent receives BubbleEvent already set to False.
+                Case "1284"
                     If SBO_Application.Forms.ActiveForm.UniqueID = "VALRABEX_CNTM" Then
                         BubbleEvent = False
                         Dim oConMgmtStng As New clsContainerMgmt
