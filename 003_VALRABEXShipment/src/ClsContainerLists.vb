@@ -475,7 +475,7 @@ Public Class ClsContainerlists
             ' a maximum of 1.
             oProgressBar = SBO_Application.StatusBar.CreateProgressBar("Preparing container list", boSet.RecordCount + 1, True)
             oProgressBar.Value = 0
-            Marshal.ReleaseComObject(boSet)
+            Util_ReleaseObject(boSet)
             boSet = Nothing
             oRec = GetQuery(Q1)
 
@@ -587,7 +587,7 @@ Public Class ClsContainerlists
             Util_GenErrorLog("ShowContainer", ex, Nothing, Nothing, True)
         Finally
             oMatrix = Nothing
-            Marshal.ReleaseComObject(oProgressBar)
+            Util_ReleaseObject(oProgressBar)
             oProgressBar = Nothing
             oForm.Freeze(False)
         End Try
