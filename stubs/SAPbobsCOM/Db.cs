@@ -100,12 +100,15 @@ namespace SAPbobsCOM
             using (var cmd = Command(sql, args))
             {
                 int n = cmd.ExecuteNonQuery();
-                if (sql.IndexOf("ALTER", StringComparison.OrdinalIgnoreCase) >= 0 || sql.IndexOf("CREATE", StringComparison.OrdinalIgnoreCase) >= 0
-                    || sql.IndexOf("DROP", StringComparison.OrdinalIgnoreCase) >= 0)
-                    columnCache.Clear();
+                if (IsDdl(sql)) columnCache.Clear();
                 return n;
             }
         }
+
+        static readonly System.Text.RegularExpressions.Regex Ddl =
+            new System.Text.RegularExpressions.Regex(@"(^|;)\s*(CREATE|ALTER|DROP)\b", System.Text.RegularExpressions.RegexOptions.IgnoreCase);
+
+        static bool IsDdl(string sql) => Ddl.IsMatch(sql ?? "");
 
         internal object Scalar(string sql, params object[] args)
         {
@@ -143,9 +146,7 @@ namespace SAPbobsCOM
                     var first = rs.Rows.Select(x => x[i]).FirstOrDefault(x => x != null);
                     rs.Kinds[i] = first is long || first is int ? ColKind.Int : first is double ? ColKind.Double : first is DateTime ? ColKind.Date : ColKind.Text;
                 }
-                if (sql.IndexOf("ALTER", StringComparison.OrdinalIgnoreCase) >= 0 || sql.IndexOf("CREATE", StringComparison.OrdinalIgnoreCase) >= 0
-                    || sql.IndexOf("DROP", StringComparison.OrdinalIgnoreCase) >= 0)
-                    columnCache.Clear();
+                if (IsDdl(sql)) columnCache.Clear();
             }
             for (int i = 0; i < rs.Names.Count; i++)
                 foreach (var row in rs.Rows) row[i] = Normalize(row[i], rs.Kinds[i]);
@@ -161,7 +162,10 @@ namespace SAPbobsCOM
         {
             object v;
             try { v = r.GetValue(i); }
-            catch (FormatException) { v = null; }
+            catch (Exception)
+            {
+                try { v = r.GetString(i); } catch (Exception) { v = null; }
+            }
             return v is DBNull ? null : v;
         }
 
@@ -242,6 +246,7 @@ namespace SAPbobsCOM
                         s2 = s2.Trim();
                         if (s2.Length == 0) return null;
                         if (double.TryParse(s2, NumberStyles.Float, CultureInfo.InvariantCulture, out double d2)) return d2;
+                        if (double.TryParse(s2, NumberStyles.Float, CultureInfo.CurrentCulture, out d2)) return d2;
                         return s2;
                     }
                     if (v is bool b2) return b2 ? 1.0 : 0.0;
@@ -329,6 +334,7 @@ namespace SAPbobsCOM
             {
                 Exec("ROLLBACK TO " + sp);
                 Exec("RELEASE " + sp);
+                columnCache.Clear();
                 throw;
             }
             finally { savepoints--; }

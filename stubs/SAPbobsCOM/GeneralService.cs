@@ -244,8 +244,8 @@ namespace SAPbobsCOM
                     ? (object)Convert.ToInt32(Db.ToStored(data.Values.TryGetValue("DocEntry", out var e) ? e : null, ColKind.Int) ?? 0L)
                     : (data.Values.TryGetValue("Code", out var c) ? Convert.ToString(c) : "");
                 var header = HeaderKeys(key);
-                var row = new Dictionary<string, object>(data.Values, StringComparer.OrdinalIgnoreCase);
-                foreach (var k in header.Keys) row.Remove(k);
+                var row = data.Values.Where(v => data.Changed.Contains(v.Key) && !header.ContainsKey(v.Key))
+                    .ToDictionary(v => v.Key, v => v.Value, StringComparer.OrdinalIgnoreCase);
                 SetIfColumn(row, "UpdateDate", Now(out int time));
                 SetIfColumn(row, "UpdateTime", time);
                 Db.Update(Table, row, new Dictionary<string, object> { [KeyColumn] = key });
@@ -289,6 +289,7 @@ namespace SAPbobsCOM
         readonly string table;
         readonly bool isHeader;
         internal readonly Dictionary<string, object> Values = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
+        internal readonly HashSet<string> Changed = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
         internal readonly Dictionary<string, GeneralDataCollectionClass> Collections = new Dictionary<string, GeneralDataCollectionClass>(StringComparer.OrdinalIgnoreCase);
 
         internal GeneralDataClass(GeneralServiceClass service, string table, bool isHeader)
@@ -309,6 +310,7 @@ namespace SAPbobsCOM
         {
             var col = ColumnOf(Name);
             Values[col.Name] = Value;
+            Changed.Add(col.Name);
         }
 
         public object GetProperty(string Name)

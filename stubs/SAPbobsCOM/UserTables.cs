@@ -83,8 +83,12 @@ namespace SAPbobsCOM
         {
             return company.Run(() =>
             {
-                if (string.IsNullOrEmpty(Code) && AutoIncrement)
+                if (AutoIncrement)
+                {
+                    // The client numbers the rows of an auto-increment table itself, on every Add.
                     Code = Convert.ToString(company.Db.Scalar("SELECT COALESCE(MAX(CAST(\"Code\" AS INTEGER)), 0) + 1 FROM " + Db.Quote(table)));
+                    Name = Code;
+                }
                 if (string.IsNullOrEmpty(Code)) throw new BobsException(BobsException.Invalid, "Code is missing");
                 if (company.Db.Query("SELECT 1 FROM " + Db.Quote(table) + " WHERE \"Code\" = ?", Code).Rows.Count > 0)
                     throw new BobsException(BobsException.AlreadyExists, "This entry already exists in the following tables (" + table + "): " + Code);
