@@ -195,13 +195,17 @@ namespace SAPbobsCOM
                 foreach (var t in tables)
                     if (company.Db.Column(t, column) == null)
                         company.Db.Exec("ALTER TABLE " + Db.Quote(t) + " ADD COLUMN " + Db.Quote(column) + " " + SqlType() + DefaultClause());
-                int id = Convert.ToInt32(company.Db.Scalar("SELECT COALESCE(MAX(\"FieldID\") + 1, 0) FROM \"CUFD\" WHERE \"TableID\" = ?", table));
-                company.Db.Exec("INSERT INTO \"CUFD\" (\"TableID\", \"FieldID\", \"AliasID\", \"Descr\", \"TypeID\", \"EditType\", \"SizeID\", \"EditSize\", \"Dflt\", \"NotNull\", \"RTable\") "
-                    + "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, 'N', ?)",
-                    table, id, name, Description ?? "", TypeId(Type), EditType(), SizeId(), EditSize > 0 ? EditSize : SizeId(),
-                    string.IsNullOrEmpty(DefaultValue) ? null : DefaultValue, string.IsNullOrEmpty(LinkedTable) ? null : LinkedTable);
-                SaveValidValues(table, id);
-                FieldID = id;
+                // The catalogue describes the field once for every table that got the column.
+                foreach (var t in tables)
+                {
+                    int id = Convert.ToInt32(company.Db.Scalar("SELECT COALESCE(MAX(\"FieldID\") + 1, 0) FROM \"CUFD\" WHERE \"TableID\" = ?", t));
+                    company.Db.Exec("INSERT INTO \"CUFD\" (\"TableID\", \"FieldID\", \"AliasID\", \"Descr\", \"TypeID\", \"EditType\", \"SizeID\", \"EditSize\", \"Dflt\", \"NotNull\", \"RTable\") "
+                        + "VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, 'N', ?)",
+                        t, id, name, Description ?? "", TypeId(Type), EditType(), SizeId(), EditSize > 0 ? EditSize : SizeId(),
+                        string.IsNullOrEmpty(DefaultValue) ? null : DefaultValue, string.IsNullOrEmpty(LinkedTable) ? null : LinkedTable);
+                    SaveValidValues(t, id);
+                    if (string.Equals(t, table, StringComparison.OrdinalIgnoreCase)) FieldID = id;
+                }
                 loaded = true;
                 loadedType = Type;
             });
@@ -264,10 +268,12 @@ namespace SAPbobsCOM
                 if (!loaded) throw new BobsException(BobsException.NotFound, "The field was not loaded (GetByKey) before Remove");
                 string column = "U_" + Name;
                 foreach (var t in PhysicalTables(company.Db, TableName))
+                {
                     if (company.Db.Column(t, column) != null)
                         company.Db.Exec("ALTER TABLE " + Db.Quote(t) + " DROP COLUMN " + Db.Quote(column));
-                company.Db.Exec("DELETE FROM \"UFD1\" WHERE \"TableID\" = ? AND \"FieldID\" = ?", TableName, FieldID);
-                company.Db.Exec("DELETE FROM \"CUFD\" WHERE \"TableID\" = ? AND \"FieldID\" = ?", TableName, FieldID);
+                    company.Db.Exec("DELETE FROM \"UFD1\" WHERE \"TableID\" = ? AND \"FieldID\" IN (SELECT \"FieldID\" FROM \"CUFD\" WHERE \"TableID\" = ? AND \"AliasID\" = ?)", t, t, Name);
+                    company.Db.Exec("DELETE FROM \"CUFD\" WHERE \"TableID\" = ? AND \"AliasID\" = ?", t, Name);
+                }
                 loaded = false;
             });
         }

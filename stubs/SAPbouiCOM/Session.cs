@@ -16,7 +16,7 @@
 //   resize <form> <width> <height>          resize a form
 //   activate <form> / close <form>          bring a form to the front / close it
 //   answer <n>                              answer the next message box with button n
-//   lang <language>                         change the client's language (e.g. Spanish)
+//   lang <language>                         change the client's language (e.g. Spanish); its menu is reloaded
 //   show <form>                             print the form: mode, items, values, matrix rows
 //   echo <text>                             print a line
 using System;
@@ -212,6 +212,9 @@ namespace SAPbouiCOM
         public void Language(string language)
         {
             app.Language = (BoLanguages)Enum.Parse(typeof(BoLanguages), language.StartsWith("ln_") ? language : "ln_" + language, true);
+            // The client reloads its menu in the new language: the menus add-ons added are gone.
+            app.MenuRoot.List.Clear();
+            Client.CreateStandardMenus();
             app.RaiseApp(BoAppEventTypes.aet_LanguageChanged);
         }
 
