@@ -9,6 +9,8 @@ Namespace VALRABEX.Shipment
 Module Module1
 
     Dim li_indexApp As Integer
+    ' The started Menu: the one whose SBO_Application is set, so the language change goes through it.
+    Dim oMenu As Menu
     Private Const package_for_SAP As String = "Shipment"
 
     ''' <summary>
@@ -24,7 +26,7 @@ Module Module1
         Else
             oApp = New Application(args(0))
         End If
-        Dim oMenu As New Menu
+        oMenu = New Menu
         oMenu.StartAddon()
         AddHandler Application.SBO_Application.AppEvent, AddressOf SBO_Application_AppEvent
         AddHandler Application.SBO_Application.ItemEvent, AddressOf SBO_Application_ItemEvent
@@ -62,7 +64,7 @@ Module Module1
                 End If
             Case SAPbouiCOM.BoAppEventTypes.aet_LanguageChanged
                 Dim oLang As Menu
-                oLang = New Menu
+                oLang = oMenu
                 ' The new language is chosen before AddShipmentMainMenu runs.
                 oLang.ChooseLanguage()
                 oLang.AddShipmentMainMenu()
