@@ -1,8 +1,53 @@
 Public Class StartupTests
+    Private Shared Function Errors(ByVal a As AddOn) As List(Of String)
+        Return a.Shown.Where(Function(s) s.StartsWith("StatusBar (Error)")).ToList()
+    End Function
+
     <Fact>
     Public Sub StartOnAFreshDatabaseSetsItUpAndReportsStartOk()
         Dim a As New AddOn(fresh:=True)
         Assert.Contains("StatusBar (Success): Shipment - Add-on started", a.Shown)
+        ' The version is read before the setup table exists; nothing else fails.
+        Assert.StartsWith("StatusBar (Error): Shipment - GetVersion.", Assert.Single(Errors(a)))
         Assert.Equal(1L, a.Scalar("SELECT COUNT(*) FROM ""OUTB"" WHERE ""TableName"" = 'VALRABEX_CNTM'"))
+        Assert.Equal(1L, a.Scalar("SELECT COUNT(*) FROM ""CUFD"" WHERE ""TableID"" = 'ORDR' AND ""AliasID"" = 'VALRABEX_CNTNO'"))
+        Assert.Equal("3", a.Scalar("SELECT ""TYPE"" FROM ""OUDO"" WHERE ""Code"" = 'VALRABEX_CNTM'"))
+        Assert.Equal("1.0", a.Scalar("SELECT ""U_VersionApp"" FROM ""@VALRABEX_APRTEX_SETUP"" WHERE ""Code"" = '1'"))
+        Assert.Equal(7L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_CNTM_STATUS"""))
+        Assert.Equal("VALRABEX_CNTM", a.Scalar("SELECT ""U_FormUID"" FROM ""@VALRABEX_CRSETUP"" WHERE ""U_Report"" = 'Shipment_container.rpt'"))
+        Assert.Equal(16L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_APRTEX_SETUP2"""))
+    End Sub
+
+    <Fact>
+    Public Sub SecondStartFindsTheVersionAndSkipsTheSetup()
+        Dim a As New AddOn()
+        Assert.Contains("StatusBar (Success): Shipment - Add-on started", a.Shown)
+        Assert.DoesNotContain(a.Shown, Function(s) s.Contains("Checking user tables"))
+        Assert.Empty(Errors(a))
+    End Sub
+
+    <Fact>
+    Public Sub LicensedMenuIsRefusedWithTheLicenceMissing()
+        Dim a As New AddOn()
+        a.Session.Menu("VALRABEX_CNTM")
+        Assert.Contains("StatusBar (Error): Shipment - The Shipment licence is missing", a.Shown)
+        Assert.DoesNotContain(a.Shown, Function(s) s.StartsWith("Form opened"))
+    End Sub
+
+    <Fact>
+    Public Sub UserTableMenusOpenTheirTablesWindow()
+        Dim a As New AddOn()
+        GlobalObjects.gLicensed = True
+        a.Session.Menu("VALRABEX_CNTM_PORT")
+        Assert.Contains("Form opened: UDT_VALRABEX_CNTM_PORT (VALRABEX_CNTM_PORT)", a.Shown)
+    End Sub
+
+    <Fact>
+    Public Sub LanguageChangeReloadsTheTextsAndTheMenu()
+        Dim a As New AddOn()
+        a.Session.Language("Spanish")
+        Assert.Equal("Plan de embarque", SAPbouiCOM.Framework.Application.SBO_Application.Menus.Item("VALRABEX_CNTM").String)
+        a.Session.Menu("VALRABEX_CNTM")
+        Assert.Contains("StatusBar (Error): Shipment - Falta la licencia de Shipment", a.Shown)
     End Sub
 End Class
