@@ -203,8 +203,14 @@ namespace SAPbouiCOM
             internal string Code, Table;
             internal bool Document;
             internal List<string> Children = new List<string>();
+            /// <summary>The column that ties each child table's rows to the header.</summary>
+            internal Dictionary<string, string> ChildKey = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
             internal string Key => Document ? "DocEntry" : "Code";
         }
+
+        bool HasColumn(string table, string column) =>
+            app.DI.Select("PRAGMA table_info(" + Fmt.Quote(table) + ")").Rows.Cast<System.Data.DataRow>()
+                .Any(r => string.Equals(Convert.ToString(r["name"]), column, StringComparison.OrdinalIgnoreCase));
 
         internal Udo UdoOf(FormClass f)
         {
@@ -212,7 +218,12 @@ namespace SAPbouiCOM
             if (h.Rows.Count == 0) throw new InvalidOperationException("User-defined object not found: " + f.BO.Type);
             var u = new Udo { Code = f.BO.Type, Table = "@" + h.Rows[0][1], Document = Convert.ToString(h.Rows[0][2]) == "3" };
             foreach (System.Data.DataRow r in app.DI.Select("SELECT \"TableName\" FROM \"UDO1\" WHERE \"Code\" = ? ORDER BY \"SonNum\"", f.BO.Type).Rows)
-                u.Children.Add("@" + r[0]);
+            {
+                string child = "@" + r[0];
+                u.Children.Add(child);
+                // A child's rows belong to the header by DocEntry where the child has it, else by Code.
+                u.ChildKey[child] = u.Document && HasColumn(child, "DocEntry") ? "DocEntry" : "Code";
+            }
             return u;
         }
 
@@ -250,7 +261,7 @@ namespace SAPbouiCOM
                 var head = f.DS.DB.Find(u.Table);
                 head?.Load(app.DI.Select("SELECT * FROM " + Fmt.Quote(u.Table) + " WHERE " + Fmt.Quote(u.Key) + " = ?", key));
                 foreach (var c in u.Children)
-                    f.DS.DB.Find(c)?.Load(app.DI.Select("SELECT * FROM " + Fmt.Quote(c) + " WHERE " + Fmt.Quote(u.Key) + " = ? ORDER BY \"LineId\"", key));
+                    f.DS.DB.Find(c)?.Load(app.DI.Select("SELECT * FROM " + Fmt.Quote(c) + " WHERE " + Fmt.Quote(u.ChildKey[c]) + " = ? ORDER BY \"LineId\"", key));
                 ReloadMatrices(f, u);
                 f.SetModeQuiet(BoFormMode.fm_OK_MODE);
             }
@@ -307,11 +318,11 @@ namespace SAPbouiCOM
             {
                 var ds = f.DS.DB.Find(c);
                 if (ds == null) continue;
-                app.DI.Execute("DELETE FROM " + Fmt.Quote(c) + " WHERE " + Fmt.Quote(u.Key) + " = ?", key);
+                app.DI.Execute("DELETE FROM " + Fmt.Quote(c) + " WHERE " + Fmt.Quote(u.ChildKey[c]) + " = ?", Convert.ToString(key, Fmt.Inv));
                 for (int i = 0; i < ds.Size; i++)
                 {
                     var v = RowValues(ds, i, false, u);
-                    v[u.Key] = key;
+                    v[u.ChildKey[c]] = u.ChildKey[c] == "Code" ? (object)Convert.ToString(key, Fmt.Inv) : key;
                     v["LineId"] = i + 1;
                     if (ds.HasField("VisOrder")) v["VisOrder"] = i;
                     if (ds.HasField("Object")) v["Object"] = u.Code;
@@ -346,6 +357,7 @@ namespace SAPbouiCOM
                 {
                     if (!v.ContainsKey("DocNum") && head.HasField("DocNum")) v["DocNum"] = entry;
                     if (head.HasField("Status")) v["Status"] = "O";
+                    if (head.HasField("Code")) v["Code"] = entry.ToString(Fmt.Inv);
                     key = entry;
                 }
                 else
@@ -446,7 +458,7 @@ namespace SAPbouiCOM
             var u = UdoOf(f);
             if (f.BO.Key == "") return false;
             if (app.MessageBox("Remove the record?", 1, "Yes", "No") != 1) return false;
-            foreach (var c in u.Children) app.DI.Execute("DELETE FROM " + Fmt.Quote(c) + " WHERE " + Fmt.Quote(u.Key) + " = ?", f.BO.Key);
+            foreach (var c in u.Children) app.DI.Execute("DELETE FROM " + Fmt.Quote(c) + " WHERE " + Fmt.Quote(u.ChildKey[c]) + " = ?", f.BO.Key);
             app.DI.Execute("DELETE FROM " + Fmt.Quote(u.Table) + " WHERE " + Fmt.Quote(u.Key) + " = ?", f.BO.Key);
             ClearRecord(f, true);
             f.SetModeQuiet(BoFormMode.fm_ADD_MODE);
