@@ -12,8 +12,24 @@ public class GetFileNameClass
     /// <summary>
     /// Returns the handle of the window currently in front.
     /// </summary>
-    [DllImport("user32.dll")]
-    private static extern IntPtr GetForegroundWindow();
+    [DllImport("user32.dll", EntryPoint = "GetForegroundWindow")]
+    private static extern IntPtr GetForegroundWindowNative();
+
+    /// <summary>
+    /// Where user32.dll or its function is missing (Mono on Linux) the handle is zero and the
+    /// dialogs open unowned.
+    /// </summary>
+    private static IntPtr GetForegroundWindow()
+    {
+        try
+        {
+            return GetForegroundWindowNative();
+        }
+        catch (TypeLoadException)
+        {
+            return IntPtr.Zero;
+        }
+    }
 
     public string OpenFileName
     {

@@ -1,0 +1,237 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Data;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Runtime.InteropServices;
+using System.Windows.Forms;
+using CrystalDecisions.CrystalReports.Engine;
+using DevExpress.XtraTreeList;
+using SAPbobsCOM;
+using VALRABEX.Globals;
+using Xunit;
+
+namespace VALRABEX.ActiveXProjects.Tests
+{
+    public class ControlTests
+    {
+        private readonly string conn = TestEnv.Conn;
+
+        [Fact]
+        public void TreeViewBuildsThePropertyLevelsAndPublishesEachNodesFilter()
+        {
+            FakeHost host = new FakeHost();
+            ctrlTreeView tree = new ctrlTreeView();
+            UI.Connect(tree, host);
+            using (Form form = UI.Show(tree))
+            {
+                tree.SetTreeView(conn, BoDataServerTypes.dst_HANADB, "manager");
+                TreeView view = (TreeView)tree.Controls[0];
+
+                Assert.Equal(new[] { "Fall 2025", "Spring 2025", "Non Categorized" }, view.Nodes.Cast<TreeNode>().Select(n => n.Text));
+                Assert.Equal(new[] { "Nordwind", "Sol" }, view.Nodes[1].Nodes.Cast<TreeNode>().Select(n => n.Text));
+                Assert.Equal("U_Season = 'FW25'", host.Filters.Single());
+
+                view.SelectedNode = view.Nodes[1].Nodes[0];
+                view.SelectedNode = view.Nodes[2];
+                Assert.Equal("U_Brand = 'NORD' AND U_Season = 'SS25'", host.Filters[1]);
+                Assert.Equal("ISNULL(U_Season, '') = '' AND ISNULL(U_Brand, '') = ''", host.Filters[2]);
+            }
+        }
+
+        [Fact]
+        public void FlowShowsTheFilteredPageOfStyleCardsAndReportsCountAndClicks()
+        {
+            FakeHost host = new FakeHost();
+            ctrlFlow flow = new ctrlFlow();
+            UI.Connect(flow, host);
+            using (Form form = UI.Show(flow))
+            {
+                flow.LoadAllDataModel(conn, BoDataServerTypes.dst_HANADB, "manager", 1, "", "N");
+                Func<string[]> cards = () => UI.All(flow).OfType<ctrlModel>().Select(c => c.ModelInfo).ToArray();
+
+                // The tree's filters select on the cached styles.
+                flow.SetModel("U_Brand = 'NORD' AND U_Season = 'SS25'", true, 0, 0);
+                Assert.Equal(new[] { "M001 - Rain jacket" }, cards());
+                ctrlModel card = UI.All(flow).OfType<ctrlModel>().Single();
+                string[] labels = UI.All(card).OfType<Label>().Select(l => l.Text).ToArray();
+                Assert.Contains("Season: SS25 - Spring 2025", labels);
+                Assert.Contains("Brand: Nordwind", labels);
+                Assert.Contains("Sizes: 3", labels);
+
+                UI.Click(UI.All(card).OfType<PictureBox>().First(p => p.Name == "pcbImg"));
+                Assert.Equal("M001 Model", host.Clicks.Single());
+
+                flow.SetModel("ISNULL(U_Season, '') = '' AND ISNULL(U_Brand, '') = ''", true, 0, 0);
+                Assert.Equal(new[] { "M004 - Sample tee" }, cards());
+
+                // Paging: pages of 2 cards; the count covers all matching styles.
+                flow.SetModel("", true, 1, 2);
+                string[] page1 = cards();
+                flow.SetModel("", false, 2, 2);
+                Assert.Equal(2, page1.Length);
+                Assert.Equal(4, page1.Union(cards()).Count());
+                Assert.Equal(new[] { 1, 1, 4 }, host.Counts);
+
+                // Raw materials are the styles with a raw type.
+                flow.LoadAllDataModel(conn, BoDataServerTypes.dst_HANADB, "manager", 1, "", "Y");
+                flow.SetModel("", false, 0, 0);
+                Assert.Equal(new[] { "R001 - Cotton twill" }, cards());
+            }
+        }
+
+        [Fact]
+        public void BalanceShowsEachOperationsQuantitiesColouredByProgress()
+        {
+            Balance balance = new Balance();
+            using (Form form = UI.Show(balance))
+            {
+                balance.p_connectionstring = conn;
+                balance.p_connectiontype = "H";
+                balance.p_cuttic = 1;
+                balance.p_fwith = 1000;
+                balance.p_idlang = 2;
+                balance.ctrlBalanceLoad();
+                Control grid = balance.Controls[0];
+                Assert.True(UI.Pump(() => grid.Visible));
+
+                Control[] cells = UI.All(grid).ToArray();
+                Assert.Contains(cells, c => c.Text == "CUT - CUTTING");
+                Assert.Contains(cells, c => c.Text.StartsWith("Estilo: M001 - Rain jacket") && c.Text.EndsWith("Avance %: 65"));
+                Func<string, Color> colour = text => cells.First(c => c.Text == text).BackColor;
+                Assert.Equal(Color.LightGreen, colour("20 - 19 - 1"));
+                Assert.Equal(Color.Yellow, colour("20 - 15 - 1"));
+                Assert.Equal(Color.Red, colour("10 - 0 - 0"));
+            }
+        }
+
+        [Fact]
+        public void CriticalPathOverviewShowsOneGridPerProjectWithPhasesColouredByDates()
+        {
+            DataSet ds = new DataSet();
+            ds.ReadXml(Path.Combine(TestEnv.Example, "cpo.xml"));
+            foreach (DataRow row in ds.Tables[0].Rows)
+                row["image"] = Path.Combine(TestEnv.Example, row["image"].ToString());
+            CriticalPathOverview overview = new CriticalPathOverview();
+            using (Form form = UI.Show(overview, 1900))
+            {
+                overview.runctrlCPO(ds, 1);
+                Assert.True(UI.Pump(() => UI.All(overview).OfType<TreeList>().Count(t => t.Visible) == 2));
+                Assert.Equal("WHERE crPath.\"U_ProyCode\"='P001' or crPath.\"U_ProyCode\"='NoProject' ", overview.p_query);
+
+                TreeList tree = UI.All(overview).OfType<TreeList>().First(t => t.Name == "treeList0");
+                Bitmap picture = new Bitmap(tree.Width, tree.Height);
+                tree.DrawToBitmap(picture, new Rectangle(Point.Empty, tree.Size));
+                // Phase columns start after the style, photo and document columns (250 + 100 + 250).
+                Func<int, Color> phase = i => picture.GetPixel(600 + 260 * i + 250, 200);
+                Assert.Equal(Color.FromArgb(0, 255, 102).ToArgb(), phase(0).ToArgb());   // closed on time
+                Assert.Equal(Color.FromArgb(230, 50, 50).ToArgb(), phase(1).ToArgb());   // closed late
+
+                // A click on a phase cell gives its activity, on the document cell its order.
+                Cursor.Position = tree.PointToScreen(new Point(700, 100));
+                UI.Click(tree);
+                Assert.Equal("101", overview.p_dataCellAct);
+                Cursor.Position = tree.PointToScreen(new Point(400, 100));
+                UI.Click(tree);
+                Assert.Equal("1001,SO-Sales order", overview.p_dataCellSO);
+            }
+        }
+
+        [Fact]
+        public void StyleListShowsTheStylesAndTheClickedPictureSelectsItsStyle()
+        {
+            DataSet ds = new DataSet();
+            ds.ReadXml(Path.Combine(TestEnv.Example, "styles.xml"));
+            foreach (DataRow row in ds.Tables["Models"].Rows)
+                row["image_path"] = Path.Combine(TestEnv.Example, row["image_path"].ToString());
+            StyleList list = new StyleList();
+            using (Form form = UI.Show(list))
+            {
+                list.p_Width = 800;
+                list.p_Height = 500;
+                list.runctrlStyleList(ds, 1);
+                Assert.True(UI.Pump(() => UI.All(list).OfType<PictureBox>().Count() == 4));
+
+                UI.Click(UI.All(list).OfType<PictureBox>().ElementAt(1));
+                Assert.Equal("M002", list.p_sel_model);
+                Assert.Null(list.p_ds_models);
+            }
+        }
+
+        [Fact]
+        public void MoodBoardTilesTheFoldersPicturesAndSendsTheSelectionWithComments()
+        {
+            string folder = Path.Combine(TestEnv.Temp, "mood");
+            Directory.CreateDirectory(folder);
+            File.Copy(Path.Combine(TestEnv.Example, "pictures", "red.png"), Path.Combine(folder, "red.PNG"), true);
+            File.Copy(Path.Combine(TestEnv.Example, "pictures", "blue.png"), Path.Combine(folder, "blue.bmp"), true);
+            File.WriteAllText(Path.Combine(folder, "notes.txt"), "not a picture");
+            FakeHost host = new FakeHost();
+            ctrlDragDrop board = new ctrlDragDrop();
+            UI.Connect(board, host);
+            using (Form form = UI.Show(board))
+            {
+                board.SetImagePath(folder);
+                Assert.Equal(2, UI.All(board).OfType<ctrlMoodBoard>().Count());
+
+                board.SetMoodImages(new List<dtoMoodBoard>
+                {
+                    new dtoMoodBoard { Picture = Path.Combine(folder, "blue.bmp"), Description = "sky" },
+                    new dtoMoodBoard { Picture = Path.Combine(folder, "red.PNG"), Description = "brick" }
+                });
+                board.GetMoodImages();
+                Assert.Equal(new[] { "blue.bmp sky", "red.PNG brick" },
+                    host.MoodImages.Single().Select(m => Path.GetFileName(m.Picture) + " " + m.Description));
+            }
+        }
+
+        [Fact]
+        public void ColorPickerSendsTheChosenColourAndNothingOnCancel()
+        {
+            List<string> messages = new List<string>();
+            using (UI.OnForm("MessageBox", f => { messages.Add(f.Text); f.Close(); }))
+            {
+                FakeHost host = new FakeHost();
+                ctrlColorPicker picker = new ctrlColorPicker();
+                UI.Connect(picker, host);
+                using (Form form = UI.Show(picker))
+                {
+                    DialogResult answer = DialogResult.OK;
+                    using (UI.OnForm("DialogForm", f => { f.DialogResult = answer; f.Close(); }))
+                    {
+                        picker.RunCtrlDialogPicker();
+                        Assert.True(UI.Pump(() => host.Colors.Count == 1));
+                        answer = DialogResult.Cancel;
+                        picker.RunCtrlDialogPicker();
+                        UI.Pump(() => false, 1500);
+                    }
+                }
+                Assert.Equal(new[] { "255,0,0,0" }, host.Colors);
+            }
+        }
+
+        [Fact]
+        public void ReportViewerMadeByItsProgIdShowsTheReportItWasGiven()
+        {
+            Type type = typeof(CR_ActiveX).Assembly.GetTypes().Single(t => t.GetCustomAttributes(typeof(ProgIdAttribute), false)
+                .Cast<ProgIdAttribute>().Any(p => p.Value == "VALRABEX.ActiveXProjects.ActiveX"));
+            ICR_ActiveX viewer = (ICR_ActiveX)Activator.CreateInstance(type);
+            string report = Path.Combine(TestEnv.Temp, "Container.rpt");
+            File.WriteAllText(report, "report");
+            using (Form form = UI.Show((Control)viewer))
+            {
+                viewer.CR_LoadReport(new SortedList { { "Dockey", "7" }, { "database", "SBODEMO" } }, report, "HANADSN", "SBODEMO", "manager", "secret", true, new SortedList { { "Status", "O" } });
+                string text = UI.All((Control)viewer).OfType<TextBox>().Single().Text;
+                Assert.Contains("Report: " + report, text);
+                Assert.Contains("Dockey = 7", text);
+                Assert.Contains("Status = O", text);
+                Assert.Contains("Logon: server HANADSN, database SBODEMO, user manager, password given", text);
+                Assert.DoesNotContain("secret", text);
+
+                Assert.Throws<LoadSaveReportException>(() => viewer.CR_LoadReport(new SortedList(), report + ".missing", "srv", "db"));
+            }
+        }
+    }
+}
