@@ -37,9 +37,12 @@ namespace VALRABEX.Globals
         private const int vbAPINull = 0; // NULL Pointer
 
 
+        /// <summary>
+        /// The attributes go as a char array: Mono passes a string only up to its first null char.
+        /// </summary>
         [DllImport("ODBCCP32.dll")]
         private static extern bool SQLConfigDataSource
-               (IntPtr parent, int request, string driver, string attributes);
+               (IntPtr parent, int request, string driver, char[] attributes);
 
         [DllImport("ODBCCP32.dll")]
         private static extern int SQLGetPrivateProfileString(string lpszSection, string lpszEntry, string lpszDefault, String RetBuffer, int cbRetBuffer, string lpszFilename);
@@ -89,7 +92,7 @@ namespace VALRABEX.Globals
 
 
                 //Create a DSN in ODBC connection
-                bool isCreatedDSN = SQLConfigDataSource((System.IntPtr)0, ODBC_ADD_SYS_DSN, _strDriver, Query);
+                bool isCreatedDSN = SQLConfigDataSource((System.IntPtr)0, ODBC_ADD_SYS_DSN, _strDriver, Query.ToCharArray());
 
                 if (isCreatedDSN == false)//if DSN is  not created
                 {
