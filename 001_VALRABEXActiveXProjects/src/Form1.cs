@@ -69,23 +69,26 @@ namespace VALRABEX.ActiveXProjects
             flow.LoadAllDataModel(mConn, BoDataServerTypes.dst_HANADB, User, 1, "", "N");
             treeView.SetTreeView(mConn, BoDataServerTypes.dst_HANADB, User);
 
-            balance.p_connectionstring = mConn;
-            balance.p_connectiontype = "H";
-            balance.p_cuttic = 1;
-            balance.p_idlang = 1;
-            balance.p_fwith = balance.Width;
-            balance.ctrlBalanceLoad();
+            // Balance, CriticalPathOverview and StyleList are driven through their COM interfaces.
+            IBalance iBalance = balance;
+            iBalance.p_connectionstring = mConn;
+            iBalance.p_connectiontype = "H";
+            iBalance.p_cuttic = 1;
+            iBalance.p_idlang = 1;
+            iBalance.p_fwith = balance.Width;
+            iBalance.ctrlBalanceLoad();
 
             DataSet dsCriticalPath = new DataSet();
             dsCriticalPath.ReadXml(Path.Combine(folder, "cpo.xml"));
-            criticalPath.runctrlCPO(dsCriticalPath, 1);
+            ((ICriticalPathOverview)criticalPath).runctrlCPO(dsCriticalPath, 1);
 
             DataSet dsStyles = new DataSet();
             dsStyles.ReadXml(Path.Combine(folder, "styles.xml"));
-            styleList.p_Width = styleList.Width;
-            styleList.p_Height = styleList.Height;
-            styleList.p_app_path = folder;
-            styleList.runctrlStyleList(dsStyles, 1);
+            IStyleList iStyleList = styleList;
+            iStyleList.p_Width = styleList.Width;
+            iStyleList.p_Height = styleList.Height;
+            iStyleList.p_app_path = folder;
+            iStyleList.runctrlStyleList(dsStyles, 1);
 
             dragDrop.SetImagePath(Path.Combine(folder, "pictures"));
         }
@@ -93,8 +96,9 @@ namespace VALRABEX.ActiveXProjects
         /// <summary>The host reads the outputs that the COM controls only expose as properties.</summary>
         private void tmrRead_Tick(object sender, EventArgs e)
         {
-            lblCriticalPath.Text = "Activity: " + criticalPath.p_dataCellAct + "   Sales order: " + criticalPath.p_dataCellSO + "   " + criticalPath.p_query;
-            lblStyleList.Text = "Selected style: " + styleList.p_sel_model;
+            ICriticalPathOverview iCriticalPath = criticalPath;
+            lblCriticalPath.Text = "Activity: " + iCriticalPath.p_dataCellAct + "   Sales order: " + iCriticalPath.p_dataCellSO + "   " + iCriticalPath.p_query;
+            lblStyleList.Text = "Selected style: " + ((IStyleList)styleList).p_sel_model;
         }
 
         private void ShowPage()

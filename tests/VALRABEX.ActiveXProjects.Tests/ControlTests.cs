@@ -85,8 +85,9 @@ namespace VALRABEX.ActiveXProjects.Tests
         [Fact]
         public void BalanceShowsEachOperationsQuantitiesColouredByProgress()
         {
-            Balance balance = new Balance();
-            using (Form form = UI.Show(balance))
+            Balance control = new Balance();
+            IBalance balance = control;
+            using (Form form = UI.Show(control))
             {
                 balance.p_connectionstring = conn;
                 balance.p_connectiontype = "H";
@@ -94,7 +95,7 @@ namespace VALRABEX.ActiveXProjects.Tests
                 balance.p_fwith = 1000;
                 balance.p_idlang = 2;
                 balance.ctrlBalanceLoad();
-                Control grid = balance.Controls[0];
+                Control grid = control.Controls[0];
                 Assert.True(UI.Pump(() => grid.Visible));
 
                 Control[] cells = UI.All(grid).ToArray();
@@ -114,14 +115,15 @@ namespace VALRABEX.ActiveXProjects.Tests
             ds.ReadXml(Path.Combine(TestEnv.Example, "cpo.xml"));
             foreach (DataRow row in ds.Tables[0].Rows)
                 row["image"] = Path.Combine(TestEnv.Example, row["image"].ToString());
-            CriticalPathOverview overview = new CriticalPathOverview();
-            using (Form form = UI.Show(overview, 1900))
+            CriticalPathOverview control = new CriticalPathOverview();
+            ICriticalPathOverview overview = control;
+            using (Form form = UI.Show(control, 1900))
             {
                 overview.runctrlCPO(ds, 1);
-                Assert.True(UI.Pump(() => UI.All(overview).OfType<TreeList>().Count(t => t.Visible) == 2));
+                Assert.True(UI.Pump(() => UI.All(control).OfType<TreeList>().Count(t => t.Visible) == 2));
                 Assert.Equal("WHERE crPath.\"U_ProyCode\"='P001' or crPath.\"U_ProyCode\"='NoProject' ", overview.p_query);
 
-                TreeList tree = UI.All(overview).OfType<TreeList>().First(t => t.Name == "treeList0");
+                TreeList tree = UI.All(control).OfType<TreeList>().First(t => t.Name == "treeList0");
                 Bitmap picture = new Bitmap(tree.Width, tree.Height);
                 tree.DrawToBitmap(picture, new Rectangle(Point.Empty, tree.Size));
                 // Phase columns start after the style, photo and document columns (250 + 100 + 250).
@@ -146,15 +148,16 @@ namespace VALRABEX.ActiveXProjects.Tests
             ds.ReadXml(Path.Combine(TestEnv.Example, "styles.xml"));
             foreach (DataRow row in ds.Tables["Models"].Rows)
                 row["image_path"] = Path.Combine(TestEnv.Example, row["image_path"].ToString());
-            StyleList list = new StyleList();
-            using (Form form = UI.Show(list))
+            StyleList control = new StyleList();
+            IStyleList list = control;
+            using (Form form = UI.Show(control))
             {
                 list.p_Width = 800;
                 list.p_Height = 500;
                 list.runctrlStyleList(ds, 1);
-                Assert.True(UI.Pump(() => UI.All(list).OfType<PictureBox>().Count() == 4));
+                Assert.True(UI.Pump(() => UI.All(control).OfType<PictureBox>().Count() == 4));
 
-                UI.Click(UI.All(list).OfType<PictureBox>().ElementAt(1));
+                UI.Click(UI.All(control).OfType<PictureBox>().ElementAt(1));
                 Assert.Equal("M002", list.p_sel_model);
                 Assert.Null(list.p_ds_models);
             }
