@@ -1,8 +1,8 @@
 // Stand-in for the ERP client's UI API (SAPbouiCOM): what the client itself does around the
 // add-on's events. It raises the events in the client's order (before, its own action, after) and
 // does its own part: the form modes, the Add/Update/Find/browse/remove of a form bound to a
-// user-defined object (on that object's tables), a user table's own window, row menus,
-// choose-from-lists, folders, check boxes and closing forms.
+// user-defined object (on that object's tables), the browsing of its own document forms, a user
+// table's own window, row menus, choose-from-lists, folders, check boxes and closing forms.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -20,14 +20,20 @@ namespace SAPbouiCOM
         static readonly string[] SystemFields = { "DocEntry", "Period", "Instance", "Series", "Handwrtten", "Canceled", "Object", "LogInst", "UserSign", "Transfered", "Status", "CreateDate", "CreateTime", "UpdateDate", "UpdateTime", "DataSource", "RequestStatus", "Creator", "LineId", "VisOrder" };
 
         /// <summary>The client's document forms, opened by their menus (form files in ClientForms).</summary>
-        internal static readonly Dictionary<string, string> ClientFormMenus = new Dictionary<string, string>();
+        internal static readonly Dictionary<string, string> ClientFormMenus = new Dictionary<string, string>
+        {
+            { "2050", "139" },  // Sales Order
+            { "2305", "142" },  // Purchase Order
+        };
 
         internal ClientActions(ApplicationClass app) { this.app = app; }
 
         internal void CreateStandardMenus()
         {
             var root = app.MenuRoot;
-            root.AddEx(new MenuCreationParamsClass { UniqueID = "43520", String = "Modules", Type = BoMenuType.mt_POPUP });
+            var modules = (MenusClass)root.AddEx(new MenuCreationParamsClass { UniqueID = "43520", String = "Modules", Type = BoMenuType.mt_POPUP }).SubMenus;
+            foreach (var m in ClientFormMenus)
+                modules.AddEx(new MenuCreationParamsClass { UniqueID = m.Key, String = "Form " + m.Value });
             var data = (MenusClass)root.AddEx(new MenuCreationParamsClass { UniqueID = "1280", String = "Data", Type = BoMenuType.mt_POPUP }).SubMenus;
             foreach (var m in new[] { ("1281", "Find"), ("1282", "Add"), ("1283", "Remove"), ("1284", "Cancel"), ("1286", "Close"), ("1288", "Next Record"), ("1289", "Previous Record"), ("1290", "First Record"), ("1291", "Last Record"), ("1292", "Add Row"), ("1293", "Delete Row") })
                 data.AddEx(new MenuCreationParamsClass { UniqueID = m.Item1, String = m.Item2 });
@@ -82,6 +88,9 @@ namespace SAPbouiCOM
             if (form.IsUdoForm) { ClearRecord(form, true); form.SetModeQuiet(BoFormMode.fm_ADD_MODE); }
             else form.SetModeQuiet(mode >= 0 ? (BoFormMode)mode : BoFormMode.fm_OK_MODE);
             app.Print("Form opened: " + form.UniqueID + " (" + form.TypeEx + ")");
+            // The client's own (numbered) forms are announced before they load as well, so an
+            // add-on can change them first.
+            if (form.TypeEx.All(char.IsDigit)) Raise(Ev(form, BoEventTypes.et_FORM_LOAD, true));
             Raise(Ev(form, BoEventTypes.et_FORM_LOAD, false));
         }
 
@@ -206,6 +215,10 @@ namespace SAPbouiCOM
             /// <summary>The column that ties each child table's rows to the header.</summary>
             internal Dictionary<string, string> ChildKey = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
             internal string Key => Document ? "DocEntry" : "Code";
+            /// <summary>The column the child rows are in order by.</summary>
+            internal string LineOrder = "LineId";
+            /// <summary>A document of the client's own (its forms show and browse it; the client adds it).</summary>
+            internal bool Client;
         }
 
         bool HasColumn(string table, string column) =>
@@ -215,6 +228,18 @@ namespace SAPbouiCOM
         internal Udo UdoOf(FormClass f)
         {
             var h = app.DI.Select("SELECT \"Code\", \"TableName\", \"TYPE\" FROM \"OUDO\" WHERE \"Code\" = ?", f.BO.Type);
+            if (h.Rows.Count == 0 && f.TypeEx.All(char.IsDigit))
+            {
+                // One of the client's own document forms: its header table by the object type, its
+                // lines the form's other data sources.
+                var d = new Udo { Code = f.BO.Type, Table = ObjectTable(f.BO.Type).Item1, Document = true, LineOrder = "LineNum", Client = true };
+                foreach (var ds in f.DS.DB.List.Where(x => !x.TableName.Equals(d.Table, StringComparison.OrdinalIgnoreCase)))
+                {
+                    d.Children.Add(ds.TableName);
+                    d.ChildKey[ds.TableName] = "DocEntry";
+                }
+                return d;
+            }
             if (h.Rows.Count == 0) throw new InvalidOperationException("User-defined object not found: " + f.BO.Type);
             var u = new Udo { Code = f.BO.Type, Table = "@" + h.Rows[0][1], Document = Convert.ToString(h.Rows[0][2]) == "3" };
             foreach (System.Data.DataRow r in app.DI.Select("SELECT \"TableName\" FROM \"UDO1\" WHERE \"Code\" = ? ORDER BY \"SonNum\"", f.BO.Type).Rows)
@@ -261,7 +286,7 @@ namespace SAPbouiCOM
                 var head = f.DS.DB.Find(u.Table);
                 head?.Load(app.DI.Select("SELECT * FROM " + Fmt.Quote(u.Table) + " WHERE " + Fmt.Quote(u.Key) + " = ?", key));
                 foreach (var c in u.Children)
-                    f.DS.DB.Find(c)?.Load(app.DI.Select("SELECT * FROM " + Fmt.Quote(c) + " WHERE " + Fmt.Quote(u.ChildKey[c]) + " = ? ORDER BY \"LineId\"", key));
+                    f.DS.DB.Find(c)?.Load(app.DI.Select("SELECT * FROM " + Fmt.Quote(c) + " WHERE " + Fmt.Quote(u.ChildKey[c]) + " = ? ORDER BY " + Fmt.Quote(u.LineOrder), key));
                 ReloadMatrices(f, u);
                 f.SetModeQuiet(BoFormMode.fm_OK_MODE);
             }
@@ -340,6 +365,7 @@ namespace SAPbouiCOM
         bool AddRecord(FormClass f)
         {
             var u = UdoOf(f);
+            if (u.Client) { app.Print("The client's own documents are not added or updated through the stand-in's forms"); return false; }
             FlushMatrices(f);
             if (!FormData(f, BoEventTypes.et_FORM_DATA_ADD, true)) return false;
             var head = f.DS.DB.Find(u.Table);
@@ -390,6 +416,7 @@ namespace SAPbouiCOM
         bool UpdateRecord(FormClass f)
         {
             var u = UdoOf(f);
+            if (u.Client) { app.Print("The client's own documents are not added or updated through the stand-in's forms"); return false; }
             FlushMatrices(f);
             if (!FormData(f, BoEventTypes.et_FORM_DATA_UPDATE, true)) return false;
             var head = f.DS.DB.Find(u.Table);
