@@ -400,6 +400,22 @@ namespace SAPbouiCOM
                 Object = Activator.CreateInstance(type);
             }
         }
+
+        /// <summary>What the control shows: the texts of the control and of the controls in it.</summary>
+        internal string Shown()
+        {
+            var texts = new List<string>();
+            void Walk(object c)
+            {
+                if (c == null) return;
+                var text = c.GetType().GetProperty("Text")?.GetValue(c) as string;
+                if (!string.IsNullOrEmpty(text)) texts.Add(text.Replace("\r\n", "\n").TrimEnd());
+                if (c.GetType().GetProperty("Controls")?.GetValue(c) is IEnumerable children)
+                    foreach (var child in children) Walk(child);
+            }
+            Walk(Object);
+            return string.Join("\n", texts);
+        }
     }
 
     internal static class ProgIds

@@ -133,6 +133,7 @@ namespace SAPbouiCOM
                 case OptionBtnClass o: return o.Selected ? "selected" : "";
                 case MatrixClass m: return m.RowCount.ToString(CultureInfo.InvariantCulture);
                 case GridClass g: return g.Rows.Count.ToString(CultureInfo.InvariantCulture);
+                case ActiveXClass ax: return ax.Shown();
                 default: return it.Value;
             }
         }
@@ -242,7 +243,12 @@ namespace SAPbouiCOM
                             sb.Append("    ").Append(r).Append(": ").AppendLine(d < 0 ? "(group)" : string.Join("; ", dt.Cols.Select((c, i) => c.Name + "=" + Convert.ToString(dt.Data[d][i], CultureInfo.InvariantCulture))));
                         }
                         continue;
-                    case RectangleClass _: case ActiveXClass _: case PictureBoxClass _: case LinkedButtonClass _:
+                    case ActiveXClass ax:
+                        string shown = ax.Shown();
+                        sb.AppendLine();
+                        if (shown != "") sb.AppendLine(string.Join(Environment.NewLine, shown.Split('\n').Select(l => "    " + l)));
+                        continue;
+                    case RectangleClass _: case PictureBoxClass _: case LinkedButtonClass _:
                         sb.AppendLine();
                         continue;
                 }
