@@ -74,18 +74,16 @@ Public Class clsContainerSetup
                 ' one is what shows.
                 While Not (oRecordSet.EoF)
                     oCombo = oForm.Items.Item("4").Specific
-                    ' Stored values are used as positions in the combo list (psk_Index), not as
-                    ' list values, so the order of valid values on the form has to match what was
-                    ' saved.
-                    oCombo.SelectExclusive(oRecordSet.Fields.Item("U_RateFrom").Value.ToString.Trim, SAPbouiCOM.BoSearchKey.psk_Index)
+                    ' Each combo is set by the value stored, the same value the save writes.
+                    oCombo.SelectExclusive(oRecordSet.Fields.Item("U_RateFrom").Value.ToString.Trim, SAPbouiCOM.BoSearchKey.psk_ByValue)
                     oCombo.ExpandType = SAPbouiCOM.BoExpandType.et_ValueDescription
 
                     oCombo = oForm.Items.Item("6").Specific
-                    oCombo.SelectExclusive(oRecordSet.Fields.Item("U_Invoice").Value.ToString.Trim, SAPbouiCOM.BoSearchKey.psk_Index)
+                    oCombo.SelectExclusive(oRecordSet.Fields.Item("U_Invoice").Value.ToString.Trim, SAPbouiCOM.BoSearchKey.psk_ByValue)
                     oCombo.ExpandType = SAPbouiCOM.BoExpandType.et_ValueDescription
 
                     oCombo = oForm.Items.Item("8").Specific
-                    oCombo.SelectExclusive(oRecordSet.Fields.Item("U_DlvDate").Value.ToString.Trim, SAPbouiCOM.BoSearchKey.psk_Index)
+                    oCombo.SelectExclusive(oRecordSet.Fields.Item("U_DlvDate").Value.ToString.Trim, SAPbouiCOM.BoSearchKey.psk_ByValue)
                     oCombo.ExpandType = SAPbouiCOM.BoExpandType.et_ValueDescription
 
                     oEditText = oForm.Items.Item("9").Specific
@@ -95,11 +93,11 @@ Public Class clsContainerSetup
                     oCombo = oForm.Items.Item("11").Specific
                     oCombo.ExpandType = SAPbouiCOM.BoExpandType.et_ValueDescription
                     ' Split PO and landed cost stay unselected when the stored value is blank.
-                    If Not (oRecordSet.Fields.Item("U_SplitPO").Value.ToString.Trim = "") Then oCombo.SelectExclusive(oRecordSet.Fields.Item("U_SplitPO").Value.ToString.Trim, SAPbouiCOM.BoSearchKey.psk_Index)
+                    If Not (oRecordSet.Fields.Item("U_SplitPO").Value.ToString.Trim = "") Then oCombo.SelectExclusive(oRecordSet.Fields.Item("U_SplitPO").Value.ToString.Trim, SAPbouiCOM.BoSearchKey.psk_ByValue)
 
                     oCombo = oForm.Items.Item("13").Specific
                     oCombo.ExpandType = SAPbouiCOM.BoExpandType.et_ValueDescription
-                    If Not (oRecordSet.Fields.Item("U_LandCost").Value.ToString.Trim = "") Then oCombo.SelectExclusive(oRecordSet.Fields.Item("U_LandCost").Value.ToString.Trim, SAPbouiCOM.BoSearchKey.psk_Index)
+                    If Not (oRecordSet.Fields.Item("U_LandCost").Value.ToString.Trim = "") Then oCombo.SelectExclusive(oRecordSet.Fields.Item("U_LandCost").Value.ToString.Trim, SAPbouiCOM.BoSearchKey.psk_ByValue)
 
 
                     oRecordSet.MoveNext()
@@ -147,11 +145,11 @@ Exit_Sub:
                             recLine(2, 0).FieldValue = oCombo.Selected.Value
 
                             oCombo = oForm.Items.Item("6").Specific
-                            recLine(3, 0).FiedName = "U_DlvDate"
+                            recLine(3, 0).FiedName = "U_Invoice"
                             recLine(3, 0).FieldValue = oCombo.Selected.Value
 
                             oCombo = oForm.Items.Item("8").Specific
-                            recLine(4, 0).FiedName = "U_Invoice"
+                            recLine(4, 0).FiedName = "U_DlvDate"
                             recLine(4, 0).FieldValue = oCombo.Selected.Value
 
                             oCombo = oForm.Items.Item("11").Specific
