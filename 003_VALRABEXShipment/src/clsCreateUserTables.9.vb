@@ -52,10 +52,10 @@ Partial Public Class clsCreateUserTables
         Dim oMatrixUDO As clsCreateUserTables.CreateUDO
         oUDF = Nothing
         Try
-            ' A Document table type lets the container setup be registered as a UDO further
-            ' down. When CreateTable returns False, the method exits before any field is added
-            ' or the UDO is registered.
-            If CreateTable("VALRABEX_CPKG", "Valrabex Container Setup", SAPbobsCOM.BoUTBTableType.bott_Document) = False Then Exit Sub
+            ' A master-data table type lets the container types be registered as the master-data
+            ' UDO further down. When CreateTable returns False, the method exits before any field
+            ' is added or the UDO is registered.
+            If CreateTable("VALRABEX_CPKG", "Valrabex Container Setup", SAPbobsCOM.BoUTBTableType.bott_MasterData) = False Then Exit Sub
             sTable = "VALRABEX_CPKG"
 
             ''UDFs
