@@ -228,6 +228,11 @@ Module Module1
                     obj.Main_Events(FormUID, pVal, BubbleEvent)
                     obj = Nothing
 
+                Case "VALRABEX_CHOOSEREPORT"
+                    Dim obj As New clsChooseReport
+                    obj.Main_Events(FormUID, pVal, BubbleEvent)
+                    obj = Nothing
+
                 Case "VALRABEX_PACK"
                     Dim obj As New clsPackingAgainstContainer
                     obj.Main_Events(FormUID, pVal, BubbleEvent)
