@@ -98,8 +98,9 @@ namespace SAPbouiCOM
         {
             var old = app.FormList.Active;
             if (old == f) return;
-            if (old != null && app.FormList.List.Contains(old)) Raise(Ev(old, BoEventTypes.et_FORM_DEACTIVATE, false));
+            // The form is the active one from here, so selecting it again from these events does nothing.
             app.FormList.Active = f;
+            if (old != null && app.FormList.List.Contains(old)) Raise(Ev(old, BoEventTypes.et_FORM_DEACTIVATE, false));
             Raise(Ev(f, BoEventTypes.et_FORM_ACTIVATE, false));
         }
 
