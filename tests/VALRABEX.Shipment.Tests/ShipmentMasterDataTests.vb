@@ -70,7 +70,7 @@ Public Class ShipmentMasterDataTests
         Dim a As New AddOn()
         GlobalObjects.gLicensed = True
         a.Execute("INSERT INTO ""@VALRABEX_CPKG"" (""Code"", ""Name"") VALUES ('C20', '20 ft'), ('C40', '40 ft')")
-        a.Execute("INSERT INTO ""@VALRABEX_CNTM_OCPK"" (""Code"", ""LineId"", ""U_CntnerNum"", ""U_CntnerTyp"") VALUES ('1', 1, 1, 'C40')")
+        a.Execute("INSERT INTO ""@VALRABEX_CNTM_OCPK"" (""DocEntry"", ""LineId"", ""U_CntnerNum"", ""U_CntnerTyp"") VALUES (1, 1, 1, 'C40')")
         a.Session.Menu("VALRABEX_CPKG")
 
         a.Session.RightClick("VALRABEX_CPKG", "mtx1", 2, "Code")
@@ -126,6 +126,6 @@ Public Class ShipmentMasterDataTests
         a.Session.RightClick("142")
         Assert.Contains("CopyToShipping", a.Shown.Last())
         a.Session.Menu("CopyToShipping")
-        Assert.Contains(a.Shown, Function(s) s.Contains("select_so_po_items_to_copy.srf") OrElse s.StartsWith("Form opened: VALRABEX_SO_PO_SELITEMTOCOPY"))
+        Assert.Contains("Form opened: VALRABEX_SO_PO_SELITEMTOCOPY (VALRABEX_SO_PO_SELITEMTOCOPY)", a.Shown)
     End Sub
 End Class
