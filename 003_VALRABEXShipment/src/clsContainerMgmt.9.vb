@@ -309,10 +309,10 @@ Partial Public Class clsContainerMgmt
 
         Try
 
-            ' Everything is disabled first, before the menu opens, and then re-enabled case by case,
-            ' so a later EnableMenu call here overrides an earlier one for the same menu. Keep this
-            ' order when adding conditions.
-            If eventInfo.BeforeAction Then ActiveDesactiveMenu(eventInfo, False)
+            ' Everything is disabled first and then re-enabled case by case, so a later EnableMenu
+            ' call here overrides an earlier one for the same menu. Keep this order when adding
+            ' conditions.
+            ActiveDesactiveMenu(eventInfo, False)
 
             oForm = SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item(eventInfo.FormUID)
             ' On 1_U_G only 1283 is changed, and every other menu stays disabled.
