@@ -142,7 +142,10 @@ namespace SAPbouiCOM
                 if (byUser) { app.Print("Menu not found: " + uid); return; }
                 throw new ArgumentException("Menu - Not found: " + uid);
             }
-            if ((menu != null && !menu.Enabled) || (f != null && !f.MenuEnabled(uid)))
+            // An entry of the context menu last shown is chosen as shown, whatever its after-event switched.
+            bool shown = byUser && f != null && shownContext.Item1 == f && shownContext.Item2.Contains(uid);
+            if (byUser) shownContext = (null, null);
+            if (!shown && ((menu != null && !menu.Enabled) || (f != null && !f.MenuEnabled(uid))))
             {
                 app.Print("Menu disabled: " + uid);
                 return;
@@ -782,14 +785,18 @@ namespace SAPbouiCOM
             return ("@" + h.Rows[0][0], Convert.ToString(h.Rows[0][1]) == "3" ? "DocEntry" : "Code");
         }
 
+        /// <summary>The form and entries of the context menu last shown, until the user chooses a menu.</summary>
+        (FormClass, HashSet<string>) shownContext;
+
         internal void RightClick(FormClass f, string item, int row, string col)
         {
             Activate(f);
             var info = new ContextMenuInfoClass { FormUID = f.UniqueID, ItemUID = item ?? "", Row = row, ColUID = col ?? "", BeforeAction = true };
             if (!app.RaiseRightClick(info)) return;
             var entries = ((MenusClass)f.Menu).List.Concat(((MenusClass)app.MenuRoot.Find("1280").SubMenus).List.Where(m => !m.UID.StartsWith("12")))
-                .Where(m => m.Enabled && f.MenuEnabled(m.UID)).Select(m => m.UID + " \"" + m.String + "\"");
-            app.Print("Context menu: " + string.Join(", ", entries));
+                .Where(m => m.Enabled && f.MenuEnabled(m.UID)).ToList();
+            shownContext = (f, new HashSet<string>(entries.Select(m => m.UID)));
+            app.Print("Context menu: " + string.Join(", ", entries.Select(m => m.UID + " \"" + m.String + "\"")));
             app.RaiseRightClick(new ContextMenuInfoClass { FormUID = f.UniqueID, ItemUID = item ?? "", Row = row, ColUID = col ?? "", BeforeAction = false, ActionSuccess = true });
         }
     }
