@@ -252,6 +252,15 @@ Module Module1
                     Dim obj As New clsCopyFromPO
                     obj.Main_Events(FormUID, pVal, BubbleEvent)
                     obj = Nothing
+
+                Case "VALRABEX_CRSETUP"
+                    Call New clsCryRepSetup().Main_Events(FormUID, pVal, BubbleEvent)
+                Case "VALRABEX_REPPATHSETUP"
+                    Call New clsReportsPathForm().Main_Events(FormUID, pVal, BubbleEvent)
+                Case "VALRABEX_ODBCMANAGER"
+                    Call New clsOdbcManager().Main_Events(FormUID, pVal, BubbleEvent)
+                Case "VALRABEX_CHANGETYPE"
+                    Call New clsChangeUdfType().Main_Events(FormUID, pVal, BubbleEvent)
             End Select
         Catch ex As Exception
             ' The error is logged and not raised again. BubbleEvent keeps whatever value it had
