@@ -16,7 +16,7 @@ Partial Public Class clsCreateUserTables
 
         Try
             'VALRABEX_APRTEX_SETUP
-            If CreateTable("VALRABEX_APRTEX_SETUP", "Shipment Setup", SAPbobsCOM.BoUTBTableType.bott_Document) = False Then
+            If CreateTable("VALRABEX_APRTEX_SETUP", "Shipment Setup", SAPbobsCOM.BoUTBTableType.bott_MasterData) = False Then
                 ' When CreateTable returns False, no field is attempted, so there are never fields
                 ' without their table. Exit Sub sits inside the Try, so the Finally block below
                 ' still runs on this path and clears ocoUDF.
