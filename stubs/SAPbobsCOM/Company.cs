@@ -50,6 +50,10 @@ namespace SAPbobsCOM
             if (string.IsNullOrWhiteSpace(path))
                 throw new InvalidOperationException("The setting SBO_COMPANY_DB (path of the company database) is not set");
             Db = new Db(System.IO.Path.GetFullPath(path));
+            // The installer library finds the proxy driver's setup routine beside the driver registry.
+            string registry = Environment.GetEnvironmentVariable("ODBCSYSINI");
+            if (!string.IsNullOrEmpty(registry) && string.IsNullOrEmpty(Environment.GetEnvironmentVariable("LTDL_LIBRARY_PATH")))
+                Environment.SetEnvironmentVariable("LTDL_LIBRARY_PATH", registry);
         }
 
         public BoDataServerTypes DbServerType => BoDataServerTypes.dst_HANADB;
