@@ -260,6 +260,11 @@ Module Module1
                     obj.Main_Events(FormUID, pVal, BubbleEvent)
                     obj = Nothing
 
+                Case "VALRABEX_ACTLIST"
+                    Dim obj As New ClsContainerActivity
+                    obj.MainEvents(FormUID, pVal, BubbleEvent)
+                    obj = Nothing
+
                 Case "VALRABEX_CRSETUP"
                     Call New clsCryRepSetup().Main_Events(FormUID, pVal, BubbleEvent)
                 Case "VALRABEX_REPPATHSETUP"
