@@ -24,6 +24,7 @@ namespace SAPbouiCOM
         {
             { "2050", "139" },  // Sales Order
             { "2305", "142" },  // Purchase Order
+            { "2563", "651" },  // Activity
         };
 
         internal ClientActions(ApplicationClass app) { this.app = app; }
