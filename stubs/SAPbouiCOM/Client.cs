@@ -266,7 +266,12 @@ namespace SAPbouiCOM
             {
                 var head = f.DS.DB.Find(u.Table);
                 if (head != null) { head.Rows.Clear(); head.Rows.Add(head.EmptyRow(add)); head.Offset = 0; }
-                foreach (var c in u.Children) f.DS.DB.Find(c)?.Clear();
+                // A new record's lines start as one empty line, as the client's matrices do.
+                foreach (var ds in u.Children.Select(c => f.DS.DB.Find(c)).Where(d => d != null))
+                {
+                    ds.Clear();
+                    if (add) ds.Rows.Add(ds.EmptyRow(true));
+                }
                 ReloadMatrices(f, u);
                 f.BO.Key = "";
             }
