@@ -62,11 +62,12 @@ Public Class ShipmentPlanTests
     Public Sub PlanMadeFromASalesOrderIsSavedWithItsTotalsAndFoundAgainWithItsContainers()
         Dim a = Company()
         NewPlanFromSalesOrder(a, "SHP-001", 1, 2)
+        a.Session.ChooseFromList(Plan, "21_U_E", "", -1, "V100")
         Dim estimated As String = a.Value(Plan, "24_U_E")
         a.Session.Press(Plan, "1")
 
         Dim head = a.Rows("SELECT * FROM ""@VALRABEX_CNTM""").Rows.Cast(Of System.Data.DataRow).Single()
-        Assert.Equal({"SHP-001", "P", "1", "17"}, {CStr(head("U_Shipment")), CStr(head("U_Status")), CStr(head("U_ShipVia")), CStr(head("U_ObjType"))})
+        Assert.Equal({"SHP-001", "V100", "P", "1", "17"}, {CStr(head("U_Shipment")), CStr(head("U_Broker")), CStr(head("U_Status")), CStr(head("U_ShipVia")), CStr(head("U_ObjType"))})
         Assert.Equal({8.0, 420.0, 14.4, 0.56}, {CDbl(head("U_Quantity")), CDbl(head("U_Amount")), Math.Round(CDbl(head("U_Weight")), 4), Math.Round(CDbl(head("U_Volume")), 4)})
         Assert.Equal(Date.ParseExact(estimated, "yyyyMMdd", Nothing).AddDays(30), CDate(head("U_EDA")))
         Assert.Equal("7001/0/A100 7001/1/A200", String.Join(" ", a.Rows("SELECT ""U_BaseDocNo"" || '/' || ""U_BaseLine"" || '/' || ""U_ItemCode"" FROM ""@VALRABEX_CNTM_LINE"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow).Select(Function(r) r(0))))
@@ -112,6 +113,22 @@ Public Class ShipmentPlanTests
         a.Session.Press(Chooser, "btn_ok")
         Assert.Contains("StatusBar (Error): Document and Line already exits in Shipment. Document: 7001 Line: 0", a.Shown)
         Assert.Equal("1", a.Value(Plan, "0_U_G"))
+    End Sub
+
+    <Fact>
+    Public Sub ALineAssignedToAContainerIsNotDeletedAndTheOtherIs()
+        Dim a = Company()
+        SavedPlanFromPurchaseOrder(a)
+        a.Execute("INSERT INTO ""@VALRABEX_CNTM_CPK1"" (""DocEntry"", ""LineId"", ""U_CntnerNum"", ""U_ItemCode"", ""U_Quantity"", ""U_BaseEntry"", ""U_BaseLine"") VALUES (1, 1, 1, 'A100', 6, '1', '0')")
+        FindPlan(a, "1")
+        For Each row In {1, 2}
+            a.Session.Select(Plan, "0_U_G", row)
+            a.Session.Menu("1293")
+        Next
+        a.Session.Press(Plan, "1")
+        Assert.Contains("StatusBar (Warning): Shipment - Shipment of - item: A100 for Document No : 5001 is already assigned to a container", a.Shown)
+        Assert.Equal("A100", a.Scalar("SELECT GROUP_CONCAT(""U_ItemCode"") FROM ""@VALRABEX_CNTM_LINE"""))
+        Assert.Equal(10.0, a.Scalar("SELECT ""U_Quantity"" FROM ""@VALRABEX_CNTM"""))
     End Sub
 
     <Fact>
