@@ -634,7 +634,7 @@ namespace SAPbouiCOM
             if (c.Type == BoFormItemTypes.it_COMBO_BOX)
                 return Pair(f, BoEventTypes.et_COMBO_SELECT, item, c.UniqueID, row, () => { ((ComboBoxClass)cell.Specific).Select(value, BoSearchKey.psk_ByValue); return true; }, e => e.ItemChanged = true);
             if (c.Type == BoFormItemTypes.it_CHECK_BOX)
-                return Pair(f, BoEventTypes.et_ITEM_PRESSED, item, c.UniqueID, row, () => { var cb = (CheckBoxClass)cell.Specific; cb.Checked = value == c.ValOn || (value != c.ValOff && !cb.Checked); return true; });
+                return Pair(f, BoEventTypes.et_CLICK, item, c.UniqueID, row, null) && Pair(f, BoEventTypes.et_ITEM_PRESSED, item, c.UniqueID, row, () => { var cb = (CheckBoxClass)cell.Specific; cb.Checked = value == c.ValOn || (value != c.ValOff && !cb.Checked); return true; });
             Raise(Ev(f, BoEventTypes.et_GOT_FOCUS, false, item, c.UniqueID, row));
             bool changed = cell.Get() != Fmt.ToSource(value, c.Kind);
             cell.Set(value);

@@ -16,6 +16,7 @@
 //   resize <form> <width> <height>          resize a form
 //   activate <form> / close <form>          bring a form to the front / close it
 //   answer <n>                              answer the next message box with button n
+//   file [<path>]                           answer the next file dialog with this path (none: cancel it)
 //   lang <language>                         change the client's language (e.g. Spanish)
 //   show <form>                             print the form: mode, items, values, matrix rows
 //   echo <text>                             print a line
@@ -88,6 +89,7 @@ namespace SAPbouiCOM
                     case "activate": Activate(Arg(1)); break;
                     case "close": Close(Arg(1)); break;
                     case "answer": Answer(Num(1)); break;
+                    case "file": FileDialog(p.Count > 1 ? p[1] : ""); break;
                     case "lang": Language(Arg(1)); break;
                     case "show": app.Print(Show(Arg(1))); break;
                     case "echo": app.Print(line.Trim().Substring(4).Trim()); break;
@@ -208,6 +210,35 @@ namespace SAPbouiCOM
         public void Activate(string form) => Client.Activate(F(form));
         public void Close(string form) => Client.CloseForm(F(form), true);
         public void Answer(int button) => Client.Answers.Enqueue(button);
+
+        /// <summary>
+        /// Answers the next file dialog the add-on opens (a WinForms dialog on a thread of its own,
+        /// so it needs a display): types the path as the file name and accepts it, or cancels the
+        /// dialog when the path is empty. Gives up when no dialog opens within a minute.
+        /// </summary>
+        public void FileDialog(string path)
+        {
+            var watcher = new System.Threading.Thread(() =>
+            {
+                for (var until = DateTime.Now.AddMinutes(1); DateTime.Now < until; System.Threading.Thread.Sleep(100))
+                {
+                    System.Windows.Forms.Form dialog;
+                    try { dialog = System.Windows.Forms.Application.OpenForms.Cast<System.Windows.Forms.Form>().FirstOrDefault(f => f.GetType().Name.Contains("DialogForm") && f.Visible && f.IsHandleCreated); }
+                    catch (InvalidOperationException) { continue; }
+                    if (dialog == null) continue;
+                    dialog.BeginInvoke((Action)(() =>
+                    {
+                        app.Print("File dialog -> " + (path == "" ? "Cancel" : path));
+                        if (path == "") { dialog.DialogResult = System.Windows.Forms.DialogResult.Cancel; dialog.Close(); return; }
+                        dialog.Controls.OfType<System.Windows.Forms.ComboBox>().First(c => c.GetType() == typeof(System.Windows.Forms.ComboBox) && c.DropDownStyle == System.Windows.Forms.ComboBoxStyle.DropDown).Text = path;
+                        ((System.Windows.Forms.Button)dialog.AcceptButton).PerformClick();
+                    }));
+                    return;
+                }
+                app.Print("No file dialog was opened");
+            }) { IsBackground = true };
+            watcher.Start();
+        }
 
         public void Language(string language)
         {
