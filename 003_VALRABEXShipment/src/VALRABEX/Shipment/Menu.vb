@@ -308,6 +308,7 @@ Public Class Menu
             oFilter.AddEx("VALRABEX_APPTEXGRPS")
             oFilter.AddEx("VALRABEX_INSTALLID") 'Por motivo de validacion de licencias
             oFilter.AddEx("VALRABEX_SQLSETUP") 'Por motivo de validacion de licencias, SQL Setup
+            oFilter.AddEx("VALRABEX_LOG")
 
             oFilter.AddEx("VALRABEX_UPCLABELS")
             oFilter.AddEx("VALRABEX_PO_SELITEMTOCOPY2")
