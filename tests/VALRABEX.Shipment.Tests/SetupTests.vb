@@ -150,4 +150,23 @@ Public Class SetupTests
         Assert.Equal("M", a.Scalar("SELECT ""TypeID"" FROM ""CUFD"" WHERE ""TableID"" = '@VALRABEX_CRSETUP' AND ""AliasID"" = 'ApparelRep'"))
         Assert.Equal("Y", a.Scalar("SELECT ""U_ApparelRep"" FROM ""@VALRABEX_CRSETUP"" WHERE ""Code"" = '1'"))
     End Sub
+
+    <Fact>
+    Public Sub OdbcManagerCreatesTheDsnThroughTheInstaller()
+        Dim ini As String = IO.Path.Combine(Environment.GetEnvironmentVariable("ODBCSYSINI"), "odbc.ini")
+        Dim before As String = IO.File.ReadAllText(ini)
+        Try
+            Dim a As New AddOn()
+            GlobalObjects.gLicensed = True
+            a.Session.Menu("VALRABEX_ODBCMANAGER")
+            a.Session.Set("VALRABEX_ODBCMANAGER", "txtServer", "localhost")
+            a.Session.Set("VALRABEX_ODBCMANAGER", "txtDesc", "Reports")
+            a.Session.Set("VALRABEX_ODBCMANAGER", "cboDriver", "B1CRHPROXY")
+            a.Session.Press("VALRABEX_ODBCMANAGER", "btnCreate")
+            Assert.Contains("StatusBar (Success): Shipment - ODBC Was Created Successfully", a.Shown)
+            Assert.Contains("[CRHANA]" & vbLf & "Driver=B1CRHPROXY" & vbLf & "SYSTEM=localhost" & vbLf & "DESCRIPTION=Reports" & vbLf & "SCHEMA=" & a.Db, IO.File.ReadAllText(ini))
+        Finally
+            IO.File.WriteAllText(ini, before)
+        End Try
+    End Sub
 End Class
