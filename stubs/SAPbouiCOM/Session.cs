@@ -17,7 +17,7 @@
 //   activate <form> / close <form>          bring a form to the front / close it
 //   answer <n>                              answer the next message box with button n
 //   file [<path>]                           answer the next file dialog with this path (none: cancel it)
-//   lang <language>                         change the client's language (e.g. Spanish)
+//   lang <language>                         change the client's language (e.g. Spanish); its menu is reloaded
 //   show <form>                             print the form: mode, items, values, matrix rows
 //   echo <text>                             print a line
 using System;
@@ -135,6 +135,7 @@ namespace SAPbouiCOM
                 case OptionBtnClass o: return o.Selected ? "selected" : "";
                 case MatrixClass m: return m.RowCount.ToString(CultureInfo.InvariantCulture);
                 case GridClass g: return g.Rows.Count.ToString(CultureInfo.InvariantCulture);
+                case ActiveXClass ax: return ax.Shown();
                 default: return it.Value;
             }
         }
@@ -243,6 +244,9 @@ namespace SAPbouiCOM
         public void Language(string language)
         {
             app.Language = (BoLanguages)Enum.Parse(typeof(BoLanguages), language.StartsWith("ln_") ? language : "ln_" + language, true);
+            // The client reloads its menu in the new language: the menus add-ons added are gone.
+            app.MenuRoot.List.Clear();
+            Client.CreateStandardMenus();
             app.RaiseApp(BoAppEventTypes.aet_LanguageChanged);
         }
 
@@ -273,7 +277,12 @@ namespace SAPbouiCOM
                             sb.Append("    ").Append(r).Append(": ").AppendLine(d < 0 ? "(group)" : string.Join("; ", dt.Cols.Select((c, i) => c.Name + "=" + Convert.ToString(dt.Data[d][i], CultureInfo.InvariantCulture))));
                         }
                         continue;
-                    case RectangleClass _: case ActiveXClass _: case PictureBoxClass _: case LinkedButtonClass _:
+                    case ActiveXClass ax:
+                        string shown = ax.Shown();
+                        sb.AppendLine();
+                        if (shown != "") sb.AppendLine(string.Join(Environment.NewLine, shown.Split('\n').Select(l => "    " + l)));
+                        continue;
+                    case RectangleClass _: case PictureBoxClass _: case LinkedButtonClass _:
                         sb.AppendLine();
                         continue;
                 }

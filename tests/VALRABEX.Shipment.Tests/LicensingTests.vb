@@ -66,7 +66,7 @@ Public Class LicensingTests
     Private Shared Function UsersWithOneLicensed() As AddOn
         Dim a As New AddOn()
         a.Execute("INSERT INTO ""OUSR"" (""USERID"", ""USER_CODE"", ""U_NAME"") VALUES (2, 'u1', 'One'), (3, 'u2', 'Two')")
-        a.Execute("INSERT INTO ""@VALRABEX_APPUSRLIC"" (""Code"", ""Name"", ""U_UsrCode"", ""U_Licensed"") VALUES ('1', '1', 'u1', 'Y')")
+        a.Execute("INSERT INTO ""@VALRABEX_APPUSRLIC"" (""Code"", ""Name"", ""U_UsrCode"", ""U_Licensed"") VALUES ('1', '1', 'u1', 'A')")
         a.Session.Menu("VALRABEX_MANAGEUSRLIC")
         Return a
     End Function
@@ -102,7 +102,7 @@ Public Class LicensingTests
         a.Session.Cell("VALRABEX_USERLICENSE", "grdUsers", "colusers1", 1, "Y")
         Assert.Contains("StatusBar (Error): Shipment - No licences are available", a.Shown)
         a.Session.Press("VALRABEX_USERLICENSE", "1")
-        Assert.Equal("manager=N,u1=Y,u2=Y", Licensed(a))
+        Assert.Equal("manager=N,u1=A,u2=A", Licensed(a))
     End Sub
 
     <Fact>
@@ -111,6 +111,6 @@ Public Class LicensingTests
         a.Execute("CREATE TRIGGER ""nou2"" BEFORE INSERT ON ""@VALRABEX_APPUSRLIC"" WHEN NEW.""U_UsrCode"" = 'u2' BEGIN SELECT RAISE(ABORT, 'refused'); END")
         a.Session.Cell("VALRABEX_USERLICENSE", "grdUsers", "colusers1", 2, "N")
         a.Session.Press("VALRABEX_USERLICENSE", "1")
-        Assert.Equal("u1=Y", Licensed(a))
+        Assert.Equal("u1=A", Licensed(a))
     End Sub
 End Class

@@ -9,6 +9,8 @@ Namespace VALRABEX.Shipment
 Module Module1
 
     Dim li_indexApp As Integer
+    ' The started Menu: the one whose SBO_Application is set, so the language change goes through it.
+    Dim oMenu As Menu
     Private Const package_for_SAP As String = "Shipment"
 
     ''' <summary>
@@ -24,7 +26,7 @@ Module Module1
         Else
             oApp = New Application(args(0))
         End If
-        Dim oMenu As New Menu
+        oMenu = New Menu
         oMenu.StartAddon()
         AddHandler Application.SBO_Application.AppEvent, AddressOf SBO_Application_AppEvent
         AddHandler Application.SBO_Application.ItemEvent, AddressOf SBO_Application_ItemEvent
@@ -62,7 +64,7 @@ Module Module1
                 End If
             Case SAPbouiCOM.BoAppEventTypes.aet_LanguageChanged
                 Dim oLang As Menu
-                oLang = New Menu
+                oLang = oMenu
                 ' The new language is chosen before AddShipmentMainMenu runs.
                 oLang.ChooseLanguage()
                 oLang.AddShipmentMainMenu()
@@ -228,6 +230,11 @@ Module Module1
                     obj.Main_Events(FormUID, pVal, BubbleEvent)
                     obj = Nothing
 
+                Case "VALRABEX_CHOOSEREPORT"
+                    Dim obj As New clsChooseReport
+                    obj.Main_Events(FormUID, pVal, BubbleEvent)
+                    obj = Nothing
+
                 Case "VALRABEX_PACK"
                     Dim obj As New clsPackingAgainstContainer
                     obj.Main_Events(FormUID, pVal, BubbleEvent)
@@ -252,6 +259,15 @@ Module Module1
                     Dim obj As New clsCopyFromPO
                     obj.Main_Events(FormUID, pVal, BubbleEvent)
                     obj = Nothing
+
+                Case "VALRABEX_CRSETUP"
+                    Call New clsCryRepSetup().Main_Events(FormUID, pVal, BubbleEvent)
+                Case "VALRABEX_REPPATHSETUP"
+                    Call New clsReportsPathForm().Main_Events(FormUID, pVal, BubbleEvent)
+                Case "VALRABEX_ODBCMANAGER"
+                    Call New clsOdbcManager().Main_Events(FormUID, pVal, BubbleEvent)
+                Case "VALRABEX_CHANGETYPE"
+                    Call New clsChangeUdfType().Main_Events(FormUID, pVal, BubbleEvent)
             End Select
         Catch ex As Exception
             ' The error is logged and not raised again. BubbleEvent keeps whatever value it had
