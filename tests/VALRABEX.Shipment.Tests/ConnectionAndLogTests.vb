@@ -31,9 +31,9 @@ Public Class ConnectionAndLogTests
         Assert.Contains("StatusBar (Warning): Apparel and Footwear - The form must be in OK mode", a.Shown)
         a.Session.Press("VALRABEX_SQLSETUP", "1")
         Assert.Equal("Y", Setup(a, "U_TrustConn"))
-        a.Session.Answer(2)
         a.Session.Press("VALRABEX_SQLSETUP", "btnclear")
         Assert.Equal("1.2", Setup(a, "U_SqlPass"))
+        a.Session.Answer(1)
         a.Session.Press("VALRABEX_SQLSETUP", "btnclear")
         Assert.Equal(DBNull.Value, Setup(a, "U_SqlPass"))
     End Sub
