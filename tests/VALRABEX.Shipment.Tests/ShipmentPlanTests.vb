@@ -161,6 +161,28 @@ Public Class ShipmentPlanTests
     End Sub
 
     <Fact>
+    Public Sub AttachedFileIsCopiedToTheAttachmentsFolderOnSaveOnce()
+        Dim a = Company()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        IO.File.WriteAllText(IO.Path.Combine(dir, "bol.txt"), "Bill of lading")
+        NewPlanFromSalesOrder(a, "SHP-ATT", 1)
+        a.Session.Press(Plan, "btnAddFile")
+        Assert.Contains("StatusBar (Error): Set the attachments folder first", a.Shown)
+
+        a.Execute("UPDATE ""OADP"" SET ""AttachPath"" = ?", dir & "/att/")
+        For i = 1 To 2
+            ' The add-on takes the file name after the last backslash, as on the client's system.
+            a.Session.FileDialog(dir & "\bol.txt")
+            a.Session.Press(Plan, "btnAddFile")
+        Next
+        Assert.Contains("StatusBar (Error): The file is a duplicate", a.Shown)
+        a.Session.Press(Plan, "1")
+        Assert.Equal("bol.txt A", a.Scalar("SELECT ""U_File"" || ' ' || ""U_Status"" FROM ""@VALRABEX_CNTM_FILE"""))
+        Assert.Equal("Bill of lading", IO.File.ReadAllText(IO.Path.Combine(dir, "att", "Container", "bol.txt")))
+    End Sub
+
+    <Fact>
     Public Sub FinalLandedCostIsSpreadOverTheLinesByQuantityAndSaved()
         Dim a = Company()
         SavedPlanFromPurchaseOrder(a)
