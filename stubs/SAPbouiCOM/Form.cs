@@ -171,11 +171,21 @@ namespace SAPbouiCOM
             {
                 if (IsUdoForm && value != mode && (value == BoFormMode.fm_ADD_MODE || value == BoFormMode.fm_FIND_MODE))
                     ApplicationClass.Current.Client.ClearRecord(this, value == BoFormMode.fm_ADD_MODE);
-                mode = value;
+                SetModeQuiet(value);
             }
         }
 
-        internal void SetModeQuiet(BoFormMode m) => mode = m;
+        internal void SetModeQuiet(BoFormMode m)
+        {
+            mode = m;
+            // On an auto-managed form, a mode change enables each item as its rule for that mode says.
+            if (AutoManaged) foreach (var it in ItemsList.List) it.ApplyAutoManaged();
+        }
+
+        /// <summary>The auto-managed mode (afm_...) the form's mode falls under.</summary>
+        internal int AutoMode =>
+            mode == BoFormMode.fm_ADD_MODE ? (int)BoAutoFormMode.afm_Add : mode == BoFormMode.fm_FIND_MODE ? (int)BoAutoFormMode.afm_Find
+            : mode == BoFormMode.fm_OK_MODE || mode == BoFormMode.fm_UPDATE_MODE ? (int)BoAutoFormMode.afm_Ok : (int)BoAutoFormMode.afm_View;
         internal bool IsUdoForm => BO.Type != "";
 
         public void Freeze(bool newVal) { }

@@ -131,6 +131,13 @@ namespace SAPbouiCOM
             if (Attribute != BoAutoManagedAttr.ama_Editable) return;
             foreach (BoAutoFormMode m in new[] { BoAutoFormMode.afm_Ok, BoAutoFormMode.afm_Add, BoAutoFormMode.afm_Find, BoAutoFormMode.afm_View })
                 if (AutoFormMode == -1 || (AutoFormMode & (int)m) != 0) EditableByMode[(int)m] = Value;
+            if (Form.AutoManaged) ApplyAutoManaged();
+        }
+
+        /// <summary>On an auto-managed form: enabled as the item's rule for the form's mode says, if it has one.</summary>
+        internal void ApplyAutoManaged()
+        {
+            if (EditableByMode.TryGetValue(Form.AutoMode, out var rule)) Enabled = rule == BoModeVisualBehavior.mvb_True;
         }
 
         /// <summary>Whether the user can change the item in the form's current mode.</summary>
