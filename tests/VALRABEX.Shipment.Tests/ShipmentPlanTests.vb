@@ -74,11 +74,15 @@ Public Class ShipmentPlanTests
 
         a.Execute("INSERT INTO ""@VALRABEX_CNTM_OCPK"" (""DocEntry"", ""LineId"", ""U_CntnerNum"", ""U_CntnerTyp"") VALUES (1, 1, 1, '40HC')")
         a.Execute("INSERT INTO ""@VALRABEX_CNTM_CPK1"" (""DocEntry"", ""LineId"", ""U_CntnerNum"", ""U_ItemCode"", ""U_Quantity"", ""U_BaseEntry"", ""U_BaseLine"") VALUES (1, 1, 1, 'A100', 6, '1', '0')")
+        a.Session.Menu("1282")
         FindPlan(a, "1")
         Assert.Equal("SHP-001", a.Value(Plan, "20_U_E"))
         Assert.Equal("2", a.Value(Plan, "0_U_G"))
         Assert.Equal("6", a.Value(Plan, "0_U_G", "C_0_29", 1))
         Assert.Equal("40HC", a.Value(Plan, "grdCntnr", "Type", 2))
+        a.Session.Set(Plan, "27_U_E", "2025-04-20")
+        a.Session.Press(Plan, "1")
+        Assert.Equal(#4/20/2025#, CDate(a.Scalar("SELECT ""U_ASD"" FROM ""@VALRABEX_CNTM""")))
     End Sub
 
     <Fact>
