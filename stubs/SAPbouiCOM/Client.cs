@@ -219,7 +219,8 @@ namespace SAPbouiCOM
             internal List<string> Children = new List<string>();
             /// <summary>The column that ties each child table's rows to the header.</summary>
             internal Dictionary<string, string> ChildKey = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
-            internal string Key => Document ? "DocEntry" : "Code";
+            internal string KeyColumn;
+            internal string Key => KeyColumn ?? (Document ? "DocEntry" : "Code");
             /// <summary>The column the child rows are in order by.</summary>
             internal string LineOrder = "LineId";
             /// <summary>A document of the client's own (its forms show and browse it; the client adds it).</summary>
@@ -237,7 +238,8 @@ namespace SAPbouiCOM
             {
                 // One of the client's own document forms: its header table by the object type, its
                 // lines the form's other data sources.
-                var d = new Udo { Code = f.BO.Type, Table = ObjectTable(f.BO.Type).Item1, Document = true, LineOrder = "LineNum", Client = true };
+                var t = ObjectTable(f.BO.Type);
+                var d = new Udo { Code = f.BO.Type, Table = t.Item1, KeyColumn = t.Item2, Document = true, LineOrder = "LineNum", Client = true };
                 foreach (var ds in f.DS.DB.List.Where(x => !x.TableName.Equals(d.Table, StringComparison.OrdinalIgnoreCase)))
                 {
                     d.Children.Add(ds.TableName);
@@ -648,12 +650,15 @@ namespace SAPbouiCOM
             var m = c.Matrix;
             var f = m.Form;
             f.ActiveItem = m.Owner.UniqueID;
-            Pair(f, type == BoCellClickType.ct_Double ? BoEventTypes.et_DOUBLE_CLICK : BoEventTypes.et_CLICK, m.Owner.UniqueID, c.UniqueID, row, () =>
+            bool clicked = Pair(f, type == BoCellClickType.ct_Double ? BoEventTypes.et_DOUBLE_CLICK : BoEventTypes.et_CLICK, m.Owner.UniqueID, c.UniqueID, row, () =>
             {
                 if (m.SelectionMode != BoMatrixSelect.ms_None && (c.UniqueID == "#" || !c.Editable || m.SelectionMode == BoMatrixSelect.ms_Single))
                     m.SelectRow(row, true, (modifiers & (int)BoModifiersEnum.mt_CTRL) != 0 && m.SelectionMode == BoMatrixSelect.ms_Auto);
                 return true;
             }, e => e.Modifiers = (BoModifiersEnum)modifiers);
+            // The mouse released on the cell: the client reports the press too.
+            if (clicked && type == BoCellClickType.ct_Regular && app.FormList.Find(f.UniqueID) != null)
+                Pair(f, BoEventTypes.et_ITEM_PRESSED, m.Owner.UniqueID, c.UniqueID, row, null, e => e.Modifiers = (BoModifiersEnum)modifiers);
         }
 
         /// <summary>The user types a value into an item and leaves it.</summary>
@@ -782,6 +787,7 @@ namespace SAPbouiCOM
                 case "12": return ("OUSR", "USER_CODE");
                 case "15": return ("ODLN", "DocEntry");
                 case "17": return ("ORDR", "DocEntry");
+                case "33": return ("OCLG", "ClgCode");
                 case "20": return ("OPDN", "DocEntry");
                 case "22": return ("OPOR", "DocEntry");
                 case "64": return ("OWHS", "WhsCode");
