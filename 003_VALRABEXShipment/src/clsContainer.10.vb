@@ -76,6 +76,8 @@ Partial Public Class clsContainer
                         ' partner's delivery, and deliveries already committed for earlier
                         ' partners stay.
                         GlobalCompany.oCompany.StartTransaction()
+                        oDoc = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oDeliveryNotes)
+                        Rows = 0
 
                         oDoc.CardCode = oRs.Fields.Item("CardCode").Value
 

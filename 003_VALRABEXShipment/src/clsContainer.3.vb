@@ -80,7 +80,7 @@ Partial Public Class clsContainer
                 Matrix0.Columns.Item("CntnrNum").Cells.Item(Matrix0.VisualRowCount).Specific.Value = 1
                 oCell = oColumn.Cells.Item(Matrix0.VisualRowCount)
                 oCmbCol = CType(oCell.Specific, SAPbouiCOM.ComboBox)
-                oCmbCol.Select(SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item("VALRABEX_CNTM").DataSources.DBDataSources.Item("@VALRABEX_CNTM").GetValue("U_Status", 0).ToString.Trim, SAPbouiCOM.BoSearchKey.psk_Index)
+                oCmbCol.Select(SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item("VALRABEX_CNTM").DataSources.DBDataSources.Item("@VALRABEX_CNTM").GetValue("U_Status", 0).ToString.Trim, SAPbouiCOM.BoSearchKey.psk_ByValue)
                 Matrix0.Columns.Item("ShipDate").Cells.Item(Matrix0.VisualRowCount).Specific.Value = SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item("VALRABEX_CNTM").DataSources.DBDataSources.Item("@VALRABEX_CNTM").GetValue("U_ASD", 0).ToString.Trim
                 Matrix0.Columns.Item("WhsDate").Cells.Item(Matrix0.VisualRowCount).Specific.Value = SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item("VALRABEX_CNTM").DataSources.DBDataSources.Item("@VALRABEX_CNTM").GetValue("U_ADW", 0).ToString.Trim
                 Matrix0.FlushToDataSource()
@@ -90,7 +90,7 @@ Partial Public Class clsContainer
                 Matrix0.Columns.Item("CntnrNum").Cells.Item(Matrix0.VisualRowCount).Specific.Value = 1
                 oCell = oColumn.Cells.Item(Matrix0.VisualRowCount)
                 oCmbCol = CType(oCell.Specific, SAPbouiCOM.ComboBox)
-                oCmbCol.Select(SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item("VALRABEX_CNTM").DataSources.DBDataSources.Item("@VALRABEX_CNTM").GetValue("U_Status", 0).ToString.Trim, SAPbouiCOM.BoSearchKey.psk_Index)
+                oCmbCol.Select(SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item("VALRABEX_CNTM").DataSources.DBDataSources.Item("@VALRABEX_CNTM").GetValue("U_Status", 0).ToString.Trim, SAPbouiCOM.BoSearchKey.psk_ByValue)
                 Matrix0.Columns.Item("ShipDate").Cells.Item(Matrix0.VisualRowCount).Specific.Value = SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item("VALRABEX_CNTM").DataSources.DBDataSources.Item("@VALRABEX_CNTM").GetValue("U_ASD", 0).ToString.Trim
                 Matrix0.Columns.Item("WhsDate").Cells.Item(Matrix0.VisualRowCount).Specific.Value = SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item("VALRABEX_CNTM").DataSources.DBDataSources.Item("@VALRABEX_CNTM").GetValue("U_ADW", 0).ToString.Trim
                 Matrix0.FlushToDataSource()

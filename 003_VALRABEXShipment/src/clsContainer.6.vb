@@ -150,7 +150,7 @@ Partial Public Class clsContainer
 
                 ' A last row with an empty ItemCode is reused instead of leaving a blank row in
                 ' the table.
-                If Not String.IsNullOrEmpty(oMainData.GetValue("ItemCode", oMainData.Rows.Count - 1)) Then
+                If oMainData.Rows.Count = 0 OrElse Not String.IsNullOrEmpty(oMainData.GetValue("ItemCode", oMainData.Rows.Count - 1)) Then
                     oMainData.Rows.Add()
                 End If
 
