@@ -59,7 +59,7 @@ Partial Public Class clsContainer
                 If oRset1.EoF = False Then
                     While (oRset1.EoF = False)
                         oLandedCostItmLines = oLandedCost.LandedCost_ItemLines.Add()
-                        oLandedCostItmLines.BaseDocumentType = SAPbobsCOM.LandedCostBaseDocumentTypeEnum.lcbdt_PurchaseOrder
+                        oLandedCostItmLines.BaseDocumentType = SAPbobsCOM.LandedCostBaseDocumentTypeEnum.asGoodsReceiptPO
                         oLandedCostItmLines.BaseEntry = oRset1.Fields.Item("DocEntry").Value
                         oLandedCostItmLines.BaseLine = oRset1.Fields.Item("LineNum").Value
                         oRset1.MoveNext()
