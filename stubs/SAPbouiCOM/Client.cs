@@ -732,6 +732,7 @@ namespace SAPbouiCOM
                 case "20": return ("OPDN", "DocEntry");
                 case "22": return ("OPOR", "DocEntry");
                 case "64": return ("OWHS", "WhsCode");
+                case "205": return ("OPKG", "PkgCode");
             }
             var h = app.DI.Select("SELECT \"TableName\", \"TYPE\" FROM \"OUDO\" WHERE \"Code\" = ?", objectType);
             if (h.Rows.Count == 0) throw new ArgumentException("Choose from list object not supported: " + objectType);
