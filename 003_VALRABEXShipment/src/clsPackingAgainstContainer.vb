@@ -1027,7 +1027,7 @@ Public Class clsPackingAgainstContainer
             ' Only DT_3 decides whether a new row is needed. DT_4 is updated above but does not
             ' affect this flag.
             If AddUpdateContainerPackageContent_ = False Then
-                If Not String.IsNullOrEmpty(oDtMapping.GetValue("ItemCode", oDtMapping.Rows.Count - 1)) Then
+                If oDtMapping.Rows.Count = 0 OrElse Not String.IsNullOrEmpty(oDtMapping.GetValue("ItemCode", oDtMapping.Rows.Count - 1)) Then
                     oDtMapping.Rows.Add()
                 End If
                 oDtMapping.SetValue("PackageNum", oDtMapping.Rows.Count - 1, PackageNum)
