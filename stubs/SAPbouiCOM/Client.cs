@@ -669,6 +669,8 @@ namespace SAPbouiCOM
             if (dtRow < 0) { app.Print("Row " + row + " of " + g.Owner.UniqueID + " is a group row"); return false; }
             var dt = (DataTableClass)g.DataTable;
             string item = g.Owner.UniqueID;
+            // The user's edit of a grid cell puts a form in OK mode into Update mode.
+            if (f.Mode == BoFormMode.fm_OK_MODE && g.Owner.AffectsFormMode && c.AffectsFormMode) f.SetModeQuiet(BoFormMode.fm_UPDATE_MODE);
             if (c.Type == BoGridColumnType.gct_CheckBox)
                 return Pair(f, BoEventTypes.et_ITEM_PRESSED, item, c.UniqueID, row, () => { dt.SetValue(c.UniqueID, dtRow, value); return true; });
             if (c.Type == BoGridColumnType.gct_ComboBox)
