@@ -26,7 +26,7 @@ Public Class clsWizardPackingSlip
             If pVal.BeforeAction = False Then
 
                 Select Case pVal.MenuUID
-                    Case "VALRABEX_PACKCWIZ"
+                    Case "VALRABEX_PACKCWIZ", "PackingWizard", "CntnrWizPackingList"
 
                         ' The form UID is fixed, so the form is loaded only when none is open; an
                         ' open wizard is left as it is.
