@@ -20,8 +20,8 @@ Partial Public Class clsContainer
         Dim oMatrix As SAPbouiCOM.Matrix = Nothing
         Dim sType As String = Nothing
         Try
+            Call ActiveDesactiveMenu(eventInfo, False)
             If eventInfo.BeforeAction = True Then
-                Call ActiveDesactiveMenu(eventInfo, False)
                 oForm = SBO_Application.Forms.Item(eventInfo.FormUID)
                 ' The form VALRABEX_CNTM must be open. If it is not, Forms.Item throws, the error
                 ' is logged and no menu is enabled.
