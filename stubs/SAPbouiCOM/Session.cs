@@ -16,6 +16,7 @@
 //   resize <form> <width> <height>          resize a form
 //   activate <form> / close <form>          bring a form to the front / close it
 //   answer <n>                              answer the next message box with button n
+//   file [<path>]                           answer the next file dialog with this path (none: cancel it)
 //   lang <language>                         change the client's language (e.g. Spanish); its menu is reloaded
 //   show <form>                             print the form: mode, items, values, matrix rows
 //   echo <text>                             print a line
@@ -88,6 +89,7 @@ namespace SAPbouiCOM
                     case "activate": Activate(Arg(1)); break;
                     case "close": Close(Arg(1)); break;
                     case "answer": Answer(Num(1)); break;
+                    case "file": FileDialog(p.Count > 1 ? p[1] : ""); break;
                     case "lang": Language(Arg(1)); break;
                     case "show": app.Print(Show(Arg(1))); break;
                     case "echo": app.Print(line.Trim().Substring(4).Trim()); break;
@@ -133,6 +135,7 @@ namespace SAPbouiCOM
                 case OptionBtnClass o: return o.Selected ? "selected" : "";
                 case MatrixClass m: return m.RowCount.ToString(CultureInfo.InvariantCulture);
                 case GridClass g: return g.Rows.Count.ToString(CultureInfo.InvariantCulture);
+                case ActiveXClass ax: return ax.Shown();
                 default: return it.Value;
             }
         }
@@ -209,6 +212,35 @@ namespace SAPbouiCOM
         public void Close(string form) => Client.CloseForm(F(form), true);
         public void Answer(int button) => Client.Answers.Enqueue(button);
 
+        /// <summary>
+        /// Answers the next file dialog the add-on opens (a WinForms dialog on a thread of its own,
+        /// so it needs a display): types the path as the file name and accepts it, or cancels the
+        /// dialog when the path is empty. Gives up when no dialog opens within a minute.
+        /// </summary>
+        public void FileDialog(string path)
+        {
+            var watcher = new System.Threading.Thread(() =>
+            {
+                for (var until = DateTime.Now.AddMinutes(1); DateTime.Now < until; System.Threading.Thread.Sleep(100))
+                {
+                    System.Windows.Forms.Form dialog;
+                    try { dialog = System.Windows.Forms.Application.OpenForms.Cast<System.Windows.Forms.Form>().FirstOrDefault(f => f.GetType().Name.Contains("DialogForm") && f.Visible && f.IsHandleCreated); }
+                    catch (InvalidOperationException) { continue; }
+                    if (dialog == null) continue;
+                    dialog.BeginInvoke((Action)(() =>
+                    {
+                        app.Print("File dialog -> " + (path == "" ? "Cancel" : path));
+                        if (path == "") { dialog.DialogResult = System.Windows.Forms.DialogResult.Cancel; dialog.Close(); return; }
+                        dialog.Controls.OfType<System.Windows.Forms.ComboBox>().First(c => c.GetType() == typeof(System.Windows.Forms.ComboBox) && c.DropDownStyle == System.Windows.Forms.ComboBoxStyle.DropDown).Text = path;
+                        ((System.Windows.Forms.Button)dialog.AcceptButton).PerformClick();
+                    }));
+                    return;
+                }
+                app.Print("No file dialog was opened");
+            }) { IsBackground = true };
+            watcher.Start();
+        }
+
         public void Language(string language)
         {
             app.Language = (BoLanguages)Enum.Parse(typeof(BoLanguages), language.StartsWith("ln_") ? language : "ln_" + language, true);
@@ -245,7 +277,12 @@ namespace SAPbouiCOM
                             sb.Append("    ").Append(r).Append(": ").AppendLine(d < 0 ? "(group)" : string.Join("; ", dt.Cols.Select((c, i) => c.Name + "=" + Convert.ToString(dt.Data[d][i], CultureInfo.InvariantCulture))));
                         }
                         continue;
-                    case RectangleClass _: case ActiveXClass _: case PictureBoxClass _: case LinkedButtonClass _:
+                    case ActiveXClass ax:
+                        string shown = ax.Shown();
+                        sb.AppendLine();
+                        if (shown != "") sb.AppendLine(string.Join(Environment.NewLine, shown.Split('\n').Select(l => "    " + l)));
+                        continue;
+                    case RectangleClass _: case PictureBoxClass _: case LinkedButtonClass _:
                         sb.AppendLine();
                         continue;
                 }
