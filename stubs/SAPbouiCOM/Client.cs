@@ -24,6 +24,8 @@ namespace SAPbouiCOM
         {
             { "2050", "139" },  // Sales Order
             { "2305", "142" },  // Purchase Order
+            { "2306", "143" },  // Goods Receipt PO
+            { "2310", "992" },  // Landed Costs
         };
 
         internal ClientActions(ApplicationClass app) { this.app = app; }
@@ -127,7 +129,11 @@ namespace SAPbouiCOM
             var doc = new System.Xml.XmlDocument();
             doc.Load(path);
             var el = (System.Xml.XmlElement)doc.SelectSingleNode("//form");
-            return Srf.Build(app, el, app.FormList.NewUid());
+            var form = Srf.Build(app, el, app.FormList.NewUid());
+            // The client shows the lists of its form (matrices over its data tables) as it opens.
+            foreach (var m in form.ItemsList.List.Where(i => i.Type == BoFormItemTypes.it_MATRIX).Select(i => (MatrixClass)i.Specific))
+                if (m.Cols.Any(c => c.Bind.DataBound && form.DS.Tables.List.Any(t => t.UniqueID == c.Bind.TableName))) m.LoadFromDataSource();
+            return form;
         }
 
         // ------------------------------------------------------------ menus
@@ -511,6 +517,7 @@ namespace SAPbouiCOM
         bool OkButton(FormClass f)
         {
             if (f.TypeEx.StartsWith("UDT_")) return SaveUserTable(f);
+            if (f.TypeEx == "992" && f.Mode == BoFormMode.fm_ADD_MODE) return AddLandedCost(f);
             switch (f.Mode)
             {
                 case BoFormMode.fm_ADD_MODE: return !f.IsUdoForm || AddRecord(f);
@@ -521,6 +528,45 @@ namespace SAPbouiCOM
                 case BoFormMode.fm_FIND_MODE: return !f.IsUdoForm || FindRecord(f);
                 case BoFormMode.fm_OK_MODE: CloseForm(f, true); return true;
             }
+            return true;
+        }
+
+        /// <summary>
+        /// The landed costs form's Add: a landed cost over every line of the goods receipt with the
+        /// number in "6" (of the vendor in "3"), with the costs of matrix "54" that have an amount.
+        /// </summary>
+        bool AddLandedCost(FormClass f)
+        {
+            var m = (MatrixClass)f.ItemsList.Find("54").Specific;
+            m.FlushToDataSource();
+            string card = f.ItemsList.Find("3").Value.Trim(), number = f.ItemsList.Find("6").Value.Trim();
+            var status = (StatusBarClass)app.StatusBar;
+            var lines = app.DI.Select("SELECT l.\"DocEntry\", l.\"LineNum\" FROM \"PDN1\" l JOIN \"OPDN\" h ON h.\"DocEntry\" = l.\"DocEntry\" WHERE CAST(h.\"DocNum\" AS TEXT) = ? AND h.\"CardCode\" = ? ORDER BY l.\"LineNum\"", number, card);
+            if (lines.Rows.Count == 0) { status.Show("Goods receipt PO " + number + " of vendor " + card + " not found", BoStatusBarMessageType.smt_Error); return false; }
+            var costs = (DataTableClass)f.DS.DataTables.Item("Costs");
+            var service = (SAPbobsCOM.LandedCostsService)app.DI.GetCompanyService().GetBusinessService(SAPbobsCOM.ServiceTypes.LandedCostsService);
+            var lc = (SAPbobsCOM.LandedCost)service.GetDataInterface(SAPbobsCOM.LandedCostsServiceDataInterfaces.lcsLandedCost);
+            foreach (System.Data.DataRow r in lines.Rows)
+            {
+                var il = lc.LandedCost_ItemLines.Add();
+                il.BaseDocumentType = SAPbobsCOM.LandedCostBaseDocumentTypeEnum.asGoodsReceiptPO;
+                il.BaseEntry = Convert.ToInt32(r[0]);
+                il.BaseLine = Convert.ToInt32(r[1]);
+            }
+            for (int i = 0; i < costs.Data.Count; i++)
+            {
+                double amount = Fmt.ParseNumber(costs.GetValue("CostSum", i));
+                if (amount == 0) continue;
+                var cl = lc.LandedCost_CostLines.Add();
+                cl.LandedCostCode = Convert.ToString(costs.GetValue("AlcCode", i));
+                cl.amount = amount;
+                cl.AllocationBy = (SAPbobsCOM.LandedCostAllocationByEnum)"FCQWVA".IndexOf(Convert.ToString(costs.GetValue("OhType", i)));
+            }
+            if (lc.LandedCost_CostLines.Count == 0) { status.Show("Enter the amount of a landed cost", BoStatusBarMessageType.smt_Error); return false; }
+            try { service.AddLandedCost(lc); }
+            catch (Exception ex) { status.Show(ex.Message, BoStatusBarMessageType.smt_Error); return false; }
+            status.Show("Operation completed successfully", BoStatusBarMessageType.smt_Success);
+            f.SetModeQuiet(BoFormMode.fm_OK_MODE);
             return true;
         }
 
@@ -648,6 +694,9 @@ namespace SAPbouiCOM
                     m.SelectRow(row, true, (modifiers & (int)BoModifiersEnum.mt_CTRL) != 0 && m.SelectionMode == BoMatrixSelect.ms_Auto);
                 return true;
             }, e => e.Modifiers = (BoModifiersEnum)modifiers);
+            // A click on an editable check-box cell presses it: the box changes.
+            if (c.Type == BoFormItemTypes.it_CHECK_BOX && c.Editable && m.Owner.Editable && type == BoCellClickType.ct_Regular)
+                Pair(f, BoEventTypes.et_ITEM_PRESSED, m.Owner.UniqueID, c.UniqueID, row, () => { var cb = (CheckBoxClass)((CellClass)c.Cells.Item(row)).Specific; cb.Checked = !cb.Checked; return true; });
         }
 
         /// <summary>The user types a value into an item and leaves it.</summary>
