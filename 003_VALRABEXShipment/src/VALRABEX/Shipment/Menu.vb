@@ -2065,7 +2065,7 @@ Public Class Menu
 
                         oItem = oForm.Items.Item("10000104")
                         oCombo = oItem.Specific
-                        oCombo.Select(0, SAPbouiCOM.BoSearchKey.psk_ByDescription)
+                        oCombo.Select(0, SAPbouiCOM.BoSearchKey.psk_Index)
 
                         oForm = SBO_Application.Forms.ActiveForm
                         oEdit = oForm.Items.Item("6").Specific
@@ -2093,9 +2093,7 @@ Public Class Menu
                                         oCol = oMatrix.Columns.Item("2")
                                         oCell = oCol.Cells.Item(i)
                                         oCombo = oCell.Specific
-                                        ' U_OhType is used as a zero-based position in the combo's
-                                        ' list, not as its value or description.
-                                        oCombo.Select(oRs.Item("U_OhType"), SAPbouiCOM.BoSearchKey.psk_Index)
+                                        oCombo.Select(oRs.Item("U_OhType"), SAPbouiCOM.BoSearchKey.psk_ByValue)
 
                                         oMatrix.Columns.Item("3").Cells.Item(i).Specific.Value = oRs.Item("U_CostSum")
 
