@@ -98,4 +98,55 @@ Public Class ContainerDocumentTests
         Choose(a, "ShowLandedCostByContainer")
         Assert.Contains("StatusBar (Error): Shipment - The form must be in OK mode", a.Shown)
     End Sub
+    ''' <summary>Plan 1 over the purchase order with container 1, its costs per container and no automatic landed cost.</summary>
+    Private Shared Function PurchasePlan() As AddOn
+        Dim a As New AddOn()
+        GlobalObjects.gLicensed = True
+        ContainerTests.Plan(a, "22")
+        ContainerTests.Container(a, "22")
+        a.Execute("UPDATE ""@VALRABEX_CNTM_SETUP"" SET ""U_LandCost"" = 'N'")
+        a.Execute("INSERT INTO ""@VALRABEX_LANDEDBYCNTM"" (""Code"", ""Name"", ""U_LandedCode"", ""U_OhType"", ""U_CostSum"", ""U_InCustCalc"", ""U_CntmNum"", ""U_ShipNum"") VALUES ('1', '1', 'FR', 'W', 300, 'Y', 1, 1)")
+        Return a
+    End Function
+
+    Private Shared Function CostsForm(ByVal a As AddOn) As String
+        Dim f As String = a.Session.Form("992").UniqueID
+        Assert.Equal({"V1", "20", "1"}, {a.Value(f, "3"), a.Value(f, "10000104"), a.Value(f, "6")})
+        Assert.Equal({"W", "300.000000", "Y"}, {a.Value(f, "54", "2", 1), a.Value(f, "54", "3", 1), a.Value(f, "54", "10000020", 1)})
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub ManualLandedCostFillsTheClientsFormWithTheContainersCostsOnce()
+        Dim a = PurchasePlan()
+        ContainerTests.OpenSlip(a)
+        a.Session.ClickCell("VALRABEX_CNTSLP", "4", "#", 1)
+        Choose(a, "ContainerGoodsReceiptPO")
+        Choose(a, "LandedCost")
+        a.Session.Press(CostsForm(a), "1")
+        ' Freight by weight: 4 x 2 kg of A1 against 4 x 0.5 kg of A2.
+        Assert.Equal("0 240,1 60", Text(a, "SELECT ""OrigLine"", CAST(""Expenses"" AS INTEGER) FROM ""IPF1"" WHERE ""BaseType"" = 20 ORDER BY ""LineNum"""))
+
+        Choose(a, "LandedCost")
+        Assert.Contains("StatusBar (Warning): Shipment - Landed Cost allready Created for GRPO No - 1", a.Shown)
+        Assert.Equal(1L, a.Scalar("SELECT COUNT(*) FROM ""OIPF"""))
+    End Sub
+
+    <Fact>
+    Public Sub LandedCostFromAGoodsReceiptTakesItsContainersCostsAndNeedsAContainer()
+        Dim a = PurchasePlan()
+        a.Execute("INSERT INTO ""OPDN"" (""DocEntry"", ""DocNum"", ""CardCode"", ""U_VALRABEX_SHPCNO"", ""U_VALRABEX_CNTNO"") VALUES (1, 1, 'V1', '1', '1'), (2, 2, 'V1', NULL, NULL)")
+        a.Execute("INSERT INTO ""PDN1"" (""DocEntry"", ""LineNum"", ""ItemCode"", ""Quantity"", ""Price"", ""LineTotal"") VALUES (1, 0, 'A1', 4, 5, 20), (1, 1, 'A2', 4, 5, 20), (2, 0, 'A1', 1, 5, 5)")
+        a.Session.Menu("2306")
+        a.Session.Menu("1291")
+        a.Session.Menu("ContainerLandedCost")
+        Assert.Contains("MessageBox: There is not any Landed Cost Linked for this Good Receipt PO [OK] -> OK", a.Shown)
+        Assert.Throws(Of ArgumentException)(Function() a.Session.Form("992"))
+
+        a.Session.Menu("1290")
+        a.Session.Menu("ContainerLandedCost")
+        a.Session.Press(CostsForm(a), "1")
+        Assert.Equal("FR 300 W", Text(a, "SELECT ""AlcCode"", CAST(""CostSum"" AS INTEGER), ""OhType"" FROM ""IPF2"""))
+        Assert.Equal(1L, a.Scalar("SELECT DISTINCT ""BaseEntry"" FROM ""IPF1"""))
+    End Sub
 End Class
