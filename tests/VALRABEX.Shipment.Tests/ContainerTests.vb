@@ -199,4 +199,19 @@ Public Class ContainerTests
         Assert.Equal("1 A1 5,2 A1 5,3 A2 4", String.Join(",", a.Rows("SELECT ""U_PackageNum"" || ' ' || ""U_ItemCode"" || ' ' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_PKG1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
         Assert.Equal("Box", a.Scalar("SELECT ""U_PackageTyp"" FROM ""@VALRABEX_CNTM_OPKG"" WHERE ""U_PackageNum"" = 1"))
     End Sub
+    <Fact>
+    Public Sub WithSplitOrdersThePartLoadedLineIsSplitAndTheRestJoinsThePlan()
+        Dim a = Started()
+        Plan(a)
+        a.Execute("UPDATE ""@VALRABEX_CNTM_SETUP"" SET ""U_SplitPO"" = 'Y'")
+        OpenSlip(a)
+        a.Session.ChooseFromList("VALRABEX_CNTSLP", "4", "CntnerTyp", 1, "20FT")
+        a.Session.Cell("VALRABEX_CNTSLP", "9", "Selected", 1, "4")
+        a.Session.Select("VALRABEX_CNTSLP", "9", 1)
+        a.Session.Press("VALRABEX_CNTSLP", "10")
+        a.Session.Press("VALRABEX_CNTSLP", "1")
+
+        Assert.Equal("0 4 SH1-1,2 6 ", String.Join(",", a.Rows("SELECT ""LineNum"" || ' ' || CAST(""Quantity"" AS INTEGER) || ' ' || COALESCE(""U_VALRABEX_CNTNO"", '') FROM ""RDR1"" WHERE ""DocEntry"" = 1 AND ""ItemCode"" = 'A1' ORDER BY ""LineNum""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
+        Assert.Equal(1L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_CNTM_LINE"" WHERE ""DocEntry"" = 1 AND ""U_BaseEntry"" = '1' AND ""U_BaseLine"" = '2'"))
+    End Sub
 End Class
