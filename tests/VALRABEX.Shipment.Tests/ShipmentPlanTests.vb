@@ -162,6 +162,8 @@ Public Class ShipmentPlanTests
         Assert.Equal("2", a.Value("VALRABEX_ACTLIST", "mtxAct"))
         Assert.Equal("Container No : 1 : booked", a.Value("VALRABEX_ACTLIST", "mtxAct", "col4", 1))
         Assert.Equal("M", a.Value("VALRABEX_ACTLIST", "mtxAct", "col2", 2))
+        a.Session.ClickCell("VALRABEX_ACTLIST", "mtxAct", "col4", 2)
+        Assert.Equal("Customs", a.Value("651", "53"))
     End Sub
 
     <Fact>
