@@ -125,6 +125,9 @@ namespace SAPbobsCOM
         /// <summary>Runs a statement with '?' placeholders bound to args in order; returns the rows changed.</summary>
         public int Execute(string sql, params object[] args) => Db.Exec(sql, args);
 
+        /// <summary>Runs the action as one unit (a savepoint): all of its writes or none.</summary>
+        public void Atomic(Action action) => Db.Atomic(action);
+
         /// <summary>The internal key (OUSR.USERID) of the user, 1 when the user is not in OUSR.</summary>
         internal int UserSign => Convert.ToInt32(Db.Scalar("SELECT \"USERID\" FROM \"OUSR\" WHERE \"USER_CODE\" = ?", UserName) ?? 1);
 

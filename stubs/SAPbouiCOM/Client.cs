@@ -382,6 +382,17 @@ namespace SAPbouiCOM
                 if (m.Cols.Any(c => c.Bind.DataBound && f.DS.DB.Find(c.Bind.TableName) != null)) m.FlushToDataSource();
         }
 
+        /// <summary>Writes as one unit through the data API; on failure the client shows why and nothing is written.</summary>
+        bool Write(Action work)
+        {
+            try { app.DI.Atomic(work); return true; }
+            catch (Exception ex)
+            {
+                ((StatusBarClass)app.StatusBar).Show(ex.Message, BoStatusBarMessageType.smt_Error);
+                return false;
+            }
+        }
+
         bool AddRecord(FormClass f)
         {
             var u = UdoOf(f);
@@ -389,10 +400,9 @@ namespace SAPbouiCOM
             FlushMatrices(f);
             if (!FormData(f, BoEventTypes.et_FORM_DATA_ADD, true)) return false;
             var head = f.DS.DB.Find(u.Table);
-            object key;
-            try
+            object key = null;
+            if (!Write(() =>
             {
-                app.DI.Execute("BEGIN");
                 var v = RowValues(head, 0, true, u);
                 int entry = Convert.ToInt32(app.DI.Select("SELECT COALESCE(MAX(\"DocEntry\"), 0) + 1 FROM " + Fmt.Quote(u.Table)).Rows[0][0]);
                 v["DocEntry"] = entry;
@@ -416,12 +426,8 @@ namespace SAPbouiCOM
                 }
                 Insert(u.Table, v);
                 WriteChildren(f, u, key);
-                app.DI.Execute("COMMIT");
-            }
-            catch (Exception ex)
+            }))
             {
-                try { app.DI.Execute("ROLLBACK"); } catch { }
-                ((StatusBarClass)app.StatusBar).Show(ex.Message, BoStatusBarMessageType.smt_Error);
                 FormData(f, BoEventTypes.et_FORM_DATA_ADD, false, false);
                 return false;
             }
@@ -441,9 +447,8 @@ namespace SAPbouiCOM
             if (!FormData(f, BoEventTypes.et_FORM_DATA_UPDATE, true)) return false;
             var head = f.DS.DB.Find(u.Table);
             string key = head.GetValue(u.Key, 0).Trim();
-            try
+            if (!Write(() =>
             {
-                app.DI.Execute("BEGIN");
                 var v = RowValues(head, 0, true, u);
                 v.Remove("Code");
                 if (head.HasField("UpdateDate")) v["UpdateDate"] = DateTime.Today.ToString("yyyy-MM-dd");
@@ -451,12 +456,8 @@ namespace SAPbouiCOM
                 app.DI.Execute("UPDATE " + Fmt.Quote(u.Table) + " SET " + string.Join(", ", names.Select(n => Fmt.Quote(n) + " = ?")) + " WHERE " + Fmt.Quote(u.Key) + " = ?",
                     names.Select(n => v[n]).Concat(new object[] { key }).ToArray());
                 WriteChildren(f, u, u.Document ? (object)Convert.ToInt32(key) : key);
-                app.DI.Execute("COMMIT");
-            }
-            catch (Exception ex)
+            }))
             {
-                try { app.DI.Execute("ROLLBACK"); } catch { }
-                ((StatusBarClass)app.StatusBar).Show(ex.Message, BoStatusBarMessageType.smt_Error);
                 FormData(f, BoEventTypes.et_FORM_DATA_UPDATE, false, false);
                 return false;
             }
@@ -624,9 +625,8 @@ namespace SAPbouiCOM
             var ds = f.DS.DB.List[0];
             var m = (MatrixClass)f.ItemsList.Find("3").Specific;
             m.FlushToDataSource();
-            try
+            if (!Write(() =>
             {
-                app.DI.Execute("BEGIN");
                 var codes = new List<string>();
                 for (int i = 0; i < ds.Size; i++)
                 {
@@ -641,14 +641,7 @@ namespace SAPbouiCOM
                 foreach (System.Data.DataRow r in app.DI.Select("SELECT \"Code\" FROM " + Fmt.Quote(ds.TableName)).Rows)
                     if (!codes.Contains(Convert.ToString(r[0])))
                         app.DI.Execute("DELETE FROM " + Fmt.Quote(ds.TableName) + " WHERE \"Code\" = ?", r[0]);
-                app.DI.Execute("COMMIT");
-            }
-            catch (Exception ex)
-            {
-                try { app.DI.Execute("ROLLBACK"); } catch { }
-                ((StatusBarClass)app.StatusBar).Show(ex.Message, BoStatusBarMessageType.smt_Error);
-                return false;
-            }
+            })) return false;
             ((StatusBarClass)app.StatusBar).Show("Operation completed successfully", BoStatusBarMessageType.smt_Success);
             LoadUserTable(f);
             return true;
