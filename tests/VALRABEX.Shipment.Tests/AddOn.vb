@@ -17,9 +17,10 @@ Public Class AddOn
 
     ''' <summary>
     ''' A fresh company database set up by the add-on's first start (fresh:=False copies one made
-    ''' once per run), then the add-on started on it with Sub Main and an empty session.
+    ''' once per run), then the add-on started on it with Sub Main and an empty session; licensed:=True
+    ''' begins behind the licence check.
     ''' </summary>
-    Public Sub New(Optional fresh As Boolean = False)
+    Public Sub New(Optional fresh As Boolean = False, Optional licensed As Boolean = False)
         Dim dir As String = Path.Combine(Path.GetTempPath(), "shipment-tests")
         Directory.CreateDirectory(dir)
         Db = Path.Combine(dir, Guid.NewGuid().ToString("N") & ".db")
@@ -33,6 +34,7 @@ Public Class AddOn
             File.Copy(template, Db)
         End If
         Run(Db)
+        GlobalObjects.gLicensed = licensed
         Session = SAPbouiCOM.Framework.Application.Session
     End Sub
 

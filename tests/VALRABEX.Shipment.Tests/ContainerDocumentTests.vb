@@ -7,8 +7,7 @@ Public Class ContainerDocumentTests
 
     ''' <summary>Plan 1 with its container 1, the container slip open on it in OK mode.</summary>
     Private Shared Function SlipOnContainer(Optional ByVal objType As String = "17") As AddOn
-        Dim a As New AddOn()
-        GlobalObjects.gLicensed = True
+        Dim a As New AddOn(licensed:=True)
         ContainerTests.Plan(a, objType)
         ContainerTests.Container(a, objType)
         ContainerTests.OpenSlip(a)
@@ -65,8 +64,7 @@ Public Class ContainerDocumentTests
 
     <Fact>
     Public Sub WithoutAutomaticLandedCostTheReceiptComesAloneAndAManualOneWaitsForIt()
-        Dim a As New AddOn()
-        GlobalObjects.gLicensed = True
+        Dim a As New AddOn(licensed:=True)
         ContainerTests.Plan(a, "22")
         ContainerTests.Container(a, "22")
         a.Execute("UPDATE ""@VALRABEX_CNTM_SETUP"" SET ""U_LandCost"" = 'N'")
@@ -100,8 +98,7 @@ Public Class ContainerDocumentTests
     End Sub
     ''' <summary>Plan 1 over the purchase order with container 1, its costs per container and no automatic landed cost.</summary>
     Private Shared Function PurchasePlan() As AddOn
-        Dim a As New AddOn()
-        GlobalObjects.gLicensed = True
+        Dim a As New AddOn(licensed:=True)
         ContainerTests.Plan(a, "22")
         ContainerTests.Container(a, "22")
         a.Execute("UPDATE ""@VALRABEX_CNTM_SETUP"" SET ""U_LandCost"" = 'N'")

@@ -46,15 +46,9 @@ Public Class ContainerTests
         a.Session.Menu("ContainerPacking")
     End Sub
 
-    Private Shared Function Started() As AddOn
-        Dim a As New AddOn()
-        GlobalObjects.gLicensed = True
-        Return a
-    End Function
-
     <Fact>
     Public Sub ContainerSlipLoadsPlanLinesIntoAContainerAndStampsTheOrders()
-        Dim a = Started()
+        Dim a As New AddOn(licensed:=True)
         Plan(a)
         OpenSlip(a)
         a.Session.ChooseFromList("VALRABEX_CNTSLP", "4", "CntnerTyp", 1, "20FT")
@@ -76,7 +70,7 @@ Public Class ContainerTests
 
     <Fact>
     Public Sub ContainerSlipRefusesMoreThanTheLineHoldsAndAClosedPlan()
-        Dim a = Started()
+        Dim a As New AddOn(licensed:=True)
         Plan(a)
         OpenSlip(a)
         a.Session.Cell("VALRABEX_CNTSLP", "9", "Selected", 1, "11")
@@ -96,7 +90,7 @@ Public Class ContainerTests
 
     <Fact>
     Public Sub ContainerWizardFillsContainersByTypeCapacity()
-        Dim a = Started()
+        Dim a As New AddOn(licensed:=True)
         Plan(a)
         a.Execute("UPDATE ""@VALRABEX_CPKG"" SET ""U_Quantity"" = 12")
         a.Session.Menu("VALRABEX_CNTM")
@@ -134,7 +128,7 @@ Public Class ContainerTests
 
     <Fact>
     Public Sub PackingListPacksContainerLinesAndLabelsThePackage()
-        Dim a = Started()
+        Dim a As New AddOn(licensed:=True)
         Plan(a)
         a.Execute("UPDATE ""@VALRABEX_APRTEX_SETUP"" SET ""U_UCC128FN"" = '123456', ""U_UCC128NN"" = 42")
         OpenPacking(a)
@@ -154,7 +148,7 @@ Public Class ContainerTests
 
     <Fact>
     Public Sub PackingListRefusesMoreThanTheLineHoldsAndNoLabelWithoutACompanyPrefix()
-        Dim a = Started()
+        Dim a As New AddOn(licensed:=True)
         Plan(a)
         OpenPacking(a)
         a.Session.Cell("VALRABEX_PACK", "9", "Selected", 1, "5")
@@ -172,7 +166,7 @@ Public Class ContainerTests
 
     <Fact>
     Public Sub PackingWizardPacksOneOrderByThePackageUnits()
-        Dim a = Started()
+        Dim a As New AddOn(licensed:=True)
         Plan(a)
         Container(a)
         a.Execute("UPDATE ""@VALRABEX_CNTM_CPK1"" SET ""U_Quantity"" = 10 WHERE ""LineId"" = 1")
@@ -201,7 +195,7 @@ Public Class ContainerTests
     End Sub
     <Fact>
     Public Sub WithSplitOrdersThePartLoadedLineIsSplitAndTheRestJoinsThePlan()
-        Dim a = Started()
+        Dim a As New AddOn(licensed:=True)
         Plan(a)
         a.Execute("UPDATE ""@VALRABEX_CNTM_SETUP"" SET ""U_SplitPO"" = 'Y'")
         OpenSlip(a)

@@ -3,15 +3,9 @@
 ''' database maintenance with its change-field-type screen.
 ''' </summary>
 Public Class SetupTests
-    Private Shared Function Licensed() As AddOn
-        Dim a As New AddOn()
-        GlobalObjects.gLicensed = True
-        Return a
-    End Function
-
     <Fact>
     Public Sub GeneralSetupLoadsEditsAndSavesTheSetupRecord()
-        Dim a As AddOn = Licensed()
+        Dim a As New AddOn(licensed:=True)
         a.Execute("UPDATE ""@VALRABEX_APRTEX_SETUP"" SET ""U_FixComNo"" = '0712345' WHERE ""Code"" = '1'")
         a.Execute("INSERT INTO ""OPLN"" VALUES (1, 'Base Price'), (2, 'Wholesale')")
         a.Session.Menu("VALRABEX_ATSETUP")
@@ -29,7 +23,7 @@ Public Class SetupTests
 
     <Fact>
     Public Sub GeneralSetupRefusesAShortUpcCodeAndBeasWithoutBeas()
-        Dim a As AddOn = Licensed()
+        Dim a As New AddOn(licensed:=True)
         Dim before As Object = a.Scalar("SELECT ""U_FixComNo"" FROM ""@VALRABEX_APRTEX_SETUP"" WHERE ""Code"" = '1'")
         a.Session.Menu("VALRABEX_ATSETUP")
         a.Session.Set("VALRABEX_SETUP", "txtupc", "12345")
@@ -42,7 +36,7 @@ Public Class SetupTests
 
     <Fact>
     Public Sub ReportSetupCopiesAReportWithItsParameters()
-        Dim a As AddOn = Licensed()
+        Dim a As New AddOn(licensed:=True)
         a.Session.Menu("VALRABEX_CRSETUP")
         a.Session.Menu("1281")
         a.Session.Set("VALRABEX_CRSETUP", "txtdoce", "3")
@@ -64,7 +58,7 @@ Public Class SetupTests
 
     <Fact>
     Public Sub ReportSetupKeepsTheAddOnsOwnReportsFromBeingRemoved()
-        Dim a As AddOn = Licensed()
+        Dim a As New AddOn(licensed:=True)
         a.Session.Menu("VALRABEX_CRSETUP")
         Assert.Equal("1", a.Value("VALRABEX_CRSETUP", "txtdoce"))
         Assert.Equal("Y", a.Value("VALRABEX_CRSETUP", "txtarep"))
@@ -91,7 +85,7 @@ Public Class SetupTests
 
     <Fact>
     Public Sub OdbcManagerListsTheDriversAndAsksForEveryEntry()
-        Dim a As AddOn = Licensed()
+        Dim a As New AddOn(licensed:=True)
         a.Session.Menu("VALRABEX_ODBCMANAGER")
         Assert.Equal("CRHANA", a.Value("VALRABEX_ODBCMANAGER", "txtDsn"))
         Dim drivers As SAPbouiCOM.ComboBox = a.Session.Form("VALRABEX_ODBCMANAGER").Items.Item("cboDriver").Specific
@@ -106,7 +100,7 @@ Public Class SetupTests
 
     <Fact>
     Public Sub DbMaintenanceShowsTheVersionsAndBringsTheTablesUpToDate()
-        Dim a As AddOn = Licensed()
+        Dim a As New AddOn(licensed:=True)
         a.Execute("DROP TABLE ""@VALRABEX_CNTM_PORT""")
         a.Execute("DELETE FROM ""OUTB"" WHERE ""TableName"" = 'VALRABEX_CNTM_PORT'")
         a.Execute("DELETE FROM ""CUFD"" WHERE ""TableID"" = '@VALRABEX_CNTM_PORT'")
@@ -123,7 +117,7 @@ Public Class SetupTests
 
     <Fact>
     Public Sub DbMaintenanceMendsObjectNamesOnlyWhenConfirmed()
-        Dim a As AddOn = Licensed()
+        Dim a As New AddOn(licensed:=True)
         a.Session.Menu("VALRABEX_MAINT_DB")
         a.Session.Answer(2)
         a.Session.Press("VALRABEX_MAINT_DB", "btnUpUdo")
@@ -134,7 +128,7 @@ Public Class SetupTests
 
     <Fact>
     Public Sub ChangeFieldTypeRebuildsTheFieldAndKeepsItsValues()
-        Dim a As AddOn = Licensed()
+        Dim a As New AddOn(licensed:=True)
         a.Session.Menu("VALRABEX_MAINT_DB")
         a.Session.Press("VALRABEX_MAINT_DB", "btnUdf")
         a.Session.Press("VALRABEX_CHANGETYPE", "btnSave")
@@ -156,8 +150,7 @@ Public Class SetupTests
         Dim ini As String = IO.Path.Combine(Environment.GetEnvironmentVariable("ODBCSYSINI"), "odbc.ini")
         Dim before As String = IO.File.ReadAllText(ini)
         Try
-            Dim a As New AddOn()
-            GlobalObjects.gLicensed = True
+            Dim a As New AddOn(licensed:=True)
             a.Session.Menu("VALRABEX_ODBCMANAGER")
             a.Session.Set("VALRABEX_ODBCMANAGER", "txtServer", "localhost")
             a.Session.Set("VALRABEX_ODBCMANAGER", "txtDesc", "Reports")

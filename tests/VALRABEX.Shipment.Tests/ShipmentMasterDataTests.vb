@@ -6,8 +6,7 @@ Public Class ShipmentMasterDataTests
 
     <Fact>
     Public Sub ShipmentSetupLoadsEditsAndSavesItsOneRecord()
-        Dim a As New AddOn()
-        GlobalObjects.gLicensed = True
+        Dim a As New AddOn(licensed:=True)
         a.Execute("UPDATE ""@VALRABEX_CNTM_SETUP"" SET ""U_RateFrom"" = 'D', ""U_Invoice"" = 'Y', ""U_DlvDate"" = 'N' WHERE ""Code"" = '1'")
         a.Session.Menu("VALRABEX_CNTMS")
         Assert.Equal({"D", "Y", "N"}, {a.Value("VALRABEX_CNTMS", "4"), a.Value("VALRABEX_CNTMS", "6"), a.Value("VALRABEX_CNTMS", "8")})
@@ -26,8 +25,7 @@ Public Class ShipmentMasterDataTests
 
     <Fact>
     Public Sub ContainerTypesAreAddedWithTheirVolumeAndEdited()
-        Dim a As New AddOn()
-        GlobalObjects.gLicensed = True
+        Dim a As New AddOn(licensed:=True)
         a.Execute("INSERT INTO ""OITB"" (""ItmsGrpCod"", ""ItmsGrpNam"") VALUES (100, 'Shirts')")
         a.Session.Menu("VALRABEX_CPKG")
         a.Session.Cell("VALRABEX_CPKG", "mtx1", "Code", 1, "C20")
@@ -51,8 +49,7 @@ Public Class ShipmentMasterDataTests
 
     <Fact>
     Public Sub ContainerTypeWithoutNameOrWithAQuoteIsNotSaved()
-        Dim a As New AddOn()
-        GlobalObjects.gLicensed = True
+        Dim a As New AddOn(licensed:=True)
         a.Session.Menu("VALRABEX_CPKG")
         a.Session.Cell("VALRABEX_CPKG", "mtx1", "Code", 1, "C20")
         a.Session.Press("VALRABEX_CPKG", "1")
@@ -67,8 +64,7 @@ Public Class ShipmentMasterDataTests
 
     <Fact>
     Public Sub ContainerTypeLineIsDeletedOnlyWhenNoContainerUsesIt()
-        Dim a As New AddOn()
-        GlobalObjects.gLicensed = True
+        Dim a As New AddOn(licensed:=True)
         a.Execute("INSERT INTO ""@VALRABEX_CPKG"" (""Code"", ""Name"") VALUES ('C20', '20 ft'), ('C40', '40 ft')")
         a.Execute("INSERT INTO ""@VALRABEX_CNTM_OCPK"" (""DocEntry"", ""LineId"", ""U_CntnerNum"", ""U_CntnerTyp"") VALUES (1, 1, 1, 'C40')")
         a.Session.Menu("VALRABEX_CPKG")
@@ -86,8 +82,7 @@ Public Class ShipmentMasterDataTests
 
     <Fact>
     Public Sub PortsOfEntryAreKeptInTheirTablesOwnWindow()
-        Dim a As New AddOn()
-        GlobalObjects.gLicensed = True
+        Dim a As New AddOn(licensed:=True)
         a.Session.Menu("VALRABEX_CNTM_PORT")
         a.Session.Cell("UDT_VALRABEX_CNTM_PORT", "3", "Code", 1, "MIA")
         a.Session.Cell("UDT_VALRABEX_CNTM_PORT", "3", "U_Description", 1, "Port of Miami")
@@ -97,8 +92,7 @@ Public Class ShipmentMasterDataTests
 
     <Fact>
     Public Sub NonProductiveTimesAreKeptInTheirTablesOwnWindow()
-        Dim a As New AddOn()
-        GlobalObjects.gLicensed = True
+        Dim a As New AddOn(licensed:=True)
         a.Session.Menu("VALRABEX_NONPTIME")
         a.Session.Cell("UDT_VALRABEX_NONPTIME", "3", "Code", 1, "LUNCH")
         a.Session.Cell("UDT_VALRABEX_NONPTIME", "3", "U_Time", 1, "0.75")

@@ -8,8 +8,7 @@ Public Class ShipmentPlanTests
 
     ''' <summary>A company with ship types, partners, two items, PO 5001 (two lines) and SO 7001 (two lines and one of quantity 0).</summary>
     Private Shared Function Company() As AddOn
-        Dim a As New AddOn()
-        GlobalObjects.gLicensed = True
+        Dim a As New AddOn(licensed:=True)
         For Each stmt In {
             "INSERT INTO ""OSHP"" (""TrnspCode"", ""TrnspName"", ""U_VALRABEX_SHPT"") VALUES (1, 'Sea', 30), (2, 'Air', 7)",
             "INSERT INTO ""OCRD"" (""CardCode"", ""CardName"", ""CardType"") VALUES ('V100', 'Far East Garments', 'S'), ('C100', 'City Stores', 'C')",

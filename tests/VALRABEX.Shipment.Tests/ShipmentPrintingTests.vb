@@ -10,8 +10,7 @@ Public Class ShipmentPrintingTests
 
     ''' <summary>A company with shipment 5 and a report folder holding the shipment reports.</summary>
     Private Function Company() As AddOn
-        Dim a As New AddOn()
-        GlobalObjects.gLicensed = True
+        Dim a As New AddOn(licensed:=True)
         Directory.CreateDirectory(reports)
         For Each r In {"Shipment_container.rpt", "MyShipment.rpt"}
             File.WriteAllText(Path.Combine(reports, r), "")

@@ -36,8 +36,7 @@ Public Class StartupTests
 
     <Fact>
     Public Sub UserTableMenusOpenTheirTablesWindow()
-        Dim a As New AddOn()
-        GlobalObjects.gLicensed = True
+        Dim a As New AddOn(licensed:=True)
         a.Session.Menu("VALRABEX_CNTM_PORT")
         Assert.Contains("Form opened: UDT_VALRABEX_CNTM_PORT (VALRABEX_CNTM_PORT)", a.Shown)
     End Sub
