@@ -31,6 +31,7 @@ Partial Public Class clsCreateUserTables
         Call SAPbouiCOM.Framework.Application.SBO_Application.StatusBar.SetText("Shipment - " & Ftrans("startcheckdbo") & ". Reporting Service And Crystal Report", SAPbouiCOM.BoMessageTime.bmt_Medium, SAPbouiCOM.BoStatusBarMessageType.smt_Warning)
         Call CrystalReportSetup()
         Call CrystalReportSetupParameters()
+        Call ReportingServiceSetup()
         ' The default report setup rows are inserted only after both report tables and their
         ' fields have been created.
         Call oInserts.SetupMandatoryCRSetup()
@@ -358,6 +359,51 @@ Partial Public Class clsCreateUserTables
             oCreateUDO = Nothing
         Catch ex As Exception
             Util_GenErrorLog("CrystalReportSetupParameters", ex, Nothing, Nothing, True)
+        Finally
+            uDef = Nothing
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Creates the reporting-service report table and its parameter lines, which the reports path
+    ''' form writes and the reporting-service form reads: name, form, service, active flag, type and
+    ''' report file; each parameter's name, description, fixed flag and source table and field.
+    ''' </summary>
+    Private Sub ReportingServiceSetup()
+        Dim uDef As UserFieldsMD
+
+        Try
+            If CreateTable("VALRABEX_REPSERV", "Valrabex Reporting Service", SAPbobsCOM.BoUTBTableType.bott_MasterData) = False Then
+                Exit Sub
+            End If
+            For Each f As String() In {New String() {"Report", "Report", "254"}, New String() {"FormUID", "FormUID", "254"}, New String() {"Service", "Service", "1"}, New String() {"Active", "Active", "1"}, New String() {"Type", "Report Type", "1"}, New String() {"CrstPath", "Crystal Report Path", "254"}}
+                uDef = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+                With uDef
+                    .TableName = "@VALRABEX_REPSERV"
+                    .Name = f(0)
+                    .Description = f(1)
+                    .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
+                    .Size = CInt(f(2))
+                End With
+                Call oCommon.AddUDF(uDef, "ReportingServiceSetup")
+            Next
+
+            If CreateTable("VALRABEX_REPSERVPAR", "Valrabex Rep. Service Params", SAPbobsCOM.BoUTBTableType.bott_MasterDataLines) = False Then
+                Exit Sub
+            End If
+            For Each f As String() In {New String() {"ParName", "Parameter Name", "254"}, New String() {"ParDesc", "Parameter Description", "254"}, New String() {"Fixed", "Fixed", "1"}, New String() {"FromDS", "From Data Source", "254"}, New String() {"FromDF", "From Data Field", "254"}}
+                uDef = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+                With uDef
+                    .TableName = "@VALRABEX_REPSERVPAR"
+                    .Name = f(0)
+                    .Description = f(1)
+                    .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
+                    .Size = CInt(f(2))
+                End With
+                Call oCommon.AddUDF(uDef, "ReportingServiceSetup")
+            Next
+        Catch ex As Exception
+            Util_GenErrorLog("ReportingServiceSetup", ex, Nothing, Nothing, True)
         Finally
             uDef = Nothing
         End Try

@@ -16,6 +16,10 @@ Public Class StartupTests
         Assert.Equal(7L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_CNTM_STATUS"""))
         Assert.Equal("VALRABEX_CNTM", a.Scalar("SELECT ""U_FormUID"" FROM ""@VALRABEX_CRSETUP"" WHERE ""U_Report"" = 'Shipment_container.rpt'"))
         Assert.Equal(16L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_APRTEX_SETUP2"""))
+        ' The reporting-service tables the reports path writes, with the fields it writes.
+        Dim fields As String = "SELECT group_concat(""AliasID"") FROM (SELECT ""AliasID"" FROM ""CUFD"" WHERE ""TableID"" = ? ORDER BY ""FieldID"")"
+        Assert.Equal("Report,FormUID,Service,Active,Type,CrstPath", a.Scalar(fields, "@VALRABEX_REPSERV"))
+        Assert.Equal("ParName,ParDesc,Fixed,FromDS,FromDF", a.Scalar(fields, "@VALRABEX_REPSERVPAR"))
     End Sub
 
     <Fact>
