@@ -15,7 +15,7 @@ namespace CrystalDecisions.CrystalReports.Engine
         }
     }
 
-    public class ReportDocument : IDisposable
+    public class ReportDocument
     {
         internal readonly List<KeyValuePair<string, object>> Parameters = new List<KeyValuePair<string, object>>();
         internal string LogonUser, LogonPassword, LogonServer, LogonDatabase;
@@ -49,16 +49,6 @@ namespace CrystalDecisions.CrystalReports.Engine
         public void SetDataSource(DataSet dataSet)
         {
             Data = dataSet;
-        }
-
-        public void Close()
-        {
-            FileName = null;
-        }
-
-        public void Dispose()
-        {
-            Close();
         }
     }
 }

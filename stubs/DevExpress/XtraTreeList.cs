@@ -95,7 +95,7 @@ namespace DevExpress.XtraTreeList
         }
 
         /// <summary>All nodes in display order: bound rows, or the appended nodes depth first.</summary>
-        public IList<TreeListNode> AllNodes
+        IList<TreeListNode> AllNodes
         {
             get
             {

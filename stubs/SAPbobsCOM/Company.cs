@@ -101,7 +101,8 @@ namespace SAPbobsCOM
         public void StartTransaction()
         {
             if (Db.InTransaction) throw new System.Runtime.InteropServices.COMException("A transaction is already active", -2147467259);
-            Db.Begin();
+            Db.Exec("BEGIN IMMEDIATE");
+            Db.InTransaction = true;
         }
 
         public void EndTransaction(BoWfTransOpt EndType)

@@ -43,7 +43,7 @@ namespace SAPbobsCOM
         int savepoints;
 
         internal string Path { get; }
-        internal bool InTransaction { get; private set; }
+        internal bool InTransaction { get; set; }
 
         internal Db(string path)
         {
@@ -338,12 +338,6 @@ namespace SAPbobsCOM
                 throw;
             }
             finally { savepoints--; }
-        }
-
-        internal void Begin()
-        {
-            Exec("BEGIN IMMEDIATE");
-            InTransaction = true;
         }
 
         internal void End(bool commit)

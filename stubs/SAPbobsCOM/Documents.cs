@@ -80,7 +80,6 @@ namespace SAPbobsCOM
         public string DocCurrency { get; set; } = "";
         public string Comments { get; set; } = "";
         public double DocTotal { get; private set; }
-        public BoStatus DocumentStatus { get; private set; } = BoStatus.bost_Open;
         public Document_Lines Lines { get; }
         public DocumentPackages Packages { get; private set; }
         public UserFields UserFields => userFields ?? (userFields = UserFieldsClass.Over(Db, tables.Header, () => values));
@@ -104,7 +103,6 @@ namespace SAPbobsCOM
             DocCurrency = Str(H("DocCur"));
             Comments = Str(H("Comments"));
             DocTotal = Dbl(H("DocTotal"));
-            DocumentStatus = Str(H("DocStatus")) == "C" ? BoStatus.bost_Close : BoStatus.bost_Open;
             values.Clear();
             for (int i = 0; i < rs.Names.Count; i++)
                 if (rs.Names[i].StartsWith("U_", StringComparison.OrdinalIgnoreCase)) values[rs.Names[i]] = h[i];
@@ -305,7 +303,6 @@ namespace SAPbobsCOM
             return company.Run(() =>
             {
                 if (!loaded) throw new BobsException(BobsException.NotFound, "The document was not loaded (GetByKey) before Update");
-                int lineNumOrder = 0;
                 double total = 0;
                 foreach (var l in LineList)
                 {
@@ -339,7 +336,6 @@ namespace SAPbobsCOM
                         row["LineStatus"] = l.LineStatus == "C" ? "C" : "O";
                         Db.Insert(tables.Lines, row);
                     }
-                    lineNumOrder++;
                 }
                 int visOrder = 0;
                 foreach (var l in LineList.Where(x => x.Stored || !string.IsNullOrEmpty(x.ItemCode)))

@@ -44,11 +44,8 @@ namespace SAPbobsCOM
         asCashValueBeforeCustoms = 0, asCashValueAfterCustoms = 1, asQuantity = 2, asWeight = 3, asVolume = 4, asEqual = 5
     }
 
-    // The add-on names lcbdt_PurchaseOrder, a member the SDK help of the current release does not
-    // list; it is kept here with the purchase order's object code and means that base document.
     public enum LandedCostBaseDocumentTypeEnum
     {
-        asDefault = 0, asEmpty = 1, asGoodsReceiptPO = 2, asLandedCosts = 3, asPurchaseInvoice = 4,
-        lcbdt_PurchaseOrder = 22
+        asDefault = 0, asEmpty = 1, asGoodsReceiptPO = 2, asLandedCosts = 3, asPurchaseInvoice = 4
     }
 }

@@ -45,14 +45,12 @@ namespace SAPbobsCOM
     {
         internal AdminInfoClass(CompanyClass company)
         {
-            var r = company.Db.Query("SELECT \"CompnyName\", \"MainCurncy\", \"CompColor\" FROM \"OADM\" LIMIT 1").Rows.FirstOrDefault();
+            var r = company.Db.Query("SELECT \"CompnyName\", \"CompColor\" FROM \"OADM\" LIMIT 1").Rows.FirstOrDefault();
             CompanyName = Convert.ToString(r?[0]) ?? "";
-            LocalCurrency = Convert.ToString(r?[1]) ?? "";
-            CompanyColor = Convert.ToInt32(r?[2] ?? 0);
+            CompanyColor = Convert.ToInt32(r?[1] ?? 0);
         }
 
         public string CompanyName { get; }
-        public string LocalCurrency { get; }
         public int CompanyColor { get; }
     }
 
@@ -313,12 +311,6 @@ namespace SAPbobsCOM
             Changed.Add(col.Name);
         }
 
-        public object GetProperty(string Name)
-        {
-            var col = ColumnOf(Name);
-            return Values.TryGetValue(col.Name, out var v) && v != null ? Db.Normalize(Db.ToStored(v, col.Kind), col.Kind) ?? Db.NullValue(col.Kind) : Db.NullValue(col.Kind);
-        }
-
         public GeneralDataCollection Child(string Name)
         {
             if (!isHeader) throw new COMException("Child tables belong to the header", BobsException.Invalid);
@@ -374,11 +366,5 @@ namespace SAPbobsCOM
         internal readonly Dictionary<string, object> Values = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
 
         public void SetProperty(string Name, object Value) => Values[Name] = Value;
-
-        public object GetProperty(string Name)
-        {
-            if (!Values.TryGetValue(Name, out var v)) throw new COMException("Invalid property name '" + Name + "'", BobsException.Invalid);
-            return v;
-        }
     }
 }

@@ -10,7 +10,6 @@ namespace SAPbobsCOM
         Fields Fields { get; }
         void DoQuery(string QueryStr);
         bool EoF { get; }
-        bool BoF { get; }
         void MoveNext();
         void MoveFirst();
         int RecordCount { get; }
@@ -63,7 +62,6 @@ namespace SAPbobsCOM
         BoUTBTableType TableType { get; set; }
         bool GetByKey(string TableName);
         int Add();
-        int Remove();
     }
 
     public interface UserObjectsMD
@@ -172,7 +170,6 @@ namespace SAPbobsCOM
         string DocCurrency { get; set; }
         string Comments { get; set; }
         double DocTotal { get; }
-        BoStatus DocumentStatus { get; }
         Document_Lines Lines { get; }
         DocumentPackages Packages { get; }
         UserFields UserFields { get; }
@@ -247,7 +244,6 @@ namespace SAPbobsCOM
     public interface AdminInfo
     {
         string CompanyName { get; }
-        string LocalCurrency { get; }
         int CompanyColor { get; }
     }
 
@@ -265,7 +261,6 @@ namespace SAPbobsCOM
     public interface GeneralData
     {
         void SetProperty(string Name, object Value);
-        object GetProperty(string Name);
         GeneralDataCollection Child(string Name);
     }
 
@@ -280,7 +275,6 @@ namespace SAPbobsCOM
     public interface GeneralDataParams
     {
         void SetProperty(string Name, object Value);
-        object GetProperty(string Name);
     }
 
     public interface LandedCostsService

@@ -26,7 +26,6 @@ namespace SAPbobsCOM
             switch (type)
             {
                 case LandedCostBaseDocumentTypeEnum.asGoodsReceiptPO: return DocTables.Of(20);
-                case LandedCostBaseDocumentTypeEnum.lcbdt_PurchaseOrder: return DocTables.Of(22);
                 default: throw new BobsException(BobsException.Invalid, "Base document type " + type + " is not supported for landed costs");
             }
         }

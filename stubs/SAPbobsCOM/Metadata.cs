@@ -68,20 +68,6 @@ namespace SAPbobsCOM
                 TableName = name;
             });
         }
-
-        public int Remove()
-        {
-            return company.Run(() =>
-            {
-                string name = (TableName ?? "").Trim().TrimStart('@');
-                if (company.Db.Query("SELECT 1 FROM \"OUTB\" WHERE \"TableName\" = ?", name).Rows.Count == 0)
-                    throw new BobsException(BobsException.NotFound, "No matching records found (OUTB): " + name);
-                company.Db.Exec("DROP TABLE IF EXISTS " + Db.Quote("@" + name));
-                company.Db.Exec("DELETE FROM \"UFD1\" WHERE \"TableID\" = ?", "@" + name);
-                company.Db.Exec("DELETE FROM \"CUFD\" WHERE \"TableID\" = ?", "@" + name);
-                company.Db.Exec("DELETE FROM \"OUTB\" WHERE \"TableName\" = ?", name);
-            });
-        }
     }
 
     public class UserFieldsMDClass : UserFieldsMD

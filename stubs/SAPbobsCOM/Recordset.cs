@@ -22,7 +22,6 @@ namespace SAPbobsCOM
 
         public Fields Fields => fields;
         public bool EoF => position >= result.Rows.Count;
-        public bool BoF => position <= 0;
         public int RecordCount => result.Rows.Count;
 
         public void DoQuery(string QueryStr)

@@ -23,9 +23,6 @@ namespace SAPbouiCOM
         /// <summary>Every status-bar and message-box text shown, in order.</summary>
         public List<string> Shown { get; } = new List<string>();
 
-        /// <summary>The recorded event filter (recorded, not enforced: every event is delivered).</summary>
-        public EventFilters Filters { get; private set; }
-
         public ApplicationClass()
         {
             Current = this;
@@ -56,7 +53,7 @@ namespace SAPbouiCOM
         public int MessageBox(string Text, int DefaultBtn = 1, string Btn1Caption = "Ok", string Btn2Caption = "", string Btn3Caption = "")
         {
             var buttons = new[] { Btn1Caption, Btn2Caption, Btn3Caption }.Where(b => !string.IsNullOrEmpty(b)).ToList();
-            int answer = Client.NextAnswer(DefaultBtn);
+            int answer = Client.Answers.Count > 0 ? Client.Answers.Dequeue() : DefaultBtn;
             if (answer < 1 || answer > Math.Max(1, buttons.Count)) answer = 1;
             Print("MessageBox: " + Text + " [" + string.Join(" | ", buttons) + "] -> " + (buttons.Count >= answer ? buttons[answer - 1] : answer.ToString()));
             return answer;
@@ -83,7 +80,7 @@ namespace SAPbouiCOM
 
         public string GetLastBatchResults() => lastBatch;
 
-        public void SetFilter(EventFilters Filters = null) => this.Filters = Filters;
+        public void SetFilter(EventFilters Filters = null) { } // not enforced: every event is delivered
 
         public event _IApplicationEvents_MenuEventEventHandler MenuEvent;
         public event _IApplicationEvents_ItemEventEventHandler ItemEvent;
@@ -125,11 +122,6 @@ namespace SAPbouiCOM
         internal bool RaiseRightClick(ContextMenuInfoClass e) => Raise<ContextMenuInfo>(RightClickEvent, h =>
         {
             ContextMenuInfo p = e; bool b = true; ((_IApplicationEvents_RightClickEventEventHandler)h)(ref p, ref b); return b;
-        });
-
-        internal bool RaisePrint(PrintEventInfoClass e) => Raise<PrintEventInfo>(PrintEvent, h =>
-        {
-            PrintEventInfo p = e; bool b = true; ((_IApplicationEvents_PrintEventEventHandler)h)(ref p, ref b); return b;
         });
 
         internal void RaiseApp(BoAppEventTypes t) => Raise<object>(AppEvent, h => { ((_IApplicationEvents_AppEventEventHandler)h)(t); return true; });
@@ -276,14 +268,13 @@ namespace SAPbouiCOM
     {
         internal ItemEventClass(FormClass form, BoEventTypes type, bool before)
         {
-            FormUID = form.UniqueID; FormTypeEx = form.TypeEx; FormType = form.Type; FormTypeCount = form.TypeCount;
+            FormUID = form.UniqueID; FormTypeEx = form.TypeEx; FormType = form.Type;
             FormMode = (int)form.Mode; EventType = type; BeforeAction = before; ItemUID = ""; ColUID = ""; Row = -1;
             ActionSuccess = !before;
         }
         public string FormUID { get; }
         public string FormTypeEx { get; }
         public int FormType { get; }
-        public int FormTypeCount { get; }
         public int FormMode { get; }
         public string ItemUID { get; internal set; }
         public string ColUID { get; internal set; }
@@ -296,7 +287,6 @@ namespace SAPbouiCOM
         public bool ActionSuccess { get; internal set; }
         public BoModifiersEnum Modifiers { get; internal set; }
         public int CharPressed { get; internal set; }
-        public int PopUpIndicator { get; internal set; }
         public string ChooseFromListUID { get; internal set; } = "";
         public DataTable SelectedObjects { get; internal set; }
     }
@@ -319,29 +309,19 @@ namespace SAPbouiCOM
         public BoEventTypes EventType { get; internal set; }
         public bool BeforeAction { get; internal set; }
         public bool ActionSuccess { get; internal set; }
-        public string ObjectKey { get; internal set; } = "";
         public string Type { get; internal set; } = "";
     }
 
-    public class PrintEventInfoClass : PrintEventInfo
-    {
-        public string FormUID { get; internal set; } = "";
-        public bool BeforeAction { get; internal set; }
-    }
-
     /// <summary>The add-on's event filter, created with New as the client's API allows.</summary>
-    public class EventFilters : IEnumerable
+    public class EventFilters
     {
         internal readonly List<EventFilter> List = new List<EventFilter>();
-        public int Count => List.Count;
         public EventFilter Add(BoEventTypes EventType)
         {
             var f = new EventFilter(EventType);
             List.Add(f);
             return f;
         }
-        public EventFilter Item(object Index) => List[Convert.ToInt32(Index)];
-        public IEnumerator GetEnumerator() => List.GetEnumerator();
     }
 
     public class EventFilter
@@ -350,6 +330,5 @@ namespace SAPbouiCOM
         internal EventFilter(BoEventTypes t) { EventType = t; }
         public BoEventTypes EventType { get; }
         public void AddEx(string FormType) => FormTypes.Add(FormType);
-        public void Add(int FormType) => FormTypes.Add(FormType.ToString());
     }
 }

@@ -77,11 +77,8 @@ namespace SAPbouiCOM
 
         internal bool FormData(FormClass f, BoEventTypes t, bool before, bool success = true)
         {
-            f.BO.EventType = t;
-            return app.RaiseFormData(new BusinessObjectInfoClass { FormUID = f.UniqueID, FormTypeEx = f.TypeEx, EventType = t, BeforeAction = before, ActionSuccess = success, ObjectKey = f.BO.Key, Type = f.BO.Type });
+            return app.RaiseFormData(new BusinessObjectInfoClass { FormUID = f.UniqueID, FormTypeEx = f.TypeEx, EventType = t, BeforeAction = before, ActionSuccess = success, Type = f.BO.Type });
         }
-
-        internal int NextAnswer(int dflt) => Answers.Count > 0 ? Answers.Dequeue() : dflt;
 
         // ------------------------------------------------------------ forms
 
@@ -197,22 +194,14 @@ namespace SAPbouiCOM
             return f.ItemsList.List.Where(i => i.Type == BoFormItemTypes.it_MATRIX).Select(i => (MatrixClass)i.Specific).FirstOrDefault();
         }
 
-        /// <summary>The user tables with their own window, in the client's menu order (51201...).</summary>
-        internal List<string> UserTablesWithWindows()
-        {
-            var t = app.DI.Select("SELECT \"TableName\" FROM \"OUTB\" WHERE \"ObjectType\" = 0 ORDER BY \"TableName\"");
-            return t.Rows.Cast<System.Data.DataRow>().Select(r => Convert.ToString(r[0])).ToList();
-        }
-
-        internal static string MenuIdOf(int i) =>
-            i < 10 ? "5120" + i : i < 100 ? "512" + i : "513" + i.ToString("000").Substring(1, 2);
-
+        /// <summary>The user table whose window the menu opens: the user tables with their own window
+        /// (no object) in the client's menu order 51201, 51202 ...</summary>
         string UserTableOfMenu(string uid)
         {
             if (!uid.StartsWith("51") || uid.Length != 5) return null;
-            var tables = UserTablesWithWindows();
-            for (int i = 1; i <= tables.Count; i++)
-                if (MenuIdOf(i) == uid) return tables[i - 1];
+            var tables = app.DI.Select("SELECT \"TableName\" FROM \"OUTB\" WHERE \"ObjectType\" = 0 ORDER BY \"TableName\"");
+            for (int i = 1; i <= tables.Rows.Count; i++)
+                if ((i < 10 ? "5120" + i : i < 100 ? "512" + i : "513" + i.ToString("000").Substring(1, 2)) == uid) return Convert.ToString(tables.Rows[i - 1][0]);
             return null;
         }
 
@@ -273,7 +262,7 @@ namespace SAPbouiCOM
             try
             {
                 var head = f.DS.DB.Find(u.Table);
-                if (head != null) { head.Rows.Clear(); head.Rows.Add(head.EmptyRow(add)); head.Offset = 0; }
+                if (head != null) { head.Rows.Clear(); head.Rows.Add(head.EmptyRow(add)); head.offset = 0; }
                 // A new record's lines start as one empty line, as the client's matrices do.
                 foreach (var ds in u.Children.Select(c => f.DS.DB.Find(c)).Where(d => d != null))
                 {

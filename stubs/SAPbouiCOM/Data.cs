@@ -216,7 +216,6 @@ namespace SAPbouiCOM
         public string UniqueID { get; }
         public DataRows Rows { get; }
         public DataColumns Columns { get; }
-        public bool IsEmpty => Data.Count == 0;
 
         internal int ColIndex(object column)
         {
@@ -377,7 +376,7 @@ namespace SAPbouiCOM
         internal readonly List<FieldClass> FieldList = new List<FieldClass>();
         internal readonly Dictionary<string, string> Defaults = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
         internal readonly List<string[]> Rows = new List<string[]>();
-        int offset;
+        internal int offset;
 
         internal DBDataSourceClass(string table, FormClass form)
         {
@@ -403,11 +402,6 @@ namespace SAPbouiCOM
         public string TableName { get; }
         public Fields Fields { get; }
         public int Size => Rows.Count;
-        public int Offset
-        {
-            get => offset;
-            set { offset = value; Form?.OnSourceChanged(this); }
-        }
 
         internal int FieldIndex(object index)
         {
@@ -439,7 +433,6 @@ namespace SAPbouiCOM
             int f = FieldIndex(Index);
             CheckRow(RecordNumber);
             Rows[RecordNumber][f] = Fmt.ToSource(NewVal, FieldList[f].Type);
-            Form?.OnSourceChanged(this);
         }
 
         internal string[] EmptyRow(bool withDefaults)
@@ -454,7 +447,6 @@ namespace SAPbouiCOM
         {
             if (RecordNumber < 0 || RecordNumber > Rows.Count) RecordNumber = Rows.Count;
             Rows.Insert(RecordNumber, EmptyRow(true));
-            Form?.OnSourceChanged(this);
         }
 
         public void RemoveRecord(int RecordNumber)
@@ -462,14 +454,12 @@ namespace SAPbouiCOM
             CheckRow(RecordNumber);
             Rows.RemoveAt(RecordNumber);
             if (offset >= Rows.Count) offset = Math.Max(0, Rows.Count - 1);
-            Form?.OnSourceChanged(this);
         }
 
         public void Clear()
         {
             Rows.Clear();
             offset = 0;
-            Form?.OnSourceChanged(this);
         }
 
         public void Query(Conditions Conditions = null)
@@ -493,7 +483,6 @@ namespace SAPbouiCOM
                 Rows.Add(r);
             }
             offset = 0;
-            Form?.OnSourceChanged(this);
         }
 
         /// <summary>The value at the current offset, "" when there is no row.</summary>
@@ -559,37 +548,13 @@ namespace SAPbouiCOM
     public class Conditions
     {
         internal readonly List<Condition> List = new List<Condition>();
-        public int Count => List.Count;
         public Condition Add() { var c = new Condition(); List.Add(c); return c; }
-        public Condition Item(object Index) => List[Convert.ToInt32(Index)];
 
-        /// <summary>The conditions as a SQL boolean expression with ? parameters.</summary>
+        /// <summary>The conditions as a SQL boolean expression with ? parameters (each an equality, all of them to hold).</summary>
         internal string ToSql(List<object> args)
         {
-            var sb = new System.Text.StringBuilder();
-            for (int i = 0; i < List.Count; i++)
-            {
-                var c = List[i];
-                sb.Append(new string('(', Math.Max(0, c.BracketOpenNum)));
-                sb.Append(c.ToSql(args));
-                sb.Append(new string(')', Math.Max(0, c.BracketCloseNum)));
-                if (i < List.Count - 1)
-                    sb.Append(c.Relationship == BoConditionRelationship.cr_OR ? " OR " : " AND ");
-            }
-            return sb.ToString();
-        }
-
-        /// <summary>Whether a row (column name to value) meets the conditions.</summary>
-        internal bool Matches(Func<string, object> value)
-        {
-            if (List.Count == 0) return true;
-            bool result = List[0].Matches(value(List[0].Alias));
-            for (int i = 1; i < List.Count; i++)
-            {
-                bool m = List[i].Matches(value(List[i].Alias));
-                result = List[i - 1].Relationship == BoConditionRelationship.cr_OR ? result || m : result && m;
-            }
-            return result;
+            args.AddRange(List.Select(c => (object)c.CondVal));
+            return string.Join(" AND ", List.Select(c => Fmt.Quote(c.Alias) + " = ?"));
         }
     }
 
@@ -598,65 +563,5 @@ namespace SAPbouiCOM
         public string Alias { get; set; } = "";
         public BoConditionOperation Operation { get; set; } = BoConditionOperation.co_EQUAL;
         public string CondVal { get; set; } = "";
-        public string CondEndVal { get; set; } = "";
-        public BoConditionRelationship Relationship { get; set; } = BoConditionRelationship.cr_NONE;
-        public int BracketOpenNum { get; set; }
-        public int BracketCloseNum { get; set; }
-
-        internal string ToSql(List<object> args)
-        {
-            string col = Fmt.Quote(Alias);
-            switch (Operation)
-            {
-                case BoConditionOperation.co_IS_NULL: return "(" + col + " IS NULL OR " + col + " = '')";
-                case BoConditionOperation.co_NOT_NULL: return "(" + col + " IS NOT NULL AND " + col + " <> '')";
-                case BoConditionOperation.co_CONTAIN: args.Add("%" + CondVal + "%"); return col + " LIKE ?";
-                case BoConditionOperation.co_NOT_CONTAIN: args.Add("%" + CondVal + "%"); return col + " NOT LIKE ?";
-                case BoConditionOperation.co_START: args.Add(CondVal + "%"); return col + " LIKE ?";
-                case BoConditionOperation.co_END: args.Add("%" + CondVal); return col + " LIKE ?";
-                case BoConditionOperation.co_BETWEEN: args.Add(CondVal); args.Add(CondEndVal); return col + " BETWEEN ? AND ?";
-                case BoConditionOperation.co_NOT_BETWEEN: args.Add(CondVal); args.Add(CondEndVal); return col + " NOT BETWEEN ? AND ?";
-            }
-            args.Add(CondVal);
-            return col + " " + Op() + " ?";
-        }
-
-        string Op()
-        {
-            switch (Operation)
-            {
-                case BoConditionOperation.co_GRATER_THAN: return ">";
-                case BoConditionOperation.co_LESS_THAN: return "<";
-                case BoConditionOperation.co_GRATER_EQUAL: return ">=";
-                case BoConditionOperation.co_LESS_EQUAL: return "<=";
-                case BoConditionOperation.co_NOT_EQUAL: return "<>";
-                default: return "=";
-            }
-        }
-
-        internal bool Matches(object v)
-        {
-            string s = v == null || v is DBNull ? "" : Convert.ToString(v, Fmt.Inv);
-            int cmp;
-            if (double.TryParse(s, NumberStyles.Any, Fmt.Inv, out var a) && double.TryParse(CondVal, NumberStyles.Any, Fmt.Inv, out var b)) cmp = a.CompareTo(b);
-            else cmp = string.Compare(s, CondVal, StringComparison.Ordinal);
-            switch (Operation)
-            {
-                case BoConditionOperation.co_EQUAL: return cmp == 0;
-                case BoConditionOperation.co_NOT_EQUAL: return cmp != 0;
-                case BoConditionOperation.co_GRATER_THAN: return cmp > 0;
-                case BoConditionOperation.co_LESS_THAN: return cmp < 0;
-                case BoConditionOperation.co_GRATER_EQUAL: return cmp >= 0;
-                case BoConditionOperation.co_LESS_EQUAL: return cmp <= 0;
-                case BoConditionOperation.co_CONTAIN: return s.Contains(CondVal);
-                case BoConditionOperation.co_NOT_CONTAIN: return !s.Contains(CondVal);
-                case BoConditionOperation.co_START: return s.StartsWith(CondVal);
-                case BoConditionOperation.co_END: return s.EndsWith(CondVal);
-                case BoConditionOperation.co_IS_NULL: return s == "";
-                case BoConditionOperation.co_NOT_NULL: return s != "";
-                case BoConditionOperation.co_BETWEEN: return string.Compare(s, CondVal, StringComparison.Ordinal) >= 0 && string.Compare(s, CondEndVal, StringComparison.Ordinal) <= 0;
-                default: return true;
-            }
-        }
     }
 }

@@ -60,13 +60,7 @@ namespace SAPbouiCOM
         lf_None = -1, lf_GLAccounts = 1, lf_BusinessPartner = 2, lf_Items = 4, lf_Invoice = 13, lf_DeliveryNotes = 15,
         lf_Order = 17, lf_PurchaseInvoice = 18, lf_GoodsReceiptPO = 20, lf_PurchaseOrder = 22, lf_UserDefinedObject = -2
     }
-    public enum BoConditionOperation
-    {
-        co_NONE = 0, co_EQUAL = 1, co_GRATER_THAN = 2, co_LESS_THAN = 3, co_GRATER_EQUAL = 4, co_LESS_EQUAL = 5,
-        co_NOT_EQUAL = 6, co_CONTAIN = 7, co_NOT_CONTAIN = 8, co_START = 9, co_END = 10, co_BETWEEN = 11,
-        co_NOT_BETWEEN = 12, co_IS_NULL = 13, co_NOT_NULL = 14
-    }
-    public enum BoConditionRelationship { cr_NONE = 0, cr_AND = 1, cr_OR = 2 }
+    public enum BoConditionOperation { co_EQUAL = 1 }
     public enum BoTextStyle { ts_PLAIN_FONT = 0, ts_BOLD = 1, ts_ITALIC = 2, ts_UNDERLINE = 4, ts_STRIKEOUT = 8 }
     public enum BoMenuID { mnu_ADD_ROW = 1292, mnu_DELETE_ROW = 1293 }
     public enum BoModifiersEnum { mt_None = 0, mt_SHIFT = 1, mt_CTRL = 4096, mt_ALT = 256 }

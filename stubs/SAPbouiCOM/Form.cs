@@ -55,19 +55,13 @@ namespace SAPbouiCOM
     public class FormSettingsClass : FormSettings { public string MatrixUID { get; set; } = ""; public bool Enabled { get; set; } }
     public class DataBrowserClass : DataBrowser { public string BrowseBy { get; set; } = ""; }
 
-    /// <summary>The form's business object; it also answers as the form's last data event.</summary>
-    public class BusinessObjectClass : BusinessObject, BusinessObjectInfo
+    /// <summary>The form's business object.</summary>
+    public class BusinessObjectClass : BusinessObject
     {
         readonly FormClass form;
         internal BusinessObjectClass(FormClass form, string type) { this.form = form; Type = type ?? ""; }
         public string Type { get; }
         public string Key { get; internal set; } = "";
-        public string FormUID => form.UniqueID;
-        public string FormTypeEx => form.TypeEx;
-        public BoEventTypes EventType { get; internal set; } = BoEventTypes.et_FORM_DATA_LOAD;
-        public bool BeforeAction => false;
-        public bool ActionSuccess => true;
-        public string ObjectKey => Key;
     }
 
     public class ChooseFromListClass : ChooseFromList
@@ -77,13 +71,6 @@ namespace SAPbouiCOM
         public string UniqueID { get; }
         public string ObjectType { get; }
         public bool MultiSelection { get; }
-        public Conditions GetConditions()
-        {
-            var copy = new Conditions();
-            foreach (var c in conditions.List)
-                copy.List.Add(new Condition { Alias = c.Alias, Operation = c.Operation, CondVal = c.CondVal, CondEndVal = c.CondEndVal, Relationship = c.Relationship, BracketOpenNum = c.BracketOpenNum, BracketCloseNum = c.BracketCloseNum });
-            return copy;
-        }
         public void SetConditions(Conditions Conditions) => conditions = Conditions ?? new Conditions();
         internal Conditions Current => conditions;
     }
@@ -148,8 +135,6 @@ namespace SAPbouiCOM
         public int Height { get; set; } = 300;
         public int Left { get; set; }
         public int Top { get; set; }
-        public int ClientWidth { get; set; } = 390;
-        public int ClientHeight { get; set; } = 270;
         public Menus Menu { get; }
         public ChooseFromListCollection ChooseFromLists { get; } = new ChooseFromListCollectionClass();
         public FormSettings Settings { get; } = new FormSettingsClass();
@@ -263,6 +248,5 @@ namespace SAPbouiCOM
                 mode = BoFormMode.fm_UPDATE_MODE;
         }
 
-        internal void OnSourceChanged(DBDataSourceClass ds) { }
     }
 }

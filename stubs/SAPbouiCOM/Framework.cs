@@ -15,14 +15,10 @@ namespace SAPbouiCOM.Framework
         /// <summary>The driver that plays the client's user (see Session).</summary>
         public static Session Session { get; private set; }
 
-        /// <summary>The connection string the client handed over, if any.</summary>
-        public string ConnectionString { get; }
-
         public Application() : this(null) { }
 
         public Application(string connectionString)
         {
-            ConnectionString = connectionString;
             SBO_Application = new ApplicationClass();
             Session = new Session(SBO_Application);
         }

@@ -13,8 +13,6 @@ namespace SAPbouiCOM
     public delegate void _IApplicationEvents_PrintEventEventHandler(ref PrintEventInfo eventInfo, ref bool BubbleEvent);
     public delegate void _IApplicationEvents_StatusBarEventEventHandler(string Text, BoStatusBarMessageType MessageType);
     public delegate void _IButtonEvents_PressedBeforeEventHandler(object sboObject, SBOItemEventArg pVal, ref bool BubbleEvent);
-    public delegate void _IButtonEvents_PressedAfterEventHandler(object sboObject, SBOItemEventArg pVal);
-    public delegate void _IButtonEvents_ClickBeforeEventHandler(object sboObject, SBOItemEventArg pVal, ref bool BubbleEvent);
     public delegate void _IButtonEvents_ClickAfterEventHandler(object sboObject, SBOItemEventArg pVal);
 
     public interface Application
@@ -84,8 +82,6 @@ namespace SAPbouiCOM
         int Height { get; set; }
         int Left { get; set; }
         int Top { get; set; }
-        int ClientWidth { get; set; }
-        int ClientHeight { get; set; }
         Menus Menu { get; }
         ChooseFromListCollection ChooseFromLists { get; }
         FormSettings Settings { get; }
@@ -166,8 +162,6 @@ namespace SAPbouiCOM
         string ChooseFromListUID { get; set; }
         Item Item { get; }
         event _IButtonEvents_PressedBeforeEventHandler PressedBefore;
-        event _IButtonEvents_PressedAfterEventHandler PressedAfter;
-        event _IButtonEvents_ClickBeforeEventHandler ClickBefore;
         event _IButtonEvents_ClickAfterEventHandler ClickAfter;
     }
 
@@ -258,13 +252,11 @@ namespace SAPbouiCOM
         int GetNextSelectedRow(int StartRow = 0, BoOrderType Order = BoOrderType.ot_SelectionOrder);
         bool IsRowSelected(int RowNumber);
         void SelectRow(int RowNumber, bool Select, bool MultiSelect);
-        void ClearSelections();
         void AddRow(int RowCount = 1, int Position = -1);
         void DeleteRow(int RowNumber);
         void Clear();
         void AutoResizeColumns();
         void GetLineData(int RowNumber);
-        void SetLineData(int RowNumber);
     }
 
     public interface CommonSetting { bool EnableArrowKey { get; set; } }
@@ -300,7 +292,7 @@ namespace SAPbouiCOM
         object ExtendedObject { get; }
     }
 
-    public interface ColumnTitle { string Caption { get; set; } bool Sortable { get; set; } }
+    public interface ColumnTitle { string Caption { get; set; } }
     public interface Cells { int Count { get; } Cell Item(object Index); }
     public interface Cell { object Specific { get; } void Click(BoCellClickType ClickType = BoCellClickType.ct_Regular, int Modifiers = 0); }
 
@@ -366,7 +358,6 @@ namespace SAPbouiCOM
         string UniqueID { get; }
         DataRows Rows { get; }
         DataColumns Columns { get; }
-        bool IsEmpty { get; }
         object GetValue(object Column, int rowIndex);
         void SetValue(object Column, int rowIndex, object Value);
         void ExecuteQuery(string QueryStr);
@@ -393,7 +384,6 @@ namespace SAPbouiCOM
     {
         string TableName { get; }
         int Size { get; }
-        int Offset { get; set; }
         Fields Fields { get; }
         string GetValue(object Index, int RecordNumber);
         void SetValue(object Index, int RecordNumber, string NewVal);
@@ -420,7 +410,6 @@ namespace SAPbouiCOM
         string FormUID { get; }
         string FormTypeEx { get; }
         int FormType { get; }
-        int FormTypeCount { get; }
         int FormMode { get; }
         string ItemUID { get; }
         string ColUID { get; }
@@ -433,7 +422,6 @@ namespace SAPbouiCOM
         bool ActionSuccess { get; }
         BoModifiersEnum Modifiers { get; }
         int CharPressed { get; }
-        int PopUpIndicator { get; }
     }
 
     public interface IChooseFromListEvent : ItemEvent { string ChooseFromListUID { get; } DataTable SelectedObjects { get; } }
@@ -458,7 +446,6 @@ namespace SAPbouiCOM
         BoEventTypes EventType { get; }
         bool BeforeAction { get; }
         bool ActionSuccess { get; }
-        string ObjectKey { get; }
         string Type { get; }
     }
 
@@ -522,7 +509,6 @@ namespace SAPbouiCOM
         string UniqueID { get; }
         string ObjectType { get; }
         bool MultiSelection { get; }
-        Conditions GetConditions();
         void SetConditions(Conditions Conditions);
     }
 

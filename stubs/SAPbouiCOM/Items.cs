@@ -195,21 +195,19 @@ namespace SAPbouiCOM
         public string Image { get; set; } = "";
         public string ChooseFromListUID { get; set; } = "";
         public event _IButtonEvents_PressedBeforeEventHandler PressedBefore;
-        public event _IButtonEvents_PressedAfterEventHandler PressedAfter;
-        public event _IButtonEvents_ClickBeforeEventHandler ClickBefore;
         public event _IButtonEvents_ClickAfterEventHandler ClickAfter;
 
         internal bool RaisePressed(SBOItemEventArg e)
         {
             bool bubble = true;
-            if (e.BeforeAction) PressedBefore?.Invoke(this, e, ref bubble); else PressedAfter?.Invoke(this, e);
+            if (e.BeforeAction) PressedBefore?.Invoke(this, e, ref bubble);
             return bubble;
         }
 
         internal bool RaiseClick(SBOItemEventArg e)
         {
             bool bubble = true;
-            if (e.BeforeAction) ClickBefore?.Invoke(this, e, ref bubble); else ClickAfter?.Invoke(this, e);
+            if (!e.BeforeAction) ClickAfter?.Invoke(this, e);
             return bubble;
         }
     }

@@ -9,7 +9,7 @@ using System.Linq;
 namespace SAPbouiCOM
 {
     public class CommonSettingClass : CommonSetting { public bool EnableArrowKey { get; set; } }
-    public class ColumnTitleClass : ColumnTitle { public string Caption { get; set; } = ""; public bool Sortable { get; set; } }
+    public class ColumnTitleClass : ColumnTitle { public string Caption { get; set; } = ""; }
 
     public class MatrixClass : Matrix
     {
@@ -32,7 +32,6 @@ namespace SAPbouiCOM
         public CommonSetting CommonSetting { get; } = new CommonSettingClass();
 
         internal FormClass Form => Owner.Form;
-        internal ColumnClass Col(object index) => (ColumnClass)Columns.Item(index);
 
         void CheckRow(int row)
         {
@@ -53,7 +52,7 @@ namespace SAPbouiCOM
             Form.OnItemChanged(Owner);
         }
 
-        public object GetCellSpecific(object ColumnUID, int RowNumber) => Col(ColumnUID).Cells.Item(RowNumber).Specific;
+        public object GetCellSpecific(object ColumnUID, int RowNumber) => ((ColumnClass)Columns.Item(ColumnUID)).Cells.Item(RowNumber).Specific;
 
         /// <summary>The number of rows of the data the columns are bound to, or -1 if unbound.</summary>
         int SourceRows()
@@ -146,8 +145,6 @@ namespace SAPbouiCOM
             if (!Selection.Contains(RowNumber)) Selection.Add(RowNumber);
         }
 
-        public void ClearSelections() => Selection.Clear();
-
         public void AddRow(int RowCount = 1, int Position = -1)
         {
             for (int i = 0; i < RowCount; i++)
@@ -177,17 +174,6 @@ namespace SAPbouiCOM
             {
                 var db = Form.DS.DB.Find(c.Bind.TableName);
                 if (db != null && db.HasField(c.Bind.Alias)) db.SetCurrent(c.Bind.Alias, Get(c, RowNumber));
-            }
-        }
-
-        /// <summary>Copies the current record of the bound data sources into a row.</summary>
-        public void SetLineData(int RowNumber)
-        {
-            CheckRow(RowNumber);
-            foreach (var c in Cols.Where(c => c.Bind.DataBound))
-            {
-                var db = Form.DS.DB.Find(c.Bind.TableName);
-                if (db != null && db.HasField(c.Bind.Alias)) Rows[RowNumber - 1][c.UniqueID] = db.Current(c.Bind.Alias);
             }
         }
     }

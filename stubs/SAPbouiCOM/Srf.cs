@@ -99,7 +99,6 @@ namespace SAPbouiCOM
             form.Title = A(f, "title") ?? "";
             form.Width = I(f, "width", 400); form.Height = I(f, "height", 300);
             form.Left = I(f, "left"); form.Top = I(f, "top");
-            form.ClientWidth = I(f, "client_width", form.Width - 10); form.ClientHeight = I(f, "client_height", form.Height - 30);
             form.PaneLevel = I(f, "pane");
             form.Visible = B(f, "visible", true);
             form.AutoManaged = B(f, "AutoManaged", false);

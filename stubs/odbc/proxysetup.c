@@ -1,8 +1,8 @@
 /* Stand-in for the setup routine of the client's database proxy driver ({B1CRHPROXY}): the
    ConfigDSN that unixODBC's installer library (libodbcinst) loads from the driver's "Setup" entry in
    odbcinst.ini and calls from SQLConfigDataSource. Debian's SQLite ODBC driver, which stands in for
-   the proxy driver itself, has none. It adds, changes or removes the data source in the ODBC data
-   source file through the installer library, in the mode (system or user) the installer set:
+   the proxy driver itself, has none. It adds the data source (the one request the add-on makes) to the ODBC data source
+   file through the installer library, in the mode (system or user) the installer set:
    "DSN=<name>" names it, every other KEY=value of the attribute list becomes one of its entries.
    Built beside odbcinst.ini by stubs/SAPbobsCOM's build (libB1CRHPROXYsetup.so). */
 #include <string.h>
@@ -13,14 +13,11 @@ typedef unsigned short WORD;
 typedef const char *LPCSTR;
 
 #define ODBC_ADD_DSN 1
-#define ODBC_CONFIG_DSN 2
-#define ODBC_REMOVE_DSN 3
 #define ODBC_ERROR_INVALID_REQUEST_TYPE 5
 #define ODBC_ERROR_INVALID_KEYWORD_VALUE 8
 #define ODBC_ERROR_REQUEST_FAILED 11
 
 extern BOOL SQLWriteDSNToIni(LPCSTR dsn, LPCSTR driver);
-extern BOOL SQLRemoveDSNFromIni(LPCSTR dsn);
 extern BOOL SQLWritePrivateProfileString(LPCSTR section, LPCSTR entry, LPCSTR value, LPCSTR file);
 extern int SQLPostInstallerError(unsigned int code, LPCSTR msg);
 
@@ -58,12 +55,11 @@ BOOL ConfigDSN(void *parent, WORD request, LPCSTR driver, LPCSTR attributes)
         SQLPostInstallerError(ODBC_ERROR_INVALID_KEYWORD_VALUE, "The attributes name no DSN");
         return 0;
     }
-    if (request == ODBC_REMOVE_DSN) return SQLRemoveDSNFromIni(dsn);
-    if (request != ODBC_ADD_DSN && request != ODBC_CONFIG_DSN) {
+    if (request != ODBC_ADD_DSN) {
         SQLPostInstallerError(ODBC_ERROR_INVALID_REQUEST_TYPE, "Request not supported");
         return 0;
     }
-    if (request == ODBC_ADD_DSN && !SQLWriteDSNToIni(dsn, driver)) {
+    if (!SQLWriteDSNToIni(dsn, driver)) {
         SQLPostInstallerError(ODBC_ERROR_REQUEST_FAILED, "The data source could not be written");
         return 0;
     }
