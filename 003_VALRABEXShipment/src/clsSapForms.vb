@@ -159,6 +159,16 @@ Public Class clsSapForms
                             oMatrix.Columns.Item("U_FreeQty").Editable = False
                             oMatrix.Columns.Item("U_CutQty").Editable = False
                         End If
+                    Case "651"
+                        ' The activity's plan number, work flow and project: the add-on's own
+                        ' fields, one under another below the remarks "53".
+                        Dim aFields As String() = {"txtProdId", "U_VALRABEX_PRDCODE", "txtWorkf", "U_VALRABEX_WORKF", "txtProy", "U_VALRABEX_PROYECT"}
+                        For i As Integer = 0 To 4 Step 2
+                            Dim oItem As SAPbouiCOM.Item = oForm.Items.Add(aFields(i), SAPbouiCOM.BoFormItemTypes.it_EDIT)
+                            oItem.Top = oForm.Items.Item("53").Top + 8 * (i + 2)
+                            oItem.Left = oForm.Items.Item("53").Left
+                            oItem.Specific.DataBind.SetBound(True, "OCLG", aFields(i + 1))
+                        Next
                 End Select
             Else
                 Select Case oForm.TypeEx

@@ -26,7 +26,11 @@ CREATE TABLE "OITT" ("Code" NVARCHAR(50) PRIMARY KEY, "TreeType" NVARCHAR(1) DEF
 CREATE TABLE "ITT1" ("Father" NVARCHAR(50), "ChildNum" INTEGER, "Code" NVARCHAR(50), "Quantity" DOUBLE,
     "Warehouse" NVARCHAR(8), PRIMARY KEY ("Father", "ChildNum"));
 CREATE TABLE "OCRD" ("CardCode" NVARCHAR(15) PRIMARY KEY, "CardName" NVARCHAR(100), "CardType" NVARCHAR(1) DEFAULT 'C',
-    "Currency" NVARCHAR(3), "ShipToDef" NVARCHAR(50), "validFor" NVARCHAR(1) DEFAULT 'Y', "frozenFor" NVARCHAR(1) DEFAULT 'N');
+    "Currency" NVARCHAR(3), "ShipToDef" NVARCHAR(50), "validFor" NVARCHAR(1) DEFAULT 'Y', "frozenFor" NVARCHAR(1) DEFAULT 'N',
+    "DocEntry" INTEGER UNIQUE);
+-- The client numbers each new partner.
+CREATE TRIGGER "OCRD_DocEntry" AFTER INSERT ON "OCRD" WHEN NEW."DocEntry" IS NULL BEGIN
+    UPDATE "OCRD" SET "DocEntry" = (SELECT COALESCE(MAX("DocEntry"), 0) + 1 FROM "OCRD") WHERE "CardCode" = NEW."CardCode"; END;
 CREATE TABLE "CRD1" ("CardCode" NVARCHAR(15), "Address" NVARCHAR(50), "AdresType" NVARCHAR(1), "Street" NVARCHAR(100),
     "City" NVARCHAR(100), "ZipCode" NVARCHAR(20), "Country" NVARCHAR(3), PRIMARY KEY ("CardCode", "Address", "AdresType"));
 CREATE TABLE "OCLG" ("ClgCode" INTEGER PRIMARY KEY, "Action" NVARCHAR(1), "CardCode" NVARCHAR(15), "Details" NVARCHAR(100), "Notes" NTEXT,

@@ -527,6 +527,7 @@ namespace SAPbouiCOM
         {
             if (f.TypeEx.StartsWith("UDT_")) return SaveUserTable(f);
             if (f.TypeEx == "992" && f.Mode == BoFormMode.fm_ADD_MODE) return AddLandedCost(f);
+            if (f.TypeEx == "651" && f.Mode == BoFormMode.fm_ADD_MODE) return AddActivity(f);
             switch (f.Mode)
             {
                 case BoFormMode.fm_ADD_MODE: return !f.IsUdoForm || AddRecord(f);
@@ -576,6 +577,17 @@ namespace SAPbouiCOM
             catch (Exception ex) { status.Show(ex.Message, BoStatusBarMessageType.smt_Error); return false; }
             status.Show("Operation completed successfully", BoStatusBarMessageType.smt_Success);
             f.SetModeQuiet(BoFormMode.fm_OK_MODE);
+            return true;
+        }
+
+        /// <summary>The activity form's Add: an activity (OCLG) of the form's values, numbered by the client.</summary>
+        bool AddActivity(FormClass f)
+        {
+            var v = RowValues(f.DS.DB.Find("OCLG"), 0, true, UdoOf(f));
+            v.Remove("ClgCode");
+            if (!Write(() => Insert("OCLG", v))) return false;
+            ((StatusBarClass)app.StatusBar).Show("Operation completed successfully", BoStatusBarMessageType.smt_Success);
+            ClearRecord(f, true);
             return true;
         }
 

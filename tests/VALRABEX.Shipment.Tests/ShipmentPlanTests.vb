@@ -166,6 +166,29 @@ Public Class ShipmentPlanTests
     End Sub
 
     <Fact>
+    Public Sub ANewActivityIsFilledFromThePlanAndListedOnceAdded()
+        Dim a = Company()
+        SavedPlanFromPurchaseOrder(a)
+        FindPlan(a, "1")
+        a.Session.ChooseFromList(Plan, "21_U_E", "", -1, "V100")
+        a.Session.Set(Plan, "btncombEA", "1")
+        Assert.Equal({"1", "V100", "Container No : 1 : "}, {a.Value("651", "txtProdId"), a.Value("651", "9"), a.Value("651", "53")})
+        a.Session.Press("651", "1")
+        Assert.Equal("1 V100", a.Scalar("SELECT ""U_VALRABEX_PRDCODE"" || ' ' || ""CardCode"" FROM ""OCLG"""))
+        a.Session.Set(Plan, "btncombEA", "2")
+        Assert.Equal("1", a.Value("VALRABEX_ACTLIST", "mtxAct"))
+    End Sub
+
+    <Fact>
+    Public Sub ChoosingABrokerTakesItWithoutError()
+        Dim a = Company()
+        a.Session.Menu(Plan)
+        a.Session.ChooseFromList(Plan, "21_U_E", "", -1, "V100")
+        Assert.Equal("V100", a.Value(Plan, "21_U_E"))
+        Assert.DoesNotContain(a.Shown, Function(s) s.Contains("Event_ChooseFromList"))
+    End Sub
+
+    <Fact>
     Public Sub AttachedFileIsCopiedToTheAttachmentsFolderOnSaveOnce()
         Dim a = Company()
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))

@@ -162,7 +162,7 @@ Module Module1
             ' Each event gets a new handler object, so instance fields do not carry over from one
             ' event to the next.
             Select Case pVal.FormTypeEx
-                Case "142", "139"
+                Case "142", "139", "651"
                     'clsSapForms
                     Dim oLang As clsSapForms
                     oLang = New clsSapForms
