@@ -704,8 +704,8 @@ Module GlobalFunctions
 
 
     ''' <summary>
-    ''' Writes to the event log first, then to the status bar unless pShowStatusBar is False.
-    ''' Returns False only when logging itself throws.
+    ''' Writes to the event log first, then to the status bar unless pShowStatusBar is False, then
+    ''' adds a row to @VALRABEX_LOG. Returns False only when logging itself throws.
     ''' </summary>
     Function Util_GenErrorLog(ByVal pWhere As String, Optional ByVal pEx As Exception = Nothing, Optional ByVal pType As String = Nothing, Optional ByVal pDesc As String = Nothing, Optional ByVal pShowStatusBar As Boolean = True) As Boolean
         Dim myMessage As String = ""
@@ -727,6 +727,25 @@ Module GlobalFunctions
             If pShowStatusBar = True Then
                 SAPbouiCOM.Framework.Application.SBO_Application.StatusBar.SetText(pWhere & ". " & Ftrans("exception") & If(pEx IsNot Nothing, pEx.Message, ""), SAPbouiCOM.BoMessageTime.bmt_Short, SAPbouiCOM.BoStatusBarMessageType.smt_Error)
             End If
+
+            ' A failure to write the log row is swallowed, so it never logs again.
+            Try
+                Dim uTableLog As SAPbobsCOM.UserTable = oCompany.UserTables.Item("VALRABEX_LOG")
+                Dim oRs As SAPbobsCOM.Recordset = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
+                oRs.DoQuery(String.Format(DbRes.GetString("Q1473"), "@VALRABEX_LOG"))
+                myTraceType = If(pType, "error")
+                myTraceDescrip = If(pDesc, If(pEx IsNot Nothing, pEx.Message, ""))
+                uTableLog.Code = oRs.Fields.Item(0).Value
+                uTableLog.Name = uTableLog.Code
+                uTableLog.UserFields.Fields.Item("U_Type").Value = myTraceType
+                uTableLog.UserFields.Fields.Item("U_Date").Value = Today
+                uTableLog.UserFields.Fields.Item("U_Description").Value = myTraceDescrip
+                uTableLog.UserFields.Fields.Item("U_Module").Value = pWhere
+                uTableLog.UserFields.Fields.Item("U_Stack").Value = If(pEx IsNot Nothing, pEx.StackTrace, "")
+                uTableLog.UserFields.Fields.Item("U_User").Value = oCompany.UserName
+                uTableLog.Add()
+            Catch
+            End Try
 
             Return True
 

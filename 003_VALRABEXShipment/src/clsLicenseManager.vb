@@ -165,6 +165,7 @@ Public Class clsLicenseManager
             End If
         Catch ex As Exception
             Util_GenErrorLog("CheckSelectedFile", ex, , , True)
+            Return False
         Finally
 
             oForm = Nothing

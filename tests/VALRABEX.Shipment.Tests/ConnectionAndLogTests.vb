@@ -58,6 +58,23 @@ Public Class ConnectionAndLogTests
         End Using
     End Sub
 
+    ''' <summary>An error met in a job (a refused SQL-setup save) shows in the log window.</summary>
+    <Fact>
+    Public Sub AnErrorOfAJobShowsInTheLog()
+        Dim a As New AddOn()
+        a.Execute("CREATE TRIGGER ""nosetup"" BEFORE UPDATE ON ""@VALRABEX_APRTEX_SETUP"" BEGIN SELECT RAISE(ABORT, 'setup refused'); END")
+        a.Session.Menu("VALRABEX_SQLSETUP")
+        a.Session.Set("VALRABEX_SQLSETUP", "txtuser", "shipuser")
+        a.Session.Press("VALRABEX_SQLSETUP", "1")
+        a.Session.Menu("VALRABEX_LOG")
+        Assert.Equal("1", a.Value("VALRABEX_LOG", "matlog"))
+        Assert.Equal("Error", a.Value("VALRABEX_LOG", "matlog", "type", 1))
+        Assert.Equal(Today.ToString("yyyyMMdd"), a.Value("VALRABEX_LOG", "matlog", "date", 1))
+        Assert.Contains("setup refused", a.Value("VALRABEX_LOG", "matlog", "desc", 1))
+        Assert.Equal("Shipment - SetSQLPassword", a.Value("VALRABEX_LOG", "matlog", "module", 1))
+        Assert.Equal("manager", a.Value("VALRABEX_LOG", "matlog", "user", 1))
+    End Sub
+
     Private Shared Function LogWithRows() As AddOn
         Dim a As New AddOn()
         a.Execute("INSERT INTO ""@VALRABEX_LOG"" (""Code"", ""Name"", ""DocEntry"", ""U_Type"", ""U_Date"", ""U_Description"", ""U_Module"", ""U_Stack"", ""U_User"") VALUES " &

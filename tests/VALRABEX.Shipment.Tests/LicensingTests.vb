@@ -63,6 +63,19 @@ Public Class LicensingTests
         Assert.Equal(0L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_APPTEXLIC"""))
     End Sub
 
+    ''' <summary>A file whose length field is not a number is refused: nothing is stored and no user licence is reset.</summary>
+    <Fact>
+    Public Sub ImportRefusesAFileWhoseLengthIsNoNumber()
+        Dim a As New AddOn()
+        a.Execute("INSERT INTO ""@VALRABEX_APPUSRLIC"" (""Code"", ""Name"", ""U_UsrCode"", ""U_Licensed"") VALUES ('1', '1', 'manager', 'A')")
+        a.Session.Menu("VALRABEX_LICFILEMANAGE")
+        a.Session.Set("VALRABEX_MANAGELICENSE", "txtFile", LicenceFile("nll.xml", Shipment("1.2.3", "1.2.3", "x", "")))
+        a.Session.Press("VALRABEX_MANAGELICENSE", "btnProc")
+        Assert.DoesNotContain("StatusBar (Success): Shipment - Process completed", a.Shown)
+        Assert.Equal(0L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_APPTEXLIC"""))
+        Assert.Equal("A", a.Scalar("SELECT ""U_Licensed"" FROM ""@VALRABEX_APPUSRLIC"""))
+    End Sub
+
     Private Shared Function UsersWithOneLicensed() As AddOn
         Dim a As New AddOn()
         a.Execute("INSERT INTO ""OUSR"" (""USERID"", ""USER_CODE"", ""U_NAME"") VALUES (2, 'u1', 'One'), (3, 'u2', 'Two')")

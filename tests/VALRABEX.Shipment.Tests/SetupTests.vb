@@ -145,6 +145,28 @@ Public Class SetupTests
         Assert.Equal("Y", a.Scalar("SELECT ""U_ApparelRep"" FROM ""@VALRABEX_CRSETUP"" WHERE ""Code"" = '1'"))
     End Sub
 
+    ''' <summary>Only the add-on's tables registered as objects are offered; a change on the plan's lines keeps every value.</summary>
+    <Fact>
+    Public Sub ChangeFieldTypeOffersOnlyObjectTablesAndKeepsTheLinesValues()
+        Dim a As New AddOn(licensed:=True)
+        a.Execute("INSERT INTO ""@VALRABEX_CNTM"" (""DocEntry"", ""DocNum"") VALUES (1, 1)")
+        a.Execute("INSERT INTO ""@VALRABEX_CNTM_LINE"" (""DocEntry"", ""LineId"", ""U_UserTxt1"") VALUES (1, 1, 'red'), (1, 2, 'blue')")
+        a.Session.Menu("VALRABEX_MAINT_DB")
+        a.Session.Press("VALRABEX_MAINT_DB", "btnUdf")
+        Dim tables As SAPbouiCOM.ComboBox = a.Session.Form("VALRABEX_CHANGETYPE").Items.Item("cmbTable").Specific
+        Dim offered As String() = tables.ValidValues.Cast(Of SAPbouiCOM.ValidValue).Select(Function(v) v.Value).ToArray()
+        Assert.Contains("@VALRABEX_CPKG", offered)
+        Assert.DoesNotContain("@VALRABEX_CNTM_PORT", offered)
+        Assert.DoesNotContain("@VALRABEX_LOG", offered)
+        a.Session.Set("VALRABEX_CHANGETYPE", "cmbTable", "@VALRABEX_CNTM_LINE")
+        a.Session.Set("VALRABEX_CHANGETYPE", "cmbUdf", a.Scalar("SELECT ""FieldID"" FROM ""CUFD"" WHERE ""TableID"" = '@VALRABEX_CNTM_LINE' AND ""AliasID"" = 'UserTxt1'").ToString())
+        a.Session.Set("VALRABEX_CHANGETYPE", "cmbType", "A")
+        a.Session.Set("VALRABEX_CHANGETYPE", "cmbSubTyp", "T")
+        a.Session.Press("VALRABEX_CHANGETYPE", "btnSave")
+        Assert.Equal("M", a.Scalar("SELECT ""TypeID"" FROM ""CUFD"" WHERE ""TableID"" = '@VALRABEX_CNTM_LINE' AND ""AliasID"" = 'UserTxt1'"))
+        Assert.Equal("red,blue", a.Scalar("SELECT GROUP_CONCAT(""U_UserTxt1"") FROM (SELECT ""U_UserTxt1"" FROM ""@VALRABEX_CNTM_LINE"" ORDER BY ""LineId"")"))
+    End Sub
+
     <Fact>
     Public Sub OdbcManagerCreatesTheDsnThroughTheInstaller()
         Dim ini As String = IO.Path.Combine(Environment.GetEnvironmentVariable("ODBCSYSINI"), "odbc.ini")
