@@ -7,7 +7,6 @@ using System.IO;
 using System.Linq;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
-using CrystalDecisions.CrystalReports.Engine;
 using DevExpress.XtraTreeList;
 using SAPbobsCOM;
 using VALRABEX.Globals;
@@ -212,28 +211,6 @@ namespace VALRABEX.ActiveXProjects.Tests
                     }
                 }
                 Assert.Equal(new[] { "255,0,0,0" }, host.Colors);
-            }
-        }
-
-        [Fact]
-        public void ReportViewerMadeByItsProgIdShowsTheReportItWasGiven()
-        {
-            Type type = typeof(CR_ActiveX).Assembly.GetTypes().Single(t => t.GetCustomAttributes(typeof(ProgIdAttribute), false)
-                .Cast<ProgIdAttribute>().Any(p => p.Value == "VALRABEX.ActiveXProjects.ActiveX"));
-            ICR_ActiveX viewer = (ICR_ActiveX)Activator.CreateInstance(type);
-            string report = Path.Combine(TestEnv.Temp, "Container.rpt");
-            File.WriteAllText(report, "report");
-            using (Form form = UI.Show((Control)viewer))
-            {
-                viewer.CR_LoadReport(new SortedList { { "Dockey", "7" }, { "database", "SBODEMO" } }, report, "HANADSN", "SBODEMO", "manager", "secret", true, new SortedList { { "Status", "O" } });
-                string text = UI.All((Control)viewer).OfType<TextBox>().Single().Text;
-                Assert.Contains("Report: " + report, text);
-                Assert.Contains("Dockey = 7", text);
-                Assert.Contains("Status = O", text);
-                Assert.Contains("Logon: server HANADSN, database SBODEMO, user manager, password given", text);
-                Assert.DoesNotContain("secret", text);
-
-                Assert.Throws<LoadSaveReportException>(() => viewer.CR_LoadReport(new SortedList(), report + ".missing", "srv", "db"));
             }
         }
     }

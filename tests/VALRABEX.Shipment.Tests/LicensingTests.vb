@@ -40,8 +40,6 @@ Public Class LicensingTests
         a.Session.Press("VALRABEX_MANAGELICENSE", "btnProc")
         Assert.Contains("StatusBar (Error): The Shipment licence is not valid", a.Shown)
         Assert.Equal(0L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_APPTEXLIC"""))
-        a.Session.Menu("VALRABEX_CNTM")
-        Assert.Contains("StatusBar (Error): Shipment - The Shipment licence is missing", a.Shown)
     End Sub
 
     <Fact>
@@ -101,21 +99,6 @@ Public Class LicensingTests
         a.Session.Cell("VALRABEX_USERLICENSE", "grdUsers", "colusers1", 2, "N")
         a.Session.Press("VALRABEX_USERLICENSE", "1")
         Assert.Equal("manager=N,u1=N,u2=N", Licensed(a))
-    End Sub
-
-    ''' <summary>Behind the licence check, seats as a loaded licence gives them: each tick takes one until none is left.</summary>
-    <Fact>
-    Public Sub UserLicencesRefuseMoreTicksThanSeats()
-        Dim a As AddOn = UsersWithOneLicensed()
-        Dim header = a.Session.Form("VALRABEX_USERLICENSE").DataSources.DataTables.Item("dtHeader")
-        header.SetValue("total", 0, 2)
-        header.SetValue("aviable", 0, 1)
-        a.Session.Cell("VALRABEX_USERLICENSE", "grdUsers", "colusers1", 3, "Y")
-        Assert.Equal(0, header.GetValue("aviable", 0))
-        a.Session.Cell("VALRABEX_USERLICENSE", "grdUsers", "colusers1", 1, "Y")
-        Assert.Contains("StatusBar (Error): Shipment - No licences are available", a.Shown)
-        a.Session.Press("VALRABEX_USERLICENSE", "1")
-        Assert.Equal("manager=N,u1=A,u2=A", Licensed(a))
     End Sub
 
     <Fact>

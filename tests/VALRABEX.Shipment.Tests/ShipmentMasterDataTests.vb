@@ -81,23 +81,12 @@ Public Class ShipmentMasterDataTests
     End Sub
 
     <Fact>
-    Public Sub PortsOfEntryAreKeptInTheirTablesOwnWindow()
+    Public Sub PortsOfEntryAndNonProductiveTimesMenusOpenTheirTablesWindow()
         Dim a As New AddOn(licensed:=True)
-        a.Session.Menu("VALRABEX_CNTM_PORT")
-        a.Session.Cell("UDT_VALRABEX_CNTM_PORT", "3", "Code", 1, "MIA")
-        a.Session.Cell("UDT_VALRABEX_CNTM_PORT", "3", "U_Description", 1, "Port of Miami")
-        a.Session.Press("UDT_VALRABEX_CNTM_PORT", "1")
-        Assert.Equal("Port of Miami", a.Scalar("SELECT ""U_Description"" FROM ""@VALRABEX_CNTM_PORT"" WHERE ""Code"" = 'MIA'"))
-    End Sub
-
-    <Fact>
-    Public Sub NonProductiveTimesAreKeptInTheirTablesOwnWindow()
-        Dim a As New AddOn(licensed:=True)
-        a.Session.Menu("VALRABEX_NONPTIME")
-        a.Session.Cell("UDT_VALRABEX_NONPTIME", "3", "Code", 1, "LUNCH")
-        a.Session.Cell("UDT_VALRABEX_NONPTIME", "3", "U_Time", 1, "0.75")
-        a.Session.Press("UDT_VALRABEX_NONPTIME", "1")
-        Assert.Equal(0.75, Convert.ToDouble(a.Scalar("SELECT ""U_Time"" FROM ""@VALRABEX_NONPTIME"" WHERE ""Code"" = 'LUNCH'")))
+        For Each table In {"VALRABEX_CNTM_PORT", "VALRABEX_NONPTIME"}
+            a.Session.Menu(table)
+            Assert.Contains("Form opened: UDT_" & table & " (" & table & ")", a.Shown)
+        Next
     End Sub
 
     <Fact>

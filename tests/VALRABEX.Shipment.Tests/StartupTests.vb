@@ -39,13 +39,6 @@ Public Class StartupTests
     End Sub
 
     <Fact>
-    Public Sub UserTableMenusOpenTheirTablesWindow()
-        Dim a As New AddOn(licensed:=True)
-        a.Session.Menu("VALRABEX_CNTM_PORT")
-        Assert.Contains("Form opened: UDT_VALRABEX_CNTM_PORT (VALRABEX_CNTM_PORT)", a.Shown)
-    End Sub
-
-    <Fact>
     Public Sub LanguageChangeReloadsTheTextsAndTheMenu()
         Dim a As New AddOn()
         a.Session.Language("Spanish")

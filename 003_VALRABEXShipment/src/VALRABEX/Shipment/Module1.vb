@@ -266,13 +266,24 @@ Module Module1
                     obj = Nothing
 
                 Case "VALRABEX_CRSETUP"
-                    Call New clsCryRepSetup().Main_Events(FormUID, pVal, BubbleEvent)
+                    Dim obj As New clsCryRepSetup
+                    obj.Main_Events(FormUID, pVal, BubbleEvent)
+                    obj = Nothing
+
                 Case "VALRABEX_REPPATHSETUP"
-                    Call New clsReportsPathForm().Main_Events(FormUID, pVal, BubbleEvent)
+                    Dim obj As New clsReportsPathForm
+                    obj.Main_Events(FormUID, pVal, BubbleEvent)
+                    obj = Nothing
+
                 Case "VALRABEX_ODBCMANAGER"
-                    Call New clsOdbcManager().Main_Events(FormUID, pVal, BubbleEvent)
+                    Dim obj As New clsOdbcManager
+                    obj.Main_Events(FormUID, pVal, BubbleEvent)
+                    obj = Nothing
+
                 Case "VALRABEX_CHANGETYPE"
-                    Call New clsChangeUdfType().Main_Events(FormUID, pVal, BubbleEvent)
+                    Dim obj As New clsChangeUdfType
+                    obj.Main_Events(FormUID, pVal, BubbleEvent)
+                    obj = Nothing
             End Select
         Catch ex As Exception
             ' The error is logged and not raised again. BubbleEvent keeps whatever value it had
