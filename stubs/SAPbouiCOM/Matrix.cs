@@ -142,7 +142,7 @@ namespace SAPbouiCOM
         {
             CheckRow(RowNumber);
             if (!Select) { Selection.Remove(RowNumber); return; }
-            if (!MultiSelect) Selection.Clear();
+            if (!MultiSelect || SelectionMode == BoMatrixSelect.ms_Single) Selection.Clear();
             if (!Selection.Contains(RowNumber)) Selection.Add(RowNumber);
         }
 

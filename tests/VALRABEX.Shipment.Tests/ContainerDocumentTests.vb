@@ -38,6 +38,41 @@ Public Class ContainerDocumentTests
         Assert.Equal("6 0 0", Text(a, "SELECT CAST(""OpenQty"" AS INTEGER) FROM ""RDR1"" ORDER BY ""DocEntry"", ""LineNum""").Replace(",", " "))
     End Sub
 
+    ''' <summary>Plan 1 with containers 1 and 2 (the plan's last line in 2), the slip open on them.</summary>
+    Private Shared Function SlipOnTwoContainers(ByVal objType As String) As AddOn
+        Dim a As New AddOn(licensed:=True)
+        ContainerTests.Plan(a, objType)
+        ContainerTests.Container(a, objType)
+        a.Execute("INSERT INTO ""@VALRABEX_CNTM_OCPK"" (""DocEntry"", ""LineId"", ""U_CntnerNum"", ""U_CntnerTyp"", ""U_WeightUnit"", ""U_Status"") VALUES (1, 2, 2, '20FT', 3, 'P')")
+        a.Execute("UPDATE ""@VALRABEX_CNTM_CPK1"" SET ""U_CntnerNum"" = 2 WHERE ""LineId"" = (SELECT MAX(""LineId"") FROM ""@VALRABEX_CNTM_CPK1"")")
+        ContainerTests.OpenSlip(a)
+        Return a
+    End Function
+
+    Private Shared Sub ChooseOnSecond(ByVal a As AddOn, ByVal menuUid As String)
+        a.Session.RightClick("VALRABEX_CNTSLP", "4", 2, "#")
+        a.Session.Menu(menuUid)
+    End Sub
+
+    <Fact>
+    Public Sub DeliveryNotesAndCostsAreOfTheRightClickedContainer()
+        Dim a = SlipOnTwoContainers("17")
+        a.Execute("INSERT INTO ""@VALRABEX_LANDEDBYCNTM"" (""Code"", ""Name"", ""U_LandedCode"", ""U_OhType"", ""U_CostSum"", ""U_InCustCalc"", ""U_CntmNum"", ""U_ShipNum"") VALUES ('1', '1', 'FR', 'Q', 300, 'N', 1, 1), ('2', '2', 'FR', 'W', 120, 'N', 2, 1)")
+        ChooseOnSecond(a, "ContainerDeliveryNote")
+        Assert.Equal("C2 2 A1 6", Text(a, "SELECT ""CardCode"", D.""U_VALRABEX_CNTNO"", ""ItemCode"", CAST(""Quantity"" AS INTEGER) FROM ""ODLN"" D JOIN ""DLN1"" USING (""DocEntry"")"))
+
+        ChooseOnSecond(a, "ShowLandedCostByContainer")
+        Assert.Equal("120", a.Value(a.Session.Form("VALRABEX.Shipment.frmLandedByContainer").UniqueID, "Item_0", "cost", 0))
+    End Sub
+
+    <Fact>
+    Public Sub GoodsReceiptAndItsLandedCostAreOfTheRightClickedContainer()
+        Dim a = SlipOnTwoContainers("22")
+        ChooseOnSecond(a, "ContainerGoodsReceiptPO")
+        Assert.Equal("2 A2 4", Text(a, "SELECT D.""U_VALRABEX_CNTNO"", ""ItemCode"", CAST(""Quantity"" AS INTEGER) FROM ""OPDN"" D JOIN ""PDN1"" USING (""DocEntry"")"))
+        Assert.Equal("20 1 0 300", Text(a, "SELECT ""BaseType"", ""BaseEntry"", ""OrigLine"", CAST(""Expenses"" AS INTEGER) FROM ""IPF1"""))
+    End Sub
+
     <Fact>
     Public Sub DeliveryNoteTheDataApiRefusesIsRolledBackAndStopsTheRest()
         Dim a = SlipOnContainer()
