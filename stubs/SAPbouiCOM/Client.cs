@@ -40,6 +40,7 @@ namespace SAPbouiCOM
             var data = (MenusClass)root.AddEx(new MenuCreationParamsClass { UniqueID = "1280", String = "Data", Type = BoMenuType.mt_POPUP }).SubMenus;
             foreach (var m in new[] { ("1281", "Find"), ("1282", "Add"), ("1283", "Remove"), ("1284", "Cancel"), ("1286", "Close"), ("1288", "Next Record"), ("1289", "Previous Record"), ("1290", "First Record"), ("1291", "Last Record"), ("1292", "Add Row"), ("1293", "Delete Row") })
                 data.AddEx(new MenuCreationParamsClass { UniqueID = m.Item1, String = m.Item2 });
+            root.AddEx(new MenuCreationParamsClass { UniqueID = "1300", String = "Window Layout" });  // nothing to redo: the stand-in keeps no window layout
             root.AddEx(new MenuCreationParamsClass { UniqueID = "51200", String = "User-Defined Windows", Type = BoMenuType.mt_POPUP });
         }
 

@@ -147,6 +147,15 @@ Public Class ContainerTests
     End Sub
 
     <Fact>
+    Public Sub PackingListOpensWithoutAnError()
+        Dim a As New AddOn(licensed:=True)
+        Plan(a)
+        OpenPacking(a)
+        Assert.Equal("A1", a.Value("VALRABEX_PACK", "9", "ItemCode", 1))
+        Assert.DoesNotContain(a.Shown, Function(s) s.StartsWith("StatusBar (Error): Shipment - LoadData."))
+    End Sub
+
+    <Fact>
     Public Sub PackingListRefusesMoreThanTheLineHoldsAndNoLabelWithoutACompanyPrefix()
         Dim a As New AddOn(licensed:=True)
         Plan(a)
