@@ -606,8 +606,7 @@ Public Class clsWizardPackingSlip
     ''' <summary>
     ''' Writes tables 9 and 10 into the package data sources of the open container form and saves
     ''' it. The container form must be open: Forms.Item runs before the Try, so a missing form
-    ''' raises to the caller. The Finally resets the shared oForm, so a caller must fetch the form
-    ''' again before using it.
+    ''' raises to the caller.
     ''' </summary>
     Public Sub CopyPackageToBase()
 
@@ -772,7 +771,6 @@ Public Class clsWizardPackingSlip
 
             ds09 = Nothing
             ds10 = Nothing
-            oForm = Nothing
 
         End Try
 

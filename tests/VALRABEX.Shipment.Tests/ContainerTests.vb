@@ -202,6 +202,24 @@ Public Class ContainerTests
         Assert.Equal("1 A1 5,2 A1 5,3 A2 4", String.Join(",", a.Rows("SELECT ""U_PackageNum"" || ' ' || ""U_ItemCode"" || ' ' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_PKG1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
         Assert.Equal("Box", a.Scalar("SELECT ""U_PackageTyp"" FROM ""@VALRABEX_CNTM_OPKG"" WHERE ""U_PackageNum"" = 1"))
     End Sub
+
+    <Fact>
+    Public Sub PackingWizardFinishesWithoutAnError()
+        Dim a As New AddOn(licensed:=True)
+        Plan(a)
+        Container(a)
+        a.Session.Menu("VALRABEX_CNTM")
+        a.Session.Menu("1290")
+        a.Session.RightClick("VALRABEX_CNTM", "grdCntnr", 0)
+        a.Session.Menu("PackingWizard")
+        a.Session.Cell("VALRABEX_PACKCWIZ", "grid1", "Select", 4, "Y")
+        a.Session.Press("VALRABEX_PACKCWIZ", "btn_next")
+        a.Session.ChooseFromList("VALRABEX_PACKCWIZ", "8", "PackageType", 4, "1")
+        a.Session.Press("VALRABEX_PACKCWIZ", "btnFinish")
+        Assert.Equal(1L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_CNTM_OPKG"""))
+        Assert.DoesNotContain(a.Shown, Function(s) s.StartsWith("StatusBar (Error): Shipment - Event_ItemPressed."))
+    End Sub
+
     <Fact>
     Public Sub WithSplitOrdersThePartLoadedLineIsSplitAndTheRestJoinsThePlan()
         Dim a As New AddOn(licensed:=True)
