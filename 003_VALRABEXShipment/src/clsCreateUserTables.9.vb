@@ -66,7 +66,7 @@ Partial Public Class clsCreateUserTables
                 .Description = "Length"
                 ' Length, Width, Height and Volume share one type and subtype. Volume is
                 ' stored as its own field, not computed from the other three.
-                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
+                .Type = SAPbobsCOM.BoFieldTypes.db_Float
                 .SubType = SAPbobsCOM.BoFldSubTypes.st_Measurement
             End With
             oCommon.AddUDF(oUDF, sTable)
@@ -77,7 +77,7 @@ Partial Public Class clsCreateUserTables
                 .TableName = "@VALRABEX_CPKG"
                 .Name = "Width"
                 .Description = "Width"
-                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
+                .Type = SAPbobsCOM.BoFieldTypes.db_Float
                 .SubType = SAPbobsCOM.BoFldSubTypes.st_Measurement
             End With
             oCommon.AddUDF(oUDF, sTable)
@@ -88,7 +88,7 @@ Partial Public Class clsCreateUserTables
                 .TableName = "@VALRABEX_CPKG"
                 .Name = "Height"
                 .Description = "Height"
-                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
+                .Type = SAPbobsCOM.BoFieldTypes.db_Float
                 .SubType = SAPbobsCOM.BoFldSubTypes.st_Measurement
             End With
             oCommon.AddUDF(oUDF, sTable)
@@ -99,7 +99,7 @@ Partial Public Class clsCreateUserTables
                 .TableName = "@VALRABEX_CPKG"
                 .Name = "Volume"
                 .Description = "Volume"
-                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
+                .Type = SAPbobsCOM.BoFieldTypes.db_Float
                 .SubType = SAPbobsCOM.BoFldSubTypes.st_Measurement
             End With
             oCommon.AddUDF(oUDF, sTable)

@@ -48,6 +48,21 @@ Public Class ShipmentMasterDataTests
     End Sub
 
     <Fact>
+    Public Sub ContainerTypeKeepsDecimalDimensions()
+        Dim a As New AddOn(licensed:=True)
+        a.Session.Menu("VALRABEX_CPKG")
+        a.Session.Cell("VALRABEX_CPKG", "mtx1", "Code", 1, "C20")
+        a.Session.Cell("VALRABEX_CPKG", "mtx1", "Name", 1, "20 ft")
+        a.Session.Cell("VALRABEX_CPKG", "mtx1", "Length", 1, "6")
+        a.Session.Cell("VALRABEX_CPKG", "mtx1", "Width", 1, "2.5")
+        a.Session.Cell("VALRABEX_CPKG", "mtx1", "Height", 1, "2")
+        a.Session.Press("VALRABEX_CPKG", "1")
+
+        Dim r = a.Rows("SELECT ""U_Width"", ""U_Volume"" FROM ""@VALRABEX_CPKG""").Rows
+        Assert.Equal({2.5, 30.0}, {Convert.ToDouble(r(0)(0)), Convert.ToDouble(r(0)(1))})
+    End Sub
+
+    <Fact>
     Public Sub ContainerTypeWithoutNameOrWithAQuoteIsNotSaved()
         Dim a As New AddOn(licensed:=True)
         a.Session.Menu("VALRABEX_CPKG")
