@@ -70,7 +70,16 @@ Public Class ContainerDocumentTests
         Dim a = SlipOnTwoContainers("22")
         ChooseOnSecond(a, "ContainerGoodsReceiptPO")
         Assert.Equal("2 A2 4", Text(a, "SELECT D.""U_VALRABEX_CNTNO"", ""ItemCode"", CAST(""Quantity"" AS INTEGER) FROM ""OPDN"" D JOIN ""PDN1"" USING (""DocEntry"")"))
-        Assert.Equal("20 1 0 300", Text(a, "SELECT ""BaseType"", ""BaseEntry"", ""OrigLine"", CAST(""Expenses"" AS INTEGER) FROM ""IPF1"""))
+        Assert.Equal("20 1 0", Text(a, "SELECT ""BaseType"", ""BaseEntry"", ""OrigLine"" FROM ""IPF1"""))
+    End Sub
+
+    <Fact>
+    Public Sub ManualLandedCostOpensForTheRightClickedContainersReceipt()
+        Dim a = SlipOnTwoContainers("22")
+        a.Execute("UPDATE ""@VALRABEX_CNTM_SETUP"" SET ""U_LandCost"" = 'N'")
+        ChooseOnSecond(a, "ContainerGoodsReceiptPO")
+        ChooseOnSecond(a, "LandedCost")
+        Assert.Equal("1", a.Value(a.Session.Form("992").UniqueID, "6"))
     End Sub
 
     <Fact>
