@@ -370,43 +370,31 @@ Partial Public Class clsCreateUserTables
     ''' report file; each parameter's name, description, fixed flag and source table and field.
     ''' </summary>
     Private Sub ReportingServiceSetup()
-        Dim uDef As UserFieldsMD
-
         Try
-            If CreateTable("VALRABEX_REPSERV", "Valrabex Reporting Service", SAPbobsCOM.BoUTBTableType.bott_MasterData) = False Then
-                Exit Sub
+            If CreateTable("VALRABEX_REPSERV", "Valrabex Reporting Service", SAPbobsCOM.BoUTBTableType.bott_MasterData) Then
+                AddAlphaFields("@VALRABEX_REPSERV", {"Report", "Report", "254"}, {"FormUID", "FormUID", "254"}, {"Service", "Service", "1"}, {"Active", "Active", "1"}, {"Type", "Report Type", "1"}, {"CrstPath", "Crystal Report Path", "254"})
             End If
-            For Each f As String() In {New String() {"Report", "Report", "254"}, New String() {"FormUID", "FormUID", "254"}, New String() {"Service", "Service", "1"}, New String() {"Active", "Active", "1"}, New String() {"Type", "Report Type", "1"}, New String() {"CrstPath", "Crystal Report Path", "254"}}
-                uDef = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
-                With uDef
-                    .TableName = "@VALRABEX_REPSERV"
-                    .Name = f(0)
-                    .Description = f(1)
-                    .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
-                    .Size = CInt(f(2))
-                End With
-                Call oCommon.AddUDF(uDef, "ReportingServiceSetup")
-            Next
-
-            If CreateTable("VALRABEX_REPSERVPAR", "Valrabex Rep. Service Params", SAPbobsCOM.BoUTBTableType.bott_MasterDataLines) = False Then
-                Exit Sub
+            If CreateTable("VALRABEX_REPSERVPAR", "Valrabex Rep. Service Params", SAPbobsCOM.BoUTBTableType.bott_MasterDataLines) Then
+                AddAlphaFields("@VALRABEX_REPSERVPAR", {"ParName", "Parameter Name", "254"}, {"ParDesc", "Parameter Description", "254"}, {"Fixed", "Fixed", "1"}, {"FromDS", "From Data Source", "254"}, {"FromDF", "From Data Field", "254"})
             End If
-            For Each f As String() In {New String() {"ParName", "Parameter Name", "254"}, New String() {"ParDesc", "Parameter Description", "254"}, New String() {"Fixed", "Fixed", "1"}, New String() {"FromDS", "From Data Source", "254"}, New String() {"FromDF", "From Data Field", "254"}}
-                uDef = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
-                With uDef
-                    .TableName = "@VALRABEX_REPSERVPAR"
-                    .Name = f(0)
-                    .Description = f(1)
-                    .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
-                    .Size = CInt(f(2))
-                End With
-                Call oCommon.AddUDF(uDef, "ReportingServiceSetup")
-            Next
         Catch ex As Exception
             Util_GenErrorLog("ReportingServiceSetup", ex, Nothing, Nothing, True)
-        Finally
-            uDef = Nothing
         End Try
+    End Sub
+
+    ''' <summary>Adds text fields to a user table, each given as name, description and size.</summary>
+    Private Sub AddAlphaFields(ByVal pTable As String, ByVal ParamArray pFields As String()())
+        For Each f As String() In pFields
+            Dim uDef As UserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
+            With uDef
+                .TableName = pTable
+                .Name = f(0)
+                .Description = f(1)
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
+                .Size = CInt(f(2))
+            End With
+            Call oCommon.AddUDF(uDef, "ReportingServiceSetup")
+        Next
     End Sub
 
     ''' <summary>
