@@ -16,7 +16,7 @@
 //   resize <form> <width> <height>          resize a form
 //   activate <form> / close <form>          bring a form to the front / close it
 //   answer <n>                              answer the next message box with button n
-//   file [<path>]                           answer the next file dialog with this path (none: cancel it)
+//   file [<path>]                           answer the next file or folder dialog with this path (none: cancel it)
 //   lang <language>                         change the client's language (e.g. Spanish); its menu is reloaded
 //   show <form>                             print the form: mode, items, values, matrix rows
 //   echo <text>                             print a line
@@ -213,9 +213,10 @@ namespace SAPbouiCOM
         public void Answer(int button) => Client.Answers.Enqueue(button);
 
         /// <summary>
-        /// Answers the next file dialog the add-on opens (a WinForms dialog on a thread of its own,
-        /// so it needs a display): types the path as the file name and accepts it, or cancels the
-        /// dialog when the path is empty. Gives up when no dialog opens within a minute.
+        /// Answers the next file or folder dialog the add-on opens (a WinForms dialog on a thread of
+        /// its own, so it needs a display): types the path as the file name (a folder dialog: selects
+        /// the folder) and accepts it, or cancels the dialog when the path is empty. Gives up when no
+        /// dialog opens within a minute.
         /// </summary>
         public void FileDialog(string path)
         {
@@ -231,7 +232,10 @@ namespace SAPbouiCOM
                     {
                         app.Print("File dialog -> " + (path == "" ? "Cancel" : path));
                         if (path == "") { dialog.DialogResult = System.Windows.Forms.DialogResult.Cancel; dialog.Close(); return; }
-                        dialog.Controls.OfType<System.Windows.Forms.ComboBox>().First(c => c.GetType() == typeof(System.Windows.Forms.ComboBox) && c.DropDownStyle == System.Windows.Forms.ComboBoxStyle.DropDown).Text = path;
+                        // Mono's folder dialog has a folder tree, which holds the dialog whose folder OK returns.
+                        var tree = dialog.Controls.OfType<System.Windows.Forms.TreeView>().FirstOrDefault();
+                        if (tree != null) ((System.Windows.Forms.FolderBrowserDialog)tree.GetType().GetField("parentDialog", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(tree)).SelectedPath = path;
+                        else dialog.Controls.OfType<System.Windows.Forms.ComboBox>().First(c => c.GetType() == typeof(System.Windows.Forms.ComboBox) && c.DropDownStyle == System.Windows.Forms.ComboBoxStyle.DropDown).Text = path;
                         ((System.Windows.Forms.Button)dialog.AcceptButton).PerformClick();
                     }));
                     return;

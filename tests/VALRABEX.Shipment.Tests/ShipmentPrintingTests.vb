@@ -39,6 +39,22 @@ Public Class ShipmentPrintingTests
     End Sub
 
     <Fact>
+    Public Sub TheReportsFolderChosenInTheSetupIsWherePrintingLooks()
+        Dim a = Company()
+        Dim chosen As String = Path.Combine(reports, "chosen")
+        Directory.CreateDirectory(chosen)
+        File.WriteAllText(Path.Combine(chosen, "Shipment_container.rpt"), "")
+        a.Session.Menu("VALRABEX_ATSETUP")
+        a.Session.FileDialog(chosen)
+        a.Session.Press("VALRABEX_SETUP", "btncryrep")
+        Assert.Equal(chosen, a.Value("VALRABEX_SETUP", "txtcryrep"))
+        a.Session.Press("VALRABEX_SETUP", "1")
+        Assert.Equal(chosen, a.Scalar("SELECT ""U_PhCryRep"" FROM ""@VALRABEX_APRTEX_SETUP"" WHERE ""Code"" = '1'"))
+        PrintShipment(a)
+        Assert.Contains("Report: " & chosen & "\Shipment_container.rpt", a.Value("VALRABEX_CRPRINT", "WrapPrint"))
+    End Sub
+
+    <Fact>
     Public Sub SeveralReportsAreChosenFromAndTheChooserReleasesTheClientWhenItCloses()
         Dim a = Company()
         a.Execute("INSERT INTO ""@VALRABEX_CRSETUP"" (""Code"", ""Name"", ""U_Report"", ""U_FormUID"", ""U_Active"", ""U_ApparelRep"", ""U_IDMnuCtxt"") " &
