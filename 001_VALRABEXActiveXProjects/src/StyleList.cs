@@ -137,7 +137,7 @@ namespace VALRABEX.ActiveXProjects
                         }
                         catch
                         {
-                            path = a_app_path + "\\no_image_available.jpg";
+                            path = Path.Combine(a_app_path, "no_image_available.jpg");
                             imgImage.ImageLocation = path;
                             imgImage.Load();
                             imgImage.Image.Tag = a_ds_models.Tables["Models"].Rows[total]["model"];
@@ -145,7 +145,7 @@ namespace VALRABEX.ActiveXProjects
                     }
                     else
                     {
-                        path = a_app_path + "\\no_image_available.jpg";
+                        path = Path.Combine(a_app_path, "no_image_available.jpg");
                         imgImage.ImageLocation = path;
                         imgImage.Load();
                         imgImage.Image.Tag = a_ds_models.Tables["Models"].Rows[total]["model"];

@@ -150,10 +150,12 @@ namespace VALRABEX.ActiveXProjects.Tests
                 row["image_path"] = Path.Combine(TestEnv.Example, row["image_path"].ToString());
             StyleList control = new StyleList();
             IStyleList list = control;
+            using (UI.OnForm("MessageBox", f => f.Close()))
             using (Form form = UI.Show(control))
             {
                 list.p_Width = 800;
                 list.p_Height = 500;
+                list.p_app_path = TestEnv.Example;   // its placeholder stands for M004's missing picture
                 list.runctrlStyleList(ds, 1);
                 Assert.True(UI.Pump(() => UI.All(control).OfType<PictureBox>().Count() == 4));
 
