@@ -7,6 +7,7 @@ using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
 using SAPbobsCOM;
+using VALRABEX.ActiveXProjects.Controls;
 using VALRABEX.Globals;
 
 namespace VALRABEX.ActiveXProjects
@@ -46,6 +47,7 @@ namespace VALRABEX.ActiveXProjects
         private Button btnPickColor;
         private Panel pnlColor;
         private Timer tmrRead;
+        private ctrlProgress progress;
 
         public Form1()
         {
@@ -65,9 +67,11 @@ namespace VALRABEX.ActiveXProjects
         private void Form1_Load(object sender, EventArgs e)
         {
             string folder = Environment.CurrentDirectory;
+            progress.ctrlPgb.Maximum = 5;
 
             flow.LoadAllDataModel(mConn, BoDataServerTypes.dst_HANADB, User, 1, "", "N");
             treeView.SetTreeView(mConn, BoDataServerTypes.dst_HANADB, User);
+            progress.ctrlPgb.Value++;
 
             // Balance, CriticalPathOverview and StyleList are driven through their COM interfaces.
             IBalance iBalance = balance;
@@ -77,10 +81,12 @@ namespace VALRABEX.ActiveXProjects
             iBalance.p_idlang = 1;
             iBalance.p_fwith = balance.Width;
             iBalance.ctrlBalanceLoad();
+            progress.ctrlPgb.Value++;
 
             DataSet dsCriticalPath = new DataSet();
             dsCriticalPath.ReadXml(Path.Combine(folder, "cpo.xml"));
             ((ICriticalPathOverview)criticalPath).runctrlCPO(dsCriticalPath, 1);
+            progress.ctrlPgb.Value++;
 
             DataSet dsStyles = new DataSet();
             dsStyles.ReadXml(Path.Combine(folder, "styles.xml"));
@@ -89,8 +95,10 @@ namespace VALRABEX.ActiveXProjects
             iStyleList.p_Height = styleList.Height;
             iStyleList.p_app_path = folder;
             iStyleList.runctrlStyleList(dsStyles, 1);
+            progress.ctrlPgb.Value++;
 
             dragDrop.SetImagePath(Path.Combine(folder, "pictures"));
+            progress.ctrlPgb.Value++;
         }
 
         /// <summary>The host reads the outputs that the COM controls only expose as properties.</summary>
@@ -189,6 +197,7 @@ namespace VALRABEX.ActiveXProjects
             this.btnPickColor = new Button();
             this.pnlColor = new Panel();
             this.tmrRead = new Timer();
+            this.progress = new ctrlProgress { Dock = DockStyle.Bottom };
 
             TabPage pgStyles = new TabPage("Styles");
             this.treeView.Dock = DockStyle.Left;
@@ -246,7 +255,7 @@ namespace VALRABEX.ActiveXProjects
             this.tmrRead.Enabled = true;
 
             this.ClientSize = new Size(1200, 700);
-            this.Controls.Add(this.tabs);
+            this.Controls.AddRange(new Control[] { this.tabs, this.progress });
             this.Name = "Form1";
             this.Text = "VALRABEX ActiveX controls";
             this.Load += new EventHandler(this.Form1_Load);
