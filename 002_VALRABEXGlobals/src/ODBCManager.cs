@@ -45,7 +45,7 @@ namespace VALRABEX.Globals
                (IntPtr parent, int request, string driver, char[] attributes);
 
         [DllImport("ODBCCP32.dll")]
-        private static extern int SQLGetPrivateProfileString(string lpszSection, string lpszEntry, string lpszDefault, String RetBuffer, int cbRetBuffer, string lpszFilename);
+        private static extern int SQLGetPrivateProfileString(string lpszSection, string lpszEntry, string lpszDefault, StringBuilder RetBuffer, int cbRetBuffer, string lpszFilename);
 
         /// <summary>
         /// Wide-character form; with CharSet.Unicode each char in the buffer holds one UTF-16 unit.
@@ -124,7 +124,7 @@ namespace VALRABEX.Globals
         public static int CheckForDSN(string strDSNName)
         {
             int check;
-            string trashcan = "";
+            StringBuilder trashcan = new StringBuilder(200);
             check = (int)ODBCManager.SQLGetPrivateProfileString("ODBC Data Sources", strDSNName, "", trashcan, 200, "odbc.ini");
             return check;
         }

@@ -63,7 +63,9 @@ BOOL ConfigDSN(void *parent, WORD request, LPCSTR driver, LPCSTR attributes)
         SQLPostInstallerError(ODBC_ERROR_INVALID_REQUEST_TYPE, "Request not supported");
         return 0;
     }
-    if (request == ODBC_ADD_DSN && !SQLWriteDSNToIni(dsn, driver)) {
+    /* As the ODBC installer does, the new data source is also listed under [ODBC Data Sources]:
+       unixODBC's SQLWriteDSNToIni writes only its own section. */
+    if (request == ODBC_ADD_DSN && !(SQLWriteDSNToIni(dsn, driver) && SQLWritePrivateProfileString("ODBC Data Sources", dsn, driver, "odbc.ini"))) {
         SQLPostInstallerError(ODBC_ERROR_REQUEST_FAILED, "The data source could not be written");
         return 0;
     }

@@ -28,6 +28,7 @@ namespace VALRABEX.ActiveXProjects.Tests
         {
             Directory.CreateDirectory(Path.Combine(Temp, "odbc"));
             File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "odbc", "odbcinst.ini"), Path.Combine(Temp, "odbc", "odbcinst.ini"), true);
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "odbc", "odbc.ini"), Path.Combine(Temp, "odbc", "odbc.ini"), true);
             Environment.SetEnvironmentVariable("ODBCSYSINI", Path.Combine(Temp, "odbc"));
             Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" + Path.Combine(Temp, "eventlog"));
             Conn = "Driver={B1CRHPROXY};DATABASE=" + Path.Combine(Temp, "company.db");

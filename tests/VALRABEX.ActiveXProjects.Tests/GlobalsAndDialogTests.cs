@@ -33,6 +33,15 @@ namespace VALRABEX.ActiveXProjects.Tests
             Assert.Equal(new[] { "B1CRHPROXY", "B1CRHPROXY32" }, drivers.Where(d => d != ""));
         }
 
+        [Fact]
+        public void OdbcManagerFindsTheDsnItCreatedAndNoOther()
+        {
+            Assert.Equal("", ODBCManager.CreateDSN("AXTESTS", "localhost", "Reports", "B1CRHPROXY", "SBODEMO"));
+
+            Assert.True(ODBCManager.CheckForDSN("AXTESTS") > 0);
+            Assert.Equal(0, ODBCManager.CheckForDSN("OTHER"));
+        }
+
         private class Counter : Observer
         {
             public readonly List<string> Calls;
