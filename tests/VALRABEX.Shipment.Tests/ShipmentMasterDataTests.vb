@@ -31,7 +31,7 @@ Public Class ShipmentMasterDataTests
         a.Session.Cell("VALRABEX_CPKG", "mtx1", "Code", 1, "C20")
         a.Session.Cell("VALRABEX_CPKG", "mtx1", "Name", 1, "20 ft")
         a.Session.Cell("VALRABEX_CPKG", "mtx1", "Length", 1, "6")
-        a.Session.Cell("VALRABEX_CPKG", "mtx1", "Width", 1, "2")
+        a.Session.Cell("VALRABEX_CPKG", "mtx1", "Width", 1, "2.5")
         a.Session.Cell("VALRABEX_CPKG", "mtx1", "Height", 1, "3")
         a.Session.Cell("VALRABEX_CPKG", "mtx1", "PGroup", 1, "100")
         a.Session.Cell("VALRABEX_CPKG", "mtx1", "Quantity", 1, "500")
@@ -39,27 +39,13 @@ Public Class ShipmentMasterDataTests
         a.Session.Cell("VALRABEX_CPKG", "mtx1", "Name", 1, "Twenty ft")
         a.Session.Press("VALRABEX_CPKG", "1")
 
-        Dim r = a.Rows("SELECT ""Name"", ""U_Volume"", ""U_PGroup"", ""U_Quantity"" FROM ""@VALRABEX_CPKG""").Rows
+        Dim r = a.Rows("SELECT ""Name"", ""U_Volume"", ""U_PGroup"", ""U_Quantity"", ""U_Width"" FROM ""@VALRABEX_CPKG""").Rows
         Assert.Equal(1, r.Count)
         Assert.Equal("Twenty ft", r(0)(0))
-        Assert.Equal(36.0, Convert.ToDouble(r(0)(1)))
+        ' Decimal dimensions are kept: 6 x 2.5 x 3.
+        Assert.Equal({45.0, 2.5}, {Convert.ToDouble(r(0)(1)), Convert.ToDouble(r(0)(4))})
         Assert.Equal("100", r(0)(2))
         Assert.Equal(500.0, Convert.ToDouble(r(0)(3)))
-    End Sub
-
-    <Fact>
-    Public Sub ContainerTypeKeepsDecimalDimensions()
-        Dim a As New AddOn(licensed:=True)
-        a.Session.Menu("VALRABEX_CPKG")
-        a.Session.Cell("VALRABEX_CPKG", "mtx1", "Code", 1, "C20")
-        a.Session.Cell("VALRABEX_CPKG", "mtx1", "Name", 1, "20 ft")
-        a.Session.Cell("VALRABEX_CPKG", "mtx1", "Length", 1, "6")
-        a.Session.Cell("VALRABEX_CPKG", "mtx1", "Width", 1, "2.5")
-        a.Session.Cell("VALRABEX_CPKG", "mtx1", "Height", 1, "2")
-        a.Session.Press("VALRABEX_CPKG", "1")
-
-        Dim r = a.Rows("SELECT ""U_Width"", ""U_Volume"" FROM ""@VALRABEX_CPKG""").Rows
-        Assert.Equal({2.5, 30.0}, {Convert.ToDouble(r(0)(0)), Convert.ToDouble(r(0)(1))})
     End Sub
 
     <Fact>
