@@ -219,7 +219,7 @@ namespace VALRABEX.ActiveXProjects
                             qty_rec = Convert.ToInt32(sdr["CmpltQty"]);
                             qty_rej = Convert.ToInt32(sdr["RjctQty"]);
                             qty_planned = Convert.ToInt32(sdr["PlannedQty"]);
-                            adv_p = (qty_rec + qty_rej) * 100 / qty_planned;
+                            adv_p = qty_planned == 0 ? 0 : (qty_rec + qty_rej) * 100.0 / qty_planned;
                             MyRow["advance_percent"] = adv_p;
                             ds_Models.Tables["Models"].Rows.Add(MyRow);
                         }
@@ -604,7 +604,7 @@ namespace VALRABEX.ActiveXProjects
                             qty_rec = Convert.ToInt32(sdr["CmpltQty"]);
                             qty_rej = Convert.ToInt32(sdr["RjctQty"]);
                             qty_planned = Convert.ToInt32(sdr["PlannedQty"]);
-                            adv_p = (qty_rec + qty_rej) * 100 / qty_planned;
+                            adv_p = qty_planned == 0 ? 0 : (qty_rec + qty_rej) * 100.0 / qty_planned;
                             MyRow["advance_percent"] = adv_p;
                             ds_Models.Tables["Models"].Rows.Add(MyRow);
                         }

@@ -105,6 +105,31 @@ namespace VALRABEX.ActiveXProjects.Tests
                 Assert.Equal(Color.Yellow, colour("20 - 15 - 1"));
                 Assert.Equal(Color.Red, colour("10 - 0 - 0"));
             }
+
+            // A cut ticket whose work orders plan nothing shows 0 % instead of ending the load.
+            using (System.Data.Odbc.OdbcConnection cn = new System.Data.Odbc.OdbcConnection(conn))
+            {
+                cn.Open();
+                new System.Data.Odbc.OdbcCommand("INSERT INTO OWOR VALUES (6, 'M002-M-BLU', 0, 0, 0, '2')", cn).ExecuteNonQuery();
+            }
+            // A second control made within the same second repeats the first one's channel name, and says so in a message box.
+            using (UI.OnForm("MessageBox", f => f.Close()))
+            {
+                Balance unplanned = new Balance();
+                IBalance unplannedBalance = unplanned;
+                using (Form form = UI.Show(unplanned))
+                {
+                    unplannedBalance.p_connectionstring = conn;
+                    unplannedBalance.p_connectiontype = "H";
+                    unplannedBalance.p_cuttic = 2;
+                    unplannedBalance.p_fwith = 1000;
+                    unplannedBalance.p_idlang = 2;
+                    unplannedBalance.ctrlBalanceLoad();
+                    Control grid = unplanned.Controls[0];
+                    Assert.True(UI.Pump(() => grid.Visible, 3000));
+                    Assert.Contains(UI.All(grid), c => c.Text.StartsWith("Estilo: M002 - Linen shirt") && c.Text.EndsWith("Avance %: 0"));
+                }
+            }
         }
 
         [Fact]
