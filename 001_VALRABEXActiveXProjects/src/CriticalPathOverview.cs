@@ -23,6 +23,7 @@ namespace VALRABEX.ActiveXProjects
         private string a_dataCellAct;
         private string a_dataCellSO;
         private string a_query;
+        private bool a_errorShown;
        
        #endregion
 
@@ -122,6 +123,8 @@ namespace VALRABEX.ActiveXProjects
                 if (e.Column.Name != "model" && e.Column.Name != "image" && e.Column.Name != "sales" && e.Node[e.Column.Name] != null)
                 {
                     arrPhase = dataPhase(e.Node[e.Column.Name].ToString());
+                    if (arrPhase.Length < 16)
+                        return;
                     close = arrPhase[11].ToString();
                     fecha = arrPhase[14].ToString();
                     fechaAct = arrPhase[15].ToString();
@@ -163,9 +166,13 @@ namespace VALRABEX.ActiveXProjects
             }
             catch (Exception ex)
             {
-                // Any exception here, such as a date string that cannot be converted, opens a
-                // message box. This handler runs for every painted cell.
-                System.Windows.Forms.MessageBox.Show(ex.Message);
+                // Only the first exception here, such as a date string that cannot be converted,
+                // opens a message box, because this handler runs for every painted cell.
+                if (!a_errorShown)
+                {
+                    a_errorShown = true;
+                    System.Windows.Forms.MessageBox.Show(ex.Message);
+                }
             }
         }
         #endregion
@@ -229,6 +236,7 @@ namespace VALRABEX.ActiveXProjects
             utiDataAccess objCPO = new utiDataAccess();
 
             objCPO.p_dataSetCPO = ds;
+            a_errorShown = false;
 
             languageCtrol(language);
 
