@@ -129,7 +129,10 @@ namespace VALRABEX.ActiveXProjects
                             // placeholder image under p_app_path. If the placeholder also fails,
                             // the exception leaves the loop and the remaining rows get no cards.
                             fs = new FileStream(path, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite);
-                            imgImage.Image = Image.FromStream(fs);
+                            using (Image loaded = Image.FromStream(fs))
+                            {
+                                imgImage.Image = new Bitmap(loaded);
+                            }
                             // The click handler reads the model code back from this Tag, so every
                             // branch has to set it.
                             imgImage.Image.Tag = a_ds_models.Tables["Models"].Rows[total]["model"];

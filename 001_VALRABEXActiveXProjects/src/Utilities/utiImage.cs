@@ -68,7 +68,10 @@ namespace VALRABEX.ActiveXProjects.Utilities
                     if (File.Exists(sPathArchivo))
                     {
                         fs = new FileStream(sPathArchivo, FileMode.Open, FileAccess.Read, FileShare.ReadWrite);
-                        ImagenResult = System.Drawing.Image.FromStream(fs);
+                        using (Image loaded = System.Drawing.Image.FromStream(fs))
+                        {
+                            ImagenResult = new Bitmap(loaded);
+                        }
                     }
                 }
             }
