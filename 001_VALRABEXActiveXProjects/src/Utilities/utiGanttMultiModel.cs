@@ -55,6 +55,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
                         {
                             phase = new Entities.entPhase();
                             phase = proj.pListEntPhase[k];
+                            if (phase.pCrPathStartTime.Trim() == "" || phase.pCrPathEndTime.Trim() == "") continue;
                             DateTime startTime = Convert.ToDateTime(phase.pCrPathStartTime);
                             // compareDays keeps the earliest start and the latest end seen so far,
                             // using the fields as running minimum and maximum, so these
@@ -100,6 +101,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
                             {
                                 phase = new Entities.entPhase();
                                 phase = proj.pListEntPhase[k];
+                                if (phase.pCrPathStartTime.Trim() == "" || phase.pCrPathEndTime.Trim() == "") continue;
                                 DateTime startTime = Convert.ToDateTime(phase.pCrPathStartTime);
                                 a_dTimeDesde = compareDays(startTime, "start");
                                 DateTime endTime = Convert.ToDateTime(phase.pCrPathEndTime);
@@ -155,6 +157,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
                 row = a_dataTable.NewRow();
                 startTime = new DateTime();
                 endTime = new DateTime();
+                if (phase.pCrPathStartTime.Trim() == "" || phase.pCrPathEndTime.Trim() == "") { a_dataTable.Rows.Add(row); continue; }
                 startTime = Convert.ToDateTime(phase.pCrPathStartTime);
                 endTime = Convert.ToDateTime(phase.pCrPathEndTime);
                 TimeSpan ts = endTime - startTime;
