@@ -87,7 +87,7 @@ namespace VALRABEX.ActiveXProjects
 
                 nb.MaxBufferPoolSize = 50000000;
                 nb.MaxBufferSize = 50000000;
-                nb.MaxReceivedMessageSize = 500000;
+                nb.MaxReceivedMessageSize = 50000000;
                 // A five-day receive timeout keeps the idle duplex session open between picks.
                 nb.ReceiveTimeout = TimeSpan.FromDays(5);
 
