@@ -394,7 +394,7 @@ namespace VALRABEX.ActiveXProjects
                 NetNamedPipeBinding binding = new NetNamedPipeBinding();
                 binding.MaxBufferPoolSize = 50000000;
                 binding.MaxBufferSize = 50000000;
-                binding.MaxReceivedMessageSize = 500000;
+                binding.MaxReceivedMessageSize = 50000000;
                 // The five-day receive timeout keeps an idle duplex session open while the control
                 // stays loaded.
                 binding.ReceiveTimeout = new TimeSpan(5, 0, 0, 0);
