@@ -1,5 +1,5 @@
 ''' <summary>
-''' Documents and landed costs from containers (issue 10): delivery notes, goods receipts with
+''' Documents and landed costs from containers: delivery notes, goods receipts with
 ''' their landed cost, and the landed cost per container, each from a container of a shipment
 ''' plan (the data of ContainerTests).
 ''' </summary>

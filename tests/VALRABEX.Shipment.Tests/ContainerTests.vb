@@ -1,5 +1,5 @@
 ''' <summary>
-''' Containers and packing (issue 9): the container slip, the container wizard, the packing list,
+''' Containers and packing: the container slip, the container wizard, the packing list,
 ''' the packing wizard and UCC-128 labels, each from a shipment plan opened on its form.
 ''' </summary>
 Public Class ContainerTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The shipment master data (issue 7): the setup record, the container types, the user tables'
+''' The shipment master data: the setup record, the container types, the user tables'
 ''' own windows and the hooks on the client's sales and purchase order forms.
 ''' </summary>
 Public Class ShipmentMasterDataTests

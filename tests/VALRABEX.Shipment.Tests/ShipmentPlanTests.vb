@@ -1,5 +1,5 @@
 ''' <summary>
-''' The shipment plan (issue 8): plan VALRABEX_CNTM with its lines copied from sales and purchase
+''' The shipment plan: plan VALRABEX_CNTM with its lines copied from sales and purchase
 ''' orders, activities, landed cost, close/cancel/remove, and the shipment list.
 ''' </summary>
 Public Class ShipmentPlanTests

@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Printing a shipment (issue 11): the plan's right-click PrintContainer finds the shipment's
+''' Printing a shipment: the plan's right-click PrintContainer finds the shipment's
 ''' report in the report setup and opens it in the viewer on VALRABEX_CRPRINT. The viewer stand-in
 ''' shows the report asked for, its parameters and its logon.
 ''' </summary>
