@@ -183,14 +183,14 @@ namespace VALRABEX.ActiveXProjects
             Label pLabel;
             // Extra labels stack 20 px apart below lblProjectInfo at x = 6. With its designer Top
             // of 99 they land at 119, 139, 159 and so on.
-            int C = this.lblProjectInfo.Top + 20;
-            int G = 6;
-            int L = 0;
+            int labelTop = this.lblProjectInfo.Top + 20;
+            int labelLeft = 6;
+            int labelCount = 0;
             
            
            foreach(TreeProperty  property in this.mPropService.GetVisibleProperties(pUser))
             {
-                L++;
+                labelCount++;
                 pLabel = new Label();
                 pLabel.AutoSize = true;
                 // Each label is keyed by its property code through Name and starts with empty
@@ -203,11 +203,11 @@ namespace VALRABEX.ActiveXProjects
                 // labels.
                 pLabel.Font = new Font("Tahoma", pLabel.Font.Size);
                 pLabel.ForeColor = Color.FromArgb(38,38,38);
-                pLabel.Location = new System.Drawing.Point(G, C);
+                pLabel.Location = new System.Drawing.Point(labelLeft, labelTop);
                 // panel1 grows and shrinks with its content, so the card gets taller with every
                 // visible property.
                 this.panel1.Controls.Add(pLabel);
-                C = C + 20;
+                labelTop = labelTop + 20;
             }
             
         }
