@@ -703,13 +703,13 @@ namespace VALRABEX.ActiveXProjects.Design
             complexTypeNewDataSet.Particle = xmlSchemaChoiceNewDataSet;
 
             // Se crea elemento hijo de <choice>, en este caso el elemento Table.
-            XmlSchemaElement ElementRepresentante = new XmlSchemaElement();
-            ElementRepresentante.Name = "Table";
-            xmlSchemaChoiceNewDataSet.Items.Add(ElementRepresentante);
+            XmlSchemaElement xmlSchemaElementTable = new XmlSchemaElement();
+            xmlSchemaElementTable.Name = "Table";
+            xmlSchemaChoiceNewDataSet.Items.Add(xmlSchemaElementTable);
 
             // Se crea el tipo complejo para el elemento hijo.
             XmlSchemaComplexType xmlSchemaComplexTypeTable = new XmlSchemaComplexType();
-            ElementRepresentante.SchemaType = xmlSchemaComplexTypeTable;
+            xmlSchemaElementTable.SchemaType = xmlSchemaComplexTypeTable;
 
             XmlSchemaSequence xmlSchemaSequenceTable = new XmlSchemaSequence();
             xmlSchemaComplexTypeTable.Particle = xmlSchemaSequenceTable;
@@ -731,11 +731,11 @@ namespace VALRABEX.ActiveXProjects.Design
 
 
             //<xs:element name="image" type="xs:base64Binary" minOccurs="0" />
-            XmlSchemaElement xmlSchemaElementGrado = new XmlSchemaElement();
-            xmlSchemaElementGrado.Name = "image";
-            xmlSchemaElementGrado.MinOccurs = 0;
-            xmlSchemaElementGrado.SchemaTypeName = new XmlQualifiedName("base64Binary", "http://www.w3.org/2001/XMLSchema");
-            xmlSchemaSequenceTable.Items.Add(xmlSchemaElementGrado);
+            XmlSchemaElement xmlSchemaElementImage = new XmlSchemaElement();
+            xmlSchemaElementImage.Name = "image";
+            xmlSchemaElementImage.MinOccurs = 0;
+            xmlSchemaElementImage.SchemaTypeName = new XmlQualifiedName("base64Binary", "http://www.w3.org/2001/XMLSchema");
+            xmlSchemaSequenceTable.Items.Add(xmlSchemaElementImage);
 
             // add unique child
             // <xs:unique name="Constraint1">
