@@ -80,11 +80,11 @@ namespace VALRABEX.ActiveXProjects
             Microsoft.Win32.RegistryKey regSubKey = regKey.CreateSubKey("Control");
             regSubKey.Close();
 
-            Microsoft.Win32.RegistryKey ctrl = regKey.OpenSubKey("InprocServer32", true);
+            Microsoft.Win32.RegistryKey inprocServer32 = regKey.OpenSubKey("InprocServer32", true);
             // CodeBase lets COM load the assembly from its file location when it is not in the
             // GAC.
-            ctrl.SetValue("CodeBase", Assembly.GetExecutingAssembly().CodeBase);
-            ctrl.Close();
+            inprocServer32.SetValue("CodeBase", Assembly.GetExecutingAssembly().CodeBase);
+            inprocServer32.Close();
 
 
             regKey.Close();
@@ -100,7 +100,7 @@ namespace VALRABEX.ActiveXProjects
             //  if this key doesn't exist.
             regKey.DeleteSubKey("Control", false);
 
-            Microsoft.Win32.RegistryKey SubKey = regKey.OpenSubKey("InprocServer32", true);
+            Microsoft.Win32.RegistryKey inprocServer32 = regKey.OpenSubKey("InprocServer32", true);
             //Don't need to see whether this key exists.  DeleteSubKey doesn't throw an exception
             //  if this key doesn't exist.
             regKey.DeleteSubKey("CodeBase", false);
