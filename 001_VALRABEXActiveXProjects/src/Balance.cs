@@ -301,16 +301,16 @@ namespace VALRABEX.ActiveXProjects
                     {
                         tblp_balance.ColumnStyles.Add(new ColumnStyle(SizeType.Absolute, 200));
                         
-                        TextBox o1 = new TextBox();
-                        o1.Name = "txtOper" + Convert.ToString(m);
-                        o1.Text = Convert.ToString(ds_Operations.Tables["Operations"].Rows[m]["OperCode"] +" - "+ ds_Operations.Tables["Operations"].Rows[m]["OperDesc"].ToString().ToUpper());
-                        o1.Font = new System.Drawing.Font("Tahoma", 7, System.Drawing.FontStyle.Regular);
-                        o1.Width = 200; o1.Height = 21;
-                        o1.Margin = new Padding(0);
-                        o1.TextAlign = HorizontalAlignment.Center;
-                        o1.BackColor = System.Drawing.Color.FromArgb(234, 241, 246);
-                        o1.Anchor = AnchorStyles.None;
-                        tblp_balance.Controls.Add(o1, m + 2, 0);
+                        TextBox txtOper = new TextBox();
+                        txtOper.Name = "txtOper" + Convert.ToString(m);
+                        txtOper.Text = Convert.ToString(ds_Operations.Tables["Operations"].Rows[m]["OperCode"] +" - "+ ds_Operations.Tables["Operations"].Rows[m]["OperDesc"].ToString().ToUpper());
+                        txtOper.Font = new System.Drawing.Font("Tahoma", 7, System.Drawing.FontStyle.Regular);
+                        txtOper.Width = 200; txtOper.Height = 21;
+                        txtOper.Margin = new Padding(0);
+                        txtOper.TextAlign = HorizontalAlignment.Center;
+                        txtOper.BackColor = System.Drawing.Color.FromArgb(234, 241, 246);
+                        txtOper.Anchor = AnchorStyles.None;
+                        tblp_balance.Controls.Add(txtOper, m + 2, 0);
                     }
 
                     for (r = 0; !(r > ds_Models.Tables["Models"].Rows.Count - 1); r++)
@@ -686,16 +686,16 @@ namespace VALRABEX.ActiveXProjects
                     {
                         tblp_balance.ColumnStyles.Add(new ColumnStyle(SizeType.Absolute, 200));
 
-                        TextBox o1 = new TextBox();
-                        o1.Name = "txtOper" + Convert.ToString(m);
-                        o1.Text = Convert.ToString(ds_Operations.Tables["Operations"].Rows[m]["OperCode"] + " - " + ds_Operations.Tables["Operations"].Rows[m]["OperDesc"].ToString().ToUpper());
-                        o1.Font = new System.Drawing.Font("Tahoma", 7, System.Drawing.FontStyle.Regular);
-                        o1.Width = 200; o1.Height = 21;
-                        o1.Margin = new Padding(0);
-                        o1.TextAlign = HorizontalAlignment.Center;
-                        o1.BackColor = System.Drawing.Color.FromArgb(234, 241, 246);
-                        o1.Anchor = AnchorStyles.None;
-                        tblp_balance.Controls.Add(o1, m + 2, 0);
+                        TextBox txtOper = new TextBox();
+                        txtOper.Name = "txtOper" + Convert.ToString(m);
+                        txtOper.Text = Convert.ToString(ds_Operations.Tables["Operations"].Rows[m]["OperCode"] + " - " + ds_Operations.Tables["Operations"].Rows[m]["OperDesc"].ToString().ToUpper());
+                        txtOper.Font = new System.Drawing.Font("Tahoma", 7, System.Drawing.FontStyle.Regular);
+                        txtOper.Width = 200; txtOper.Height = 21;
+                        txtOper.Margin = new Padding(0);
+                        txtOper.TextAlign = HorizontalAlignment.Center;
+                        txtOper.BackColor = System.Drawing.Color.FromArgb(234, 241, 246);
+                        txtOper.Anchor = AnchorStyles.None;
+                        tblp_balance.Controls.Add(txtOper, m + 2, 0);
                     }
 
                     for (r = 0; !(r > ds_Models.Tables["Models"].Rows.Count - 1); r++)
