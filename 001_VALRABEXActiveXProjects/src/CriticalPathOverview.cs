@@ -184,7 +184,7 @@ namespace VALRABEX.ActiveXProjects
         {
             // BeginInvoke queues InitializeCtrol on the control's UI thread, so this returns
             // before any table is built. It needs the control's window handle to exist already.
-            this.BeginInvoke((Delegate)(new InitCtrl(InitializeCtrol)), new object[] { ds, language });
+            this.BeginInvoke(new InitCtrl(InitializeCtrol), new object[] { ds, language });
         }
 
         /// <summary>

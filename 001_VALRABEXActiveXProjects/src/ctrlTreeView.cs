@@ -80,7 +80,7 @@ namespace VALRABEX.ActiveXProjects
                 mBinding.ReceiveTimeout = TimeSpan.FromDays(5);
                 // The pipe name has the ReadData suffix appended, and the host must listen on
                 // exactly the same name.
-                pipeFactory = new DuplexChannelFactory<IAXTreeViewService>(mInstanceContext, (System.ServiceModel.Channels.Binding)mBinding, new EndpointAddress("net.pipe://localhost/ctrlTreeViewCon" + reader.ReadData()));
+                pipeFactory = new DuplexChannelFactory<IAXTreeViewService>(mInstanceContext, mBinding, new EndpointAddress("net.pipe://localhost/ctrlTreeViewCon" + reader.ReadData()));
                 pipeProxy = pipeFactory.CreateChannel();
                 pipeProxy.SetCallBack();
             }

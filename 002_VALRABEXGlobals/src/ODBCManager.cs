@@ -102,7 +102,7 @@ namespace VALRABEX.Globals
                     int pcchMsgMax = 0;
                     // Index 1 asks for the first queued installer error. Its text goes into the
                     // 512-char builder.
-                    ODBCManager.SQLInstallerError((Int32)1, ref pirc, lpszMsg, lpszMsg.Capacity, ref pcchMsgMax);
+                    ODBCManager.SQLInstallerError(1, ref pirc, lpszMsg, lpszMsg.Capacity, ref pcchMsgMax);
                     returnvalue = "DSN creation failed- " + lpszMsg;
                 }
                 return returnvalue;
@@ -125,7 +125,7 @@ namespace VALRABEX.Globals
         {
             int check;
             StringBuilder trashcan = new StringBuilder(200);
-            check = (int)ODBCManager.SQLGetPrivateProfileString("ODBC Data Sources", strDSNName, "", trashcan, 200, "odbc.ini");
+            check = ODBCManager.SQLGetPrivateProfileString("ODBC Data Sources", strDSNName, "", trashcan, 200, "odbc.ini");
             return check;
         }
 

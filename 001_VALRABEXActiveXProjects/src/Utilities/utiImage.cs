@@ -191,7 +191,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
             intNewHeight = Convert.ToInt32(dblScale * intHeight);
             Size ThumbnailSize = new Size(intNewWidth, intNewHeight);
             bit = new Bitmap(returnImage, ThumbnailSize);
-            returnImage = (Image)bit;
+            returnImage = bit;
             return returnImage;
 
         }
