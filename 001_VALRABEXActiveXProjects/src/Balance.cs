@@ -206,7 +206,6 @@ namespace VALRABEX.ActiveXProjects
                         DataRow MyRow;
                         while (sdr.Read())
                         {
-                            MyRow = null;
                             MyRow = ds_Models.Tables["Models"].NewRow();
                             MyRow["model"] = sdr["U_VALRABEX_MOD"];
                             MyRow["model_desc"] = sdr["U_ModDesc"];
@@ -250,7 +249,6 @@ namespace VALRABEX.ActiveXProjects
                         DataRow MyRow;
                         while (sdr.Read())
                         {
-                            MyRow = null;
                             MyRow = ds_Operations.Tables["Operations"].NewRow();
                             MyRow["OperCode"] = sdr["U_ItemCode"];
                             MyRow["OperDesc"] = sdr["U_ItemName"];
@@ -591,7 +589,6 @@ namespace VALRABEX.ActiveXProjects
                         DataRow MyRow;
                         while (sdr.Read())
                         {
-                            MyRow = null;
                             MyRow = ds_Models.Tables["Models"].NewRow();
                             MyRow["model"] = sdr["U_VALRABEX_MOD"];
                             MyRow["model_desc"] = sdr["U_ModDesc"];
@@ -635,7 +632,6 @@ namespace VALRABEX.ActiveXProjects
                         DataRow MyRow;
                         while (sdr.Read())
                         {
-                            MyRow = null;
                             MyRow = ds_Operations.Tables["Operations"].NewRow();
                             MyRow["OperCode"] = sdr["U_ItemCode"];
                             MyRow["OperDesc"] = sdr["U_ItemName"];

@@ -284,7 +284,6 @@ namespace VALRABEX.ActiveXProjects
               tree.Click += new System.EventHandler(this.treeList1_Click);
               tree.NodeCellStyle += new DevExpress.XtraTreeList.GetCustomNodeCellStyleEventHandler(this.treeList1_NodeCellStyle);
               tree.Visible = true;
-               result = new DataSet();
                // Only the first table of the returned DataSet is bound.
                result = controller.designXMLcpo(filters[i], ref tree, ref repositoryItemPictureEdit1, ref repositoryItemMemoEdit1);
                tree.DataSource = result.Tables[0].DefaultView;

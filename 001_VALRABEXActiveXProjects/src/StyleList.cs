@@ -211,8 +211,7 @@ namespace VALRABEX.ActiveXProjects
         {
             try
             {
-                PictureBox getPikImage = new PictureBox();
-                getPikImage = (PictureBox)sender;
+                PictureBox getPikImage = (PictureBox)sender;
                 getPikImage.BorderStyle = BorderStyle.FixedSingle;
                 this.a_sel_model = getPikImage.Image.Tag.ToString();
                 this.l_sel_style.Text = this.a_sel_model;

@@ -519,7 +519,6 @@ namespace VALRABEX.ActiveXProjects.Design
                 entPhase oEntPhase = null;
                 for (int i = 0; i < oCPO.pListEntPhase.Count; i++)
                 {
-                    oEntPhase = new entPhase();
                     oEntPhase = oCPO.pListEntPhase[i];
                     // Agregamos datos al nuevo Nodo.
                     XmlNode phaseNode = doc.CreateElement(oEntPhase.pPhase.Trim());

@@ -417,7 +417,6 @@ namespace VALRABEX.ActiveXProjects.Utilities
 
                             }
 
-                            l_entProyect = new entProject();
                             // Looks the project up again by code, so a phase from a later row is
                             // added to the project stored for that code, not to the discarded one.
                             l_entProyect = (entProject)l_tableProyect[row["proyCode"].ToString().Trim()];
@@ -584,12 +583,10 @@ namespace VALRABEX.ActiveXProjects.Utilities
                                 l_tablePhase.Add(row["activity"].ToString().Trim(), l_entPhase);
                             }
 
-                            l_entPhase = new entPhase();
                             // Fetches the stored phase, so the Contains check below compares
                             // against the instance that is actually in the list.
                             l_entPhase = (entPhase)l_tablePhase[row["activity"].ToString().Trim()];
 
-                            l_entProyect = new entProject();
                             l_entProyect = (entProject)l_tableProyect[row["proyect"].ToString().Trim()];
                             if (l_entProyect != null)
                             {
@@ -601,7 +598,6 @@ namespace VALRABEX.ActiveXProjects.Utilities
                                     l_entProyect.pListEntPhase = l_listPhase;
                             }
 
-                            l_entModel = new entModel();
                             l_entModel = (entModel)l_tableEntModel[row["model"].ToString().Trim()];
                             if (l_entModel != null)
                             {
@@ -609,7 +605,6 @@ namespace VALRABEX.ActiveXProjects.Utilities
                                     l_entModel.pListEntProject = l_listProyect;
                             }
 
-                            l_entProductType = new entProductType();
                             l_entProductType = (entProductType)l_tableProductType[row["product"].ToString().Trim()];
                             if (l_entProductType != null)
                             {
@@ -617,7 +612,6 @@ namespace VALRABEX.ActiveXProjects.Utilities
                                     l_entProductType.pListEntModel = l_listEntModel;
                             }
 
-                            l_entSubCollection = new entSubCollection();
                             l_entSubCollection = (entSubCollection)l_tableSubCollection[row["sub-collection"].ToString().Trim()];
                             if (l_entSubCollection != null)
                             {
@@ -625,7 +619,6 @@ namespace VALRABEX.ActiveXProjects.Utilities
                                     l_entSubCollection.pListEntProductType = l_listProductType;
                             }
 
-                            l_entCollection = new entCollection();
                             l_entCollection = (entCollection)l_tableCollection[row["collection"].ToString().Trim()];
                             if (l_entCollection != null)
                             {

@@ -37,23 +37,19 @@ namespace VALRABEX.ActiveXProjects.Utilities
             Entities.entModel model = null;
             Entities.entProject proj = null;
             Entities.entPhase phase = null;
-            List<Entities.entModel> lstModel = new List<Entities.entModel>();
-            lstModel = udat.p_listaModel;
+            List<Entities.entModel> lstModel = udat.p_listaModel;
 
             for (int i = 0; i < (lstModel.Count); i++)
             {
-                model = new Entities.entModel();
                 model = lstModel[i];
                 if (arrStrModel.Contains(model.pCodeModel))
                 {
                     for (int j = 0; j < (model.pListEntProject.Count); j++)
                     {
-                        proj = new Entities.entProject();
                         proj = model.pListEntProject[j];
 
                         for (int k = 0; k < (proj.pListEntPhase.Count); k++)
                         {
-                            phase = new Entities.entPhase();
                             phase = proj.pListEntPhase[k];
                             if (phase.pCrPathStartTime.Trim() == "" || phase.pCrPathEndTime.Trim() == "") continue;
                             DateTime startTime = Convert.ToDateTime(phase.pCrPathStartTime);
@@ -73,7 +69,6 @@ namespace VALRABEX.ActiveXProjects.Utilities
 
             for (int i = 0; i < (lstModel.Count); i++)
             {
-                model = new Entities.entModel();
                 model = lstModel[i];
                 if (arrStrModel.Contains(model.pCodeModel))
                 {
@@ -86,7 +81,6 @@ namespace VALRABEX.ActiveXProjects.Utilities
                         // project's own phases and not the model-wide span.
                         a_dTimeDesde = new DateTime();
                         a_dTimeHasta = new DateTime();
-                        proj = new Entities.entProject();
                         proj = model.pListEntProject[j];
                         if (arrStrProject.Contains(proj.pCodeProject))
                         {
@@ -99,7 +93,6 @@ namespace VALRABEX.ActiveXProjects.Utilities
                         {
                             for (int k = 0; k < (proj.pListEntPhase.Count); k++)
                             {
-                                phase = new Entities.entPhase();
                                 phase = proj.pListEntPhase[k];
                                 if (phase.pCrPathStartTime.Trim() == "" || phase.pCrPathEndTime.Trim() == "") continue;
                                 DateTime startTime = Convert.ToDateTime(phase.pCrPathStartTime);

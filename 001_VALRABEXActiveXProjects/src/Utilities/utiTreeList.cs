@@ -19,8 +19,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
             Bitmap ibitnoImg = global::VALRABEX.ActiveXProjects.Properties.Resources.nothing;
             utiImage uimg = new utiImage();
             utiDataAccess udat = new utiDataAccess();
-            List<entSeason> lstSeason = new List<entSeason>();
-            lstSeason = udat.filterDataTaskManager();
+            List<entSeason> lstSeason = udat.filterDataTaskManager();
             try
             {
                 string strSeason, strCollection, strSubCollection, strPType, strPQtyPType, strPQtyActual, strModel, strImageModel, strProject, strPhase, strSapActivityCode, strAssignedTo, strStartTime, strEndTime, strClosed;
@@ -98,8 +97,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
             Bitmap ibitNoZoom = global::VALRABEX.ActiveXProjects.Properties.Resources.noZoom;
             Bitmap ibitnoImg = global::VALRABEX.ActiveXProjects.Properties.Resources.nothing;
             utiDataAccess udat = new utiDataAccess();
-            List<entModel> lstModel = new List<entModel>();
-            lstModel = udat.filterModel();
+            List<entModel> lstModel = udat.filterModel();
 
             try
             {
@@ -116,7 +114,6 @@ namespace VALRABEX.ActiveXProjects.Utilities
                     {
                         if (project.pCodeProject.Trim() != "")
                         {
-                            projectNode = null;
                             projectNode = treeList1.AppendNode(new object[] { "", "", ibitnoImg, "", project.pCodeProject, "", "", "", "" }, modelNode);
                             foreach (entPhase phase in project.pListEntPhase)
                             {
