@@ -72,8 +72,7 @@ namespace VALRABEX.ActiveXProjects
             // set command.Transaction themselves while BeginTrans is active.
             command.Connection = cn;
             // The connection stays busy until the returned reader is closed by the caller.
-            OdbcDataReader dr = command.ExecuteReader();
-            return dr;
+            return command.ExecuteReader();
         }
 
         /// <summary>
@@ -84,8 +83,7 @@ namespace VALRABEX.ActiveXProjects
         public object ExecuteCommandSC(OdbcCommand command)
         {
             command.Connection = cn;
-            object obj = command.ExecuteScalar();
-            return obj;
+            return command.ExecuteScalar();
         }
 
         /// <summary>

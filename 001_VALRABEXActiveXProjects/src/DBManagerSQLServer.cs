@@ -76,8 +76,7 @@ namespace VALRABEX.ActiveXProjects
             command.Connection = cn;
             // The caller owns the reader and must close it before running another command on this
             // connection.
-            SqlDataReader dr = command.ExecuteReader();
-            return dr;
+            return command.ExecuteReader();
         }
 
         /// <summary>
@@ -102,8 +101,7 @@ namespace VALRABEX.ActiveXProjects
             command.Connection = cn;
             // ExecuteScalar returns null when there are no rows and DBNull when the first cell is
             // NULL.
-            object obj = command.ExecuteScalar();
-            return obj;
+            return command.ExecuteScalar();
         }
 
         /// <summary>

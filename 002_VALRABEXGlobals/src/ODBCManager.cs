@@ -123,10 +123,8 @@ namespace VALRABEX.Globals
         /// </summary>
         public static int CheckForDSN(string strDSNName)
         {
-            int check;
             StringBuilder trashcan = new StringBuilder(200);
-            check = ODBCManager.SQLGetPrivateProfileString("ODBC Data Sources", strDSNName, "", trashcan, 200, "odbc.ini");
-            return check;
+            return ODBCManager.SQLGetPrivateProfileString("ODBC Data Sources", strDSNName, "", trashcan, 200, "odbc.ini");
         }
 
         public static List<string> GetInstalledDriver()

@@ -546,10 +546,7 @@ namespace VALRABEX.ActiveXProjects.Design
             }
             // Whatever was built is returned, including after a caught exception, when the string
             // may hold only part of the rows or only the declaration.
-            string XMLStr = doc.InnerXml;
-
-
-            return XMLStr;
+            return doc.InnerXml;
         }
 
         /// <summary>

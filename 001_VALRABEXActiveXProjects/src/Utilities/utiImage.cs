@@ -158,8 +158,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
         public Image byteArrayToImage(byte[] byteArrayIn)
         {
             MemoryStream ms = new MemoryStream(byteArrayIn);
-            Image returnImage = Image.FromStream(ms);
-            return returnImage;
+            return Image.FromStream(ms);
         }
 
         /// <summary>
@@ -169,8 +168,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
         public Image stringPathToImage(string strPathFile, int MaxSideSize)
         {
             MemoryStream ms = new MemoryStream(this.codificarImagenTobyte(strPathFile, MaxSideSize));
-            Image returnImage = this.resizeImage(ms, MaxSideSize);
-            return returnImage;
+            return this.resizeImage(ms, MaxSideSize);
         }
 
         /// <summary>

@@ -11,10 +11,8 @@ namespace VALRABEX.ActiveXProjects.Utilities
         /// </summary>
         public bool IsNumeric(object Expression)
         {
-            bool isNum;
             double retNum;
-            isNum = Double.TryParse(Convert.ToString(Expression), NumberStyles.Any, NumberFormatInfo.InvariantInfo, out retNum);
-            return isNum;
+            return Double.TryParse(Convert.ToString(Expression), NumberStyles.Any, NumberFormatInfo.InvariantInfo, out retNum);
         }
     }
 }
