@@ -129,52 +129,52 @@ namespace VALRABEX.ActiveXProjects
             string sqlQuery = string.Empty;
             switch (pProperty)
             {
-                case 1:
+                case (int)Globals.GlobalEnum.TreeSetupPropertiesRaw.season:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLSeason"));
                     break;
-                case 5:
+                case (int)Globals.GlobalEnum.TreeSetupPropertiesRaw.collection:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLColl"));
 
                     break;
-                case 14:
+                case (int)Globals.GlobalEnum.TreeSetupPropertiesRaw.SubCollection:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLSubColl"));
                     break;
-                case 6:
+                case (int)Globals.GlobalEnum.TreeSetupPropertiesRaw.brand:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLBrand"));
                     break;
-                case 8:
+                case (int)Globals.GlobalEnum.TreeSetupPropertiesRaw.division:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLDIV"));
                     break;
-                case 2:
+                case (int)Globals.GlobalEnum.TreeSetupPropertiesRaw.productline:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLProdLine"));
                     break;
-                case 3:
+                case (int)Globals.GlobalEnum.TreeSetupPropertiesRaw.stylestatus:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLStyleStatus"));
                     break;
-                case 7:
+                case (int)Globals.GlobalEnum.TreeSetupPropertiesRaw.designer:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLDesigner"));
                     break;
-                case 9:
+                case (int)Globals.GlobalEnum.TreeSetupPropertiesRaw.year:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLYear"));
                     break;
-                case 11:
+                case (int)Globals.GlobalEnum.TreeSetupPropertiesRaw.customer:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLCusomer"));
                     break;
-                case 12:
+                case (int)Globals.GlobalEnum.TreeSetupPropertiesRaw.vendor:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLVendor"));
                     break;
-                case 13:
+                case (int)Globals.GlobalEnum.TreeSetupPropertiesRaw.Drop:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLDrop"));
                     break;
-                case 10:
+                case (int)Globals.GlobalEnum.TreeSetupPropertiesRaw.owner:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLOwner"));
                     break;
-                case 4:
+                case (int)Globals.GlobalEnum.TreeSetupPropertiesRaw.stylegroup:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLProdGroup"));
                     break;
                 // Property 15 appears only here; the standard mapping returns an empty query for
                 // it.
-                case 15:
+                case (int)Globals.GlobalEnum.TreeSetupPropertiesRaw.RawType:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLRawType"));
 
                     break;
@@ -193,47 +193,47 @@ namespace VALRABEX.ActiveXProjects
             string sqlQuery = string.Empty;
             switch (pProperty)
             {
-                case 1:
+                case (int)Globals.GlobalEnum.TreeSetupProperties.season:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLSeason"));
                     break;
-                case 5:
+                case (int)Globals.GlobalEnum.TreeSetupProperties.collection:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLColl"));
                   
                     break;
-                case 14:
+                case (int)Globals.GlobalEnum.TreeSetupProperties.SubCollection:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLSubColl"));
                     break;
-                case 6:
+                case (int)Globals.GlobalEnum.TreeSetupProperties.brand:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLBrand"));
                     break;
-                case 8:
+                case (int)Globals.GlobalEnum.TreeSetupProperties.division:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLDIV"));
                     break;
-                case 2:
+                case (int)Globals.GlobalEnum.TreeSetupProperties.productline:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLProdLine"));
                     break;
-                case 3:
+                case (int)Globals.GlobalEnum.TreeSetupProperties.stylestatus:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLStyleStatus"));
                     break;
-                case 7:
+                case (int)Globals.GlobalEnum.TreeSetupProperties.designer:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLDesigner"));
                     break;
-                case 9:
+                case (int)Globals.GlobalEnum.TreeSetupProperties.year:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLYear"));
                     break;
-                case 11:
+                case (int)Globals.GlobalEnum.TreeSetupProperties.customer:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLCusomer"));
                     break;
-                case 12:
+                case (int)Globals.GlobalEnum.TreeSetupProperties.vendor:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLVendor"));
                     break;
-                case 13:
+                case (int)Globals.GlobalEnum.TreeSetupProperties.Drop:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLDrop"));
                     break;
-                case 10:
+                case (int)Globals.GlobalEnum.TreeSetupProperties.owner:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLOwner"));
                     break;
-                case 4:
+                case (int)Globals.GlobalEnum.TreeSetupProperties.stylegroup:
                     sqlQuery = string.Format(ResourceDB.GetQuery("SQLProdGroup"));
                     break;
                 default:

@@ -309,60 +309,60 @@ namespace VALRABEX.ActiveXProjects
                 // ignored.
                 switch (Convert.ToInt32(property.PropertyCode))
                 {
-                    case 9:
+                    case (int)GlobalEnum.TreeSetupProperties.year:
                         pModelControl.Controls.Find(property.PropertyCode.ToString(), true).SingleOrDefault().Text =
                             language.Ftrans("year") + ": " + oRecordModels["U_YearName"].ToString();
                         break;
-                    case 1:
+                    case (int)GlobalEnum.TreeSetupProperties.season:
                         pModelControl.Controls.Find(property.PropertyCode.ToString(), true).SingleOrDefault().Text =
                             language.Ftrans("season") + ": " + oRecordModels["U_Season"].ToString() + " - " + oRecordModels["SeaDesc"].ToString();
                         break;
-                    case 5:
+                    case (int)GlobalEnum.TreeSetupProperties.collection:
                         pModelControl.Controls.Find(property.PropertyCode.ToString(), true).SingleOrDefault().Text =
                             language.Ftrans("collection") + ": " + oRecordModels["CollName"].ToString();
                         break;
-                    case 14:
+                    case (int)GlobalEnum.TreeSetupProperties.SubCollection:
                         pModelControl.Controls.Find(property.PropertyCode.ToString(), true).SingleOrDefault().Text =
                             language.Ftrans("subcollection") + ": " + oRecordModels["subcoll"].ToString();
                         break;
-                    case 6:
+                    case (int)GlobalEnum.TreeSetupProperties.brand:
                         pModelControl.Controls.Find(property.PropertyCode.ToString(), true).SingleOrDefault().Text =
                             language.Ftrans("brand") + ": " + oRecordModels["BrandName"].ToString();
                         break;
-                    case 8:
+                    case (int)GlobalEnum.TreeSetupProperties.division:
                         pModelControl.Controls.Find(property.PropertyCode.ToString(), true).SingleOrDefault().Text =
                             language.Ftrans("division") + ": " + oRecordModels["U_DivisionName"].ToString();
                         break;
-                    case 11:
+                    case (int)GlobalEnum.TreeSetupProperties.customer:
                         pModelControl.Controls.Find(property.PropertyCode.ToString(), true).SingleOrDefault().Text =
                             language.Ftrans("cardname") + ": " + oRecordModels["U_Customer"].ToString() + " - " + oRecordModels["CustName"].ToString();
                         break;
-                    case 12:
+                    case (int)GlobalEnum.TreeSetupProperties.vendor:
                         pModelControl.Controls.Find(property.PropertyCode.ToString(), true).SingleOrDefault().Text =
                             language.Ftrans("vendor") + ": " + oRecordModels["VendorName"].ToString();
                         break;
-                    case 7:
+                    case (int)GlobalEnum.TreeSetupProperties.designer:
                         pModelControl.Controls.Find(property.PropertyCode.ToString(), true).SingleOrDefault().Text =
                             language.Ftrans("designer") + ": " + oRecordModels["U_DesignerName"].ToString();
                         break;
-                    case 13:
+                    case (int)GlobalEnum.TreeSetupProperties.Drop:
                         // Unlike the other captions, the Drop caption is not translated.
                         pModelControl.Controls.Find(property.PropertyCode.ToString(), true).SingleOrDefault().Text =
                             "Drop: " + oRecordModels["U_DropCodeName"].ToString();
                         break;
-                    case 10:
+                    case (int)GlobalEnum.TreeSetupProperties.owner:
                         pModelControl.Controls.Find(property.PropertyCode.ToString(), true).SingleOrDefault().Text =
                             language.Ftrans("owner") + ": " + oRecordModels["U_OwnerName"].ToString();
                         break;
-                    case 2:
+                    case (int)GlobalEnum.TreeSetupProperties.productline:
                         pModelControl.Controls.Find(property.PropertyCode.ToString(), true).SingleOrDefault().Text =
                             language.Ftrans("productline") + ": " + oRecordModels["ProdLineDesc"].ToString();
                         break;
-                    case 4:
+                    case (int)GlobalEnum.TreeSetupProperties.stylegroup:
                         pModelControl.Controls.Find(property.PropertyCode.ToString(), true).SingleOrDefault().Text =
                             language.Ftrans("producgroup") + ": " + oRecordModels["ProdGrpName"].ToString();
                         break;
-                    case 3:
+                    case (int)GlobalEnum.TreeSetupProperties.stylestatus:
                         pModelControl.Controls.Find(property.PropertyCode.ToString(), true).SingleOrDefault().Text =
                             language.Ftrans("status") + ": " + oRecordModels["ModStatus"].ToString();
                         break;

@@ -325,50 +325,50 @@ namespace VALRABEX.ActiveXProjects
         {
   
             // Convert.ToInt32 turns a null Tag into 0, which matches no case.
-            if (Convert.ToInt32(prmNode.Tag) == 15)
+            if (Convert.ToInt32(prmNode.Tag) == (int)GlobalEnum.TreeSetupPropertiesRaw.RawType)
                 modelFilter = string.Format(ResourceDB.GetQuery("WhereQTRawType"), prmNode.Name.ToString());
             else switch (Convert.ToInt32(prmNode.Tag))
                 {
-                    case 9:
+                    case (int)GlobalEnum.TreeSetupProperties.year:
                         modelFilter = string.Format(ResourceDB.GetQuery("WhereQTYear"), prmNode.Name.ToString());
                         break;
-                    case 1:
+                    case (int)GlobalEnum.TreeSetupProperties.season:
                         modelFilter = string.Format(ResourceDB.GetQuery("WhereQTSeason"), prmNode.Name.ToString());
                         break;
-                    case 5:
+                    case (int)GlobalEnum.TreeSetupProperties.collection:
                         modelFilter = string.Format(ResourceDB.GetQuery("WhereQTCol"), prmNode.Name.ToString());
                         break;
-                    case 14:
+                    case (int)GlobalEnum.TreeSetupProperties.SubCollection:
                         modelFilter = string.Format(ResourceDB.GetQuery("WhereQTSubCol"), prmNode.Name.ToString());
                         break;
-                    case 6:
+                    case (int)GlobalEnum.TreeSetupProperties.brand:
                         modelFilter = string.Format(ResourceDB.GetQuery("WhereQTBrand"), prmNode.Name.ToString());
                         break;
-                    case 8:
+                    case (int)GlobalEnum.TreeSetupProperties.division:
                         modelFilter = string.Format(ResourceDB.GetQuery("WhereQTDiv"), prmNode.Name.ToString());
                         break;
-                    case 11:
+                    case (int)GlobalEnum.TreeSetupProperties.customer:
                         modelFilter = string.Format(ResourceDB.GetQuery("WhereQTCustomer"), prmNode.Name.ToString());
                         break;
-                    case 12:
+                    case (int)GlobalEnum.TreeSetupProperties.vendor:
                         modelFilter = string.Format(ResourceDB.GetQuery("WhereQTVendor"), prmNode.Name.ToString());
                         break;
-                    case 7:
+                    case (int)GlobalEnum.TreeSetupProperties.designer:
                         modelFilter = string.Format(ResourceDB.GetQuery("WhereQTDesigner"), prmNode.Name.ToString());
                         break;
-                    case 13:
+                    case (int)GlobalEnum.TreeSetupProperties.Drop:
                         modelFilter = string.Format(ResourceDB.GetQuery("WhereQTDrop"), prmNode.Name.ToString());
                         break;
-                    case 10:
+                    case (int)GlobalEnum.TreeSetupProperties.owner:
                         modelFilter = string.Format(ResourceDB.GetQuery("WhereQTOwner"), prmNode.Name.ToString());
                         break;
-                    case 2:
+                    case (int)GlobalEnum.TreeSetupProperties.productline:
                         modelFilter = string.Format(ResourceDB.GetQuery("WhereQTProdLine"), prmNode.Name.ToString());
                         break;
-                    case 4:
+                    case (int)GlobalEnum.TreeSetupProperties.stylegroup:
                         modelFilter = string.Format(ResourceDB.GetQuery("WhereQTModGroup"), prmNode.Name.ToString());
                         break;
-                    case 3:
+                    case (int)GlobalEnum.TreeSetupProperties.stylestatus:
                         modelFilter = string.Format(ResourceDB.GetQuery("WhereQTModStatus"), prmNode.Name.ToString());
                         break;
                 }
@@ -402,46 +402,46 @@ namespace VALRABEX.ActiveXProjects
 
                     switch (myProperty.PropertyCode)
                     {
-                        case 9:
+                        case (int)GlobalEnum.TreeSetupProperties.year:
                             myMainQuery = myMainQuery + string.Format(ResourceDB.GetQuery("WhereQTYearNON"));
                             break;
-                        case 1:
+                        case (int)GlobalEnum.TreeSetupProperties.season:
                             myMainQuery = myMainQuery + string.Format(ResourceDB.GetQuery("WhereQTSeasonNON"));
                             break;
-                        case 5:
+                        case (int)GlobalEnum.TreeSetupProperties.collection:
                             myMainQuery = myMainQuery + string.Format(ResourceDB.GetQuery("WhereQTColNON"));
                             break;
-                        case 14:
+                        case (int)GlobalEnum.TreeSetupProperties.SubCollection:
                             myMainQuery = myMainQuery + string.Format(ResourceDB.GetQuery("WhereQTSubColNON"));
                             break;
-                        case 6:
+                        case (int)GlobalEnum.TreeSetupProperties.brand:
                             myMainQuery = myMainQuery + string.Format(ResourceDB.GetQuery("WhereQTBrandNON"));
                             break;
-                        case 8:
+                        case (int)GlobalEnum.TreeSetupProperties.division:
                             myMainQuery = myMainQuery + string.Format(ResourceDB.GetQuery("WhereQTDivNON"));
                             break;
-                        case 11:
+                        case (int)GlobalEnum.TreeSetupProperties.customer:
                             myMainQuery = myMainQuery + string.Format(ResourceDB.GetQuery("WhereQTCustomerNON"));
                             break;
-                        case 12:
+                        case (int)GlobalEnum.TreeSetupProperties.vendor:
                             myMainQuery = myMainQuery + string.Format(ResourceDB.GetQuery("WhereQTVendorNON"));
                             break;
-                        case 7:
+                        case (int)GlobalEnum.TreeSetupProperties.designer:
                             myMainQuery = myMainQuery + string.Format(ResourceDB.GetQuery("WhereQTDesignerNON"));
                             break;
-                        case 13:
+                        case (int)GlobalEnum.TreeSetupProperties.Drop:
                             myMainQuery = myMainQuery + string.Format(ResourceDB.GetQuery("WhereQTDropNON"));
                             break;
-                        case 10:
+                        case (int)GlobalEnum.TreeSetupProperties.owner:
                             myMainQuery = myMainQuery + string.Format(ResourceDB.GetQuery("WhereQTOwnerNON"));
                             break;
-                        case 2:
+                        case (int)GlobalEnum.TreeSetupProperties.productline:
                             myMainQuery = myMainQuery + string.Format(ResourceDB.GetQuery("WhereQTProdLineNON"));
                             break;
-                        case 4:
+                        case (int)GlobalEnum.TreeSetupProperties.stylegroup:
                             myMainQuery = myMainQuery + string.Format(ResourceDB.GetQuery("WhereQTModGroupNON"));
                             break;
-                        case 3:
+                        case (int)GlobalEnum.TreeSetupProperties.stylestatus:
                             myMainQuery = myMainQuery + string.Format(ResourceDB.GetQuery("WhereQTModStatusNON"));
                             break;
                         // Any property code not listed falls back to the raw type clause.
