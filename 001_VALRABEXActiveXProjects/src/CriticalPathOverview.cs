@@ -184,7 +184,7 @@ namespace VALRABEX.ActiveXProjects
         {
             // BeginInvoke queues InitializeCtrol on the control's UI thread, so this returns
             // before any table is built. It needs the control's window handle to exist already.
-            this.BeginInvoke((Delegate)(new InitCtrl(InitializeCtrol)), new object[] { ds, language });
+            this.BeginInvoke(new InitCtrl(InitializeCtrol), new object[] { ds, language });
         }
 
         /// <summary>
@@ -284,7 +284,6 @@ namespace VALRABEX.ActiveXProjects
               tree.Click += new System.EventHandler(this.treeList1_Click);
               tree.NodeCellStyle += new DevExpress.XtraTreeList.GetCustomNodeCellStyleEventHandler(this.treeList1_NodeCellStyle);
               tree.Visible = true;
-               result = new DataSet();
                // Only the first table of the returned DataSet is bound.
                result = controller.designXMLcpo(filters[i], ref tree, ref repositoryItemPictureEdit1, ref repositoryItemMemoEdit1);
                tree.DataSource = result.Tables[0].DefaultView;

@@ -519,7 +519,6 @@ namespace VALRABEX.ActiveXProjects.Design
                 entPhase oEntPhase = null;
                 for (int i = 0; i < oCPO.pListEntPhase.Count; i++)
                 {
-                    oEntPhase = new entPhase();
                     oEntPhase = oCPO.pListEntPhase[i];
                     // Agregamos datos al nuevo Nodo.
                     XmlNode phaseNode = doc.CreateElement(oEntPhase.pPhase.Trim());
@@ -547,10 +546,7 @@ namespace VALRABEX.ActiveXProjects.Design
             }
             // Whatever was built is returned, including after a caught exception, when the string
             // may hold only part of the rows or only the declaration.
-            string XMLStr = doc.InnerXml;
-
-
-            return XMLStr;
+            return doc.InnerXml;
         }
 
         /// <summary>
@@ -703,13 +699,13 @@ namespace VALRABEX.ActiveXProjects.Design
             complexTypeNewDataSet.Particle = xmlSchemaChoiceNewDataSet;
 
             // Se crea elemento hijo de <choice>, en este caso el elemento Table.
-            XmlSchemaElement ElementRepresentante = new XmlSchemaElement();
-            ElementRepresentante.Name = "Table";
-            xmlSchemaChoiceNewDataSet.Items.Add(ElementRepresentante);
+            XmlSchemaElement xmlSchemaElementTable = new XmlSchemaElement();
+            xmlSchemaElementTable.Name = "Table";
+            xmlSchemaChoiceNewDataSet.Items.Add(xmlSchemaElementTable);
 
             // Se crea el tipo complejo para el elemento hijo.
             XmlSchemaComplexType xmlSchemaComplexTypeTable = new XmlSchemaComplexType();
-            ElementRepresentante.SchemaType = xmlSchemaComplexTypeTable;
+            xmlSchemaElementTable.SchemaType = xmlSchemaComplexTypeTable;
 
             XmlSchemaSequence xmlSchemaSequenceTable = new XmlSchemaSequence();
             xmlSchemaComplexTypeTable.Particle = xmlSchemaSequenceTable;
@@ -731,11 +727,11 @@ namespace VALRABEX.ActiveXProjects.Design
 
 
             //<xs:element name="image" type="xs:base64Binary" minOccurs="0" />
-            XmlSchemaElement xmlSchemaElementGrado = new XmlSchemaElement();
-            xmlSchemaElementGrado.Name = "image";
-            xmlSchemaElementGrado.MinOccurs = 0;
-            xmlSchemaElementGrado.SchemaTypeName = new XmlQualifiedName("base64Binary", "http://www.w3.org/2001/XMLSchema");
-            xmlSchemaSequenceTable.Items.Add(xmlSchemaElementGrado);
+            XmlSchemaElement xmlSchemaElementImage = new XmlSchemaElement();
+            xmlSchemaElementImage.Name = "image";
+            xmlSchemaElementImage.MinOccurs = 0;
+            xmlSchemaElementImage.SchemaTypeName = new XmlQualifiedName("base64Binary", "http://www.w3.org/2001/XMLSchema");
+            xmlSchemaSequenceTable.Items.Add(xmlSchemaElementImage);
 
             // add unique child
             // <xs:unique name="Constraint1">

@@ -158,8 +158,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
         public Image byteArrayToImage(byte[] byteArrayIn)
         {
             MemoryStream ms = new MemoryStream(byteArrayIn);
-            Image returnImage = Image.FromStream(ms);
-            return returnImage;
+            return Image.FromStream(ms);
         }
 
         /// <summary>
@@ -169,8 +168,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
         public Image stringPathToImage(string strPathFile, int MaxSideSize)
         {
             MemoryStream ms = new MemoryStream(this.codificarImagenTobyte(strPathFile, MaxSideSize));
-            Image returnImage = this.resizeImage(ms, MaxSideSize);
-            return returnImage;
+            return this.resizeImage(ms, MaxSideSize);
         }
 
         /// <summary>
@@ -191,7 +189,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
             intNewHeight = Convert.ToInt32(dblScale * intHeight);
             Size ThumbnailSize = new Size(intNewWidth, intNewHeight);
             bit = new Bitmap(returnImage, ThumbnailSize);
-            returnImage = (Image)bit;
+            returnImage = bit;
             return returnImage;
 
         }
