@@ -186,15 +186,15 @@ Public Class ClsCopyFromSOPO
             ' Column indexes are zero-based, so the current count is the index the next added
             ' column will get. With 16 columns, the first added field is index 16, the next 17,
             ' and so on.
-            CoColCount = CType(oMatrix.Columns, SAPbouiCOM.Columns).Count
+            CoColCount = oMatrix.Columns.Count
 
             If rstProductLine.EoF = False Then
                 Do Until rstProductLine.EoF
-                    CType(oMatrix.Columns, SAPbouiCOM.Columns).Add(rstProductLine.Fields.Item("FieldID").Value.ToString, SAPbouiCOM.BoFormItemTypes.it_EDIT)
-                    CType(CType(oMatrix.Columns, SAPbouiCOM.Columns).Item(rstProductLine.Fields.Item("FieldID").Value.ToString), SAPbouiCOM.Column).TitleObject.Caption = rstProductLine.Fields.Item("Descr").Value.ToString
+                    oMatrix.Columns.Add(rstProductLine.Fields.Item("FieldID").Value.ToString, SAPbouiCOM.BoFormItemTypes.it_EDIT)
+                    oMatrix.Columns.Item(rstProductLine.Fields.Item("FieldID").Value.ToString).TitleObject.Caption = rstProductLine.Fields.Item("Descr").Value.ToString
                     ' The bound name "U_" plus AliasID must match the column name the Load query
                     ' selects into DTMatrix, or the binding finds no data.
-                    CType(CType(oMatrix.Columns, SAPbouiCOM.Columns).Item(CoColCount), SAPbouiCOM.Column).DataBind.Bind("DTMatrix", "U_" + rstProductLine.Fields.Item("AliasID").Value)
+                    oMatrix.Columns.Item(CoColCount).DataBind.Bind("DTMatrix", "U_" + rstProductLine.Fields.Item("AliasID").Value)
 
                     rstProductLine.MoveNext()
                     CoColCount = CoColCount + 1
@@ -251,7 +251,7 @@ Public Class ClsCopyFromSOPO
                 Select Case pVal.ColUID
                     Case "soentry"
                         ObjType = Trim(oMatrix.Columns.Item("objtype").Cells.Item(pVal.Row).Specific.Value)
-                        oLinkBtn = CType(oMatrix.Columns.Item(pVal.ColUID), SAPbouiCOM.Column).ExtendedObject
+                        oLinkBtn = oMatrix.Columns.Item(pVal.ColUID).ExtendedObject
                         ' The link target is set per row before the link opens. 17 opens a sales
                         ' order and 22 a purchase order. Any other type leaves the link object as
                         ' it was.
@@ -374,7 +374,7 @@ Public Class ClsCopyFromSOPO
             SBO_ContForm.Freeze(True)
 
             oMatrix = SBO_Form.Items.Item("matrix").Specific
-            oDT_SBO = CType(SBO_Form.DataSources.DataTables.Item("DTMatrix"), SAPbouiCOM.DataTable)
+            oDT_SBO = SBO_Form.DataSources.DataTables.Item("DTMatrix")
             co = 0
 
             ' "22" takes the purchase-order line query. Every other type takes the sales-order
