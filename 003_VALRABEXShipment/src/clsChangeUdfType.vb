@@ -36,7 +36,7 @@ Public Class clsChangeUdfType
             oform = SBO_Application.Forms.Item("VALRABEX_CHANGETYPE")
            
             ' DT_Header holds a single row, and every GetValue and SetValue on it uses row 0.
-            CType(oform.DataSources.DataTables.Item("DT_Header"), SAPbouiCOM.DataTable).Rows.Add(1)
+            oform.DataSources.DataTables.Item("DT_Header").Rows.Add(1)
             
             oLData.LoadVALRABEXTable(CType(oform.Items.Item("cmbTable").Specific, SAPbouiCOM.ComboBox))
             oLData = Nothing
@@ -157,7 +157,7 @@ Public Class clsChangeUdfType
         ElseIf oComboType.Selected.Value = "N" Then
             ' Numeric leaves the subtype list empty and disabled. ChangeUdfType supplies the
             ' subtype itself for this type.
-            CType(oComboSubType.Item, SAPbouiCOM.Item).Enabled = False
+            oComboSubType.Item.Enabled = False
         ElseIf oComboType.Selected.Value = "D" Then
             oComboSubType.ValidValues.Add("D", "Date")
             oComboSubType.ValidValues.Add("H", "Hour")
