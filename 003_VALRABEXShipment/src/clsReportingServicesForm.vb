@@ -262,7 +262,7 @@ Public Class clsReportingServicesForm
                 If objCombo.Selected Is Nothing Then
                     Return
                 End If
-                strValue = CType(objCombo.Selected, SAPbouiCOM.ValidValue).Value
+                strValue = objCombo.Selected.Value
                 ' Type "1" shows the server URL and path fields. Types "2" and "3" get the same
                 ' report-file layout. Any other value changes nothing.
                 Select Case strValue
