@@ -11,7 +11,7 @@ Public Class clsManageUDTables
             Dim li_row As Integer
             Dim lo_userTable As SAPbobsCOM.UserTable
 
-            lo_userTable = CType(GlobalCompany.oCompany, SAPbobsCOM.Company).UserTables.Item(as_tablename)
+            lo_userTable = GlobalCompany.oCompany.UserTables.Item(as_tablename)
 
             ' The second dimension indexes rows and the first indexes fields, so every row has
             ' the same number of field slots.
