@@ -103,7 +103,7 @@ Partial Public Class clsContainer
                 oForm.DataSources.UserDataSources.Item("SYS_65").ValueEx = sysQty
                 ' This is the share of the block already loaded, in percent. For example, 50
                 ' loaded out of a block of 200 gives 25.
-                oForm.DataSources.UserDataSources.Item("SYS_66").ValueEx = (sysQty / Convert.ToDouble(blockQty, CultureInfo.InvariantCulture)) * 100
+                oForm.DataSources.UserDataSources.Item("SYS_66").ValueEx = (sysQty / blockQty) * 100
             End If
         Catch ex As Exception
             Util_GenErrorLog("UpdateQtyStatus", ex)
