@@ -776,7 +776,7 @@ Module GlobalFunctions
             aReader.Close()
             strM = GetVersion()
             If String.IsNullOrEmpty(strM) = False Then
-                If strV = strM.ToString Then
+                If strV = strM Then
                     VerifySetupUpdateDd = True
                 End If
             End If

@@ -26,8 +26,8 @@ Partial Public Class clsContainerMgmt
             ' Both cost columns on every visible line are cleared before any charge is spread,
             ' so each run starts from zero.
             For j As Integer = 1 To oMatrix.VisualRowCount
-                oMatrix.Columns.Item("LCCost").Cells.Item(j).Specific.Value = "0.00".ToString
-                oMatrix.Columns.Item("ProjCost").Cells.Item(j).Specific.Value = "0.00".ToString
+                oMatrix.Columns.Item("LCCost").Cells.Item(j).Specific.Value = "0.00"
+                oMatrix.Columns.Item("ProjCost").Cells.Item(j).Specific.Value = "0.00"
             Next
             For i As Integer = 1 To oMatrix1.RowCount
                 If (Convert.ToDouble(oMatrix1.Columns.Item("C_0_3").Cells.Item(i).Specific.Value, CultureInfo.InvariantCulture) > 0) Then

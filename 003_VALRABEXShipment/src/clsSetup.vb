@@ -884,7 +884,7 @@ Public Class clsSetup
 
             ' U_UseQtySR holds "Y" for size run quantities, "N" for percentage and "B" for both.
             ' Any other value, including empty, selects percentage.
-            Select Case objForm.DataSources.DBDataSources.Item("@VALRABEX_APRTEX_SETUP").GetValue("U_UseQtySR", 0).ToString.ToString
+            Select Case objForm.DataSources.DBDataSources.Item("@VALRABEX_APRTEX_SETUP").GetValue("U_UseQtySR", 0).ToString
                 Case "Y"
                     objUserOP.Selected = True
                 Case "N"
