@@ -1137,8 +1137,6 @@ Public Class clsWizardPackingSlip
             oMatrixPkgCont.DataTable = dt10
 
 
-            dtTempContainerOnly = New DataTable
-
             DT_08 = New clsDataTables
 
             dtTempContainerOnly = DT_08.SAPDataTable_CopyData_ToDataTable(oForm.DataSources.DataTables.Item("8"), True, "Select", "Y")
@@ -1319,8 +1317,6 @@ Public Class clsWizardPackingSlip
             dt10.Rows.Clear()
             oMatrixPkgCont.DataTable = dt10
 
-
-            dtTempContainerOnly = New DataTable
 
             DT_08 = New clsDataTables
 
