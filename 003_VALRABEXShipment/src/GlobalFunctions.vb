@@ -666,7 +666,7 @@ Module GlobalFunctions
     ''' Works only when oConnection is a SqlConnection. Returns Nothing on failure.
     ''' </summary>
     Function GetQueryDataSet(ByVal pSQL As String) As DataSet
-        Dim sqlCommand As SqlCommand = New SqlCommand
+        Dim sqlCommand As SqlCommand
         Dim sqlData As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter
         Dim dataSet_Renamed As DataSet = New DataSet
 
