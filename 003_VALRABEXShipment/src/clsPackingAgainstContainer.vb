@@ -460,8 +460,8 @@ Public Class clsPackingAgainstContainer
             If eventInfo.BeforeAction Then
                 oFormCont = SBO_Application.Forms.Item(eventInfo.FormUID)
                 oMatrixCont = oFormCont.Items.Item("4").Specific()
-                oFormCont.EnableMenu(CStr(1292), False) 'Add row
-                oFormCont.EnableMenu(CStr(1293), False) 'Delete row
+                oFormCont.EnableMenu(CStr(SAPbouiCOM.BoMenuID.mnu_ADD_ROW), False) 'Add row
+                oFormCont.EnableMenu(CStr(SAPbouiCOM.BoMenuID.mnu_DELETE_ROW), False) 'Delete row
             End If
 
         Catch ex As Exception
