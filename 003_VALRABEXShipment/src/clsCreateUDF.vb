@@ -92,7 +92,7 @@ Public Class clsCreateUDF
                 .Name = "VALRABEX_TRANSP"
                 .Description = "Transp. Method"
                 ' Type 0 is db_Alpha. Size caps the stored text, here at one character.
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -102,7 +102,7 @@ Public Class clsCreateUDF
                 .TableName = "OSHP"
                 .Name = "VALRABEX_CARRIER"
                 .Description = "Carrier"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 20
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -111,7 +111,7 @@ Public Class clsCreateUDF
                 .TableName = "OSHP"
                 .Name = "VALRABEX_SCAC"
                 .Description = "SCAC Code"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 20
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -122,8 +122,8 @@ Public Class clsCreateUDF
                 .Description = "Shipping Time"
                 ' Type 2 is db_Numeric and SubType 0 is st_None. With EditSize 4 the field holds
                 ' up to four digits, so 9999 is the largest value it takes.
-                .Type = 2
-                .SubType = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
+                .SubType = SAPbobsCOM.BoFldSubTypes.st_None
                 .EditSize = 4
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -132,7 +132,7 @@ Public Class clsCreateUDF
                 .TableName = "OSHP"
                 .Name = "VALRABEX_ROUTING"
                 .Description = "Routing"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 20
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -162,7 +162,7 @@ Public Class clsCreateUDF
                 .Description = "Units per Box"
                 ' Units per box is stored as alpha text of up to five characters, not as a number.
                 ' Comparisons on it are textual, so "10" sorts before "9".
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 5
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -171,7 +171,7 @@ Public Class clsCreateUDF
                 .TableName = "OPKG"
                 .Name = "VALRABEX_PCKCODE"
                 .Description = "Package Code"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 10 matches VALRABEX_PCKTYPE on OITM, so a package code copied between the
                 ' two fits without cutting.
                 .Size = 10
@@ -197,7 +197,7 @@ Public Class clsCreateUDF
                 .TableName = "OITB"
                 .Name = "VALRABEX_EDICODE"
                 .Description = "EDI Style group"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 50 caps the style group text at 50 characters.
                 .Size = 50
             End With
@@ -207,7 +207,7 @@ Public Class clsCreateUDF
                 .TableName = "OITB"
                 .Name = "VALRABEX_ManageBy"
                 .Description = "Manage By Serial/Batchs"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 ' Each list entry gets its Value and Description set before Add(). Value must fit
                 ' in Size 1, so every code is a single letter.
@@ -233,7 +233,7 @@ Public Class clsCreateUDF
                 .TableName = "OITB"
                 .Name = "VALRABEX_MngMethod"
                 .Description = "Management Method"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 ' Codes "R" and "A" fit the one-character size. Code reading this field compares
                 ' against these letters, not against the translated descriptions.
@@ -268,7 +268,7 @@ Public Class clsCreateUDF
                 .TableName = "DLN7"
                 .Name = "VALRABEX_UCC128"
                 .Description = "UCC 128 Label"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 20 caps the label text at 20 characters. A longer label value will not fit.
                 .Size = 20
             End With
@@ -279,7 +279,7 @@ Public Class clsCreateUDF
                 .TableName = "DLN7"
                 .Name = "VALRABEX_TRACKN"
                 .Description = "Package Tracking Number"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 30 takes tracking numbers of up to 30 characters.
                 .Size = 30
             End With
@@ -304,7 +304,7 @@ Public Class clsCreateUDF
                 .TableName = "ORDR"
                 .Name = "VALRABEX_FPAID"
                 .Description = "Paid"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 8 leaves room beyond the stored codes "No" and "Yes". Code reading this
                 ' field must compare against "No" and "Yes", not "N" and "Y" as VALRABEX_BLANKET
                 ' uses.
@@ -325,7 +325,7 @@ Public Class clsCreateUDF
                 .TableName = "ORDR"
                 .Name = "VALRABEX_FACACC"
                 .Description = "Factor Account"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 15 matches VALRABEX_FACACC on OCRD, so an account copied from the partner
                 ' to the order fits.
                 .Size = 15
@@ -336,7 +336,7 @@ Public Class clsCreateUDF
                 .TableName = "ORDR"
                 .Name = "VALRABEX_FACAPPCODE"
                 .Description = "Factor Approval Code"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 10 caps the approval code at ten characters.
                 .Size = 10
             End With
@@ -359,7 +359,7 @@ Public Class clsCreateUDF
                 .Name = "VALRABEX_FACAPPDATE"
                 .Description = "Factor Approval Date"
                 ' Type 3 is db_Date. A date field takes no Size.
-                .Type = 3
+                .Type = SAPbobsCOM.BoFieldTypes.db_Date
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -369,7 +369,7 @@ Public Class clsCreateUDF
                 .Description = "Factor Assignment No"
                 ' Type 2 is numeric. No EditSize is set, so the width is the one the SDK applies
                 ' by default.
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
 
@@ -378,7 +378,7 @@ Public Class clsCreateUDF
                 .TableName = "ORDR"
                 .Name = "VALRABEX_SSDATE"
                 .Description = "Ship Start Date"
-                .Type = 3
+                .Type = SAPbobsCOM.BoFieldTypes.db_Date
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -386,7 +386,7 @@ Public Class clsCreateUDF
                 .TableName = "ORDR"
                 .Name = "VALRABEX_DEPT"
                 .Description = "Department"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 15 caps the department text at 15 characters.
                 .Size = 15
             End With
@@ -409,7 +409,7 @@ Public Class clsCreateUDF
                 .Name = "VALRABEX_SALREP2"
                 .Description = "Sales Representative 2"
                 ' Numeric, so the second representative is held as a number, not as text.
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -430,7 +430,7 @@ Public Class clsCreateUDF
                 .TableName = "ORDR"
                 .Name = "VALRABEX_EDIBOL"
                 .Description = "EDI Bill of Lading"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 40 caps the bill of lading text at 40 characters.
                 .Size = 40
             End With
@@ -440,7 +440,7 @@ Public Class clsCreateUDF
                 .TableName = "ORDR"
                 .Name = "VALRABEX_SSDATE"
                 .Description = "Ship Start Date"
-                .Type = 3
+                .Type = SAPbobsCOM.BoFieldTypes.db_Date
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -449,7 +449,7 @@ Public Class clsCreateUDF
                 .Name = "VALRABEX_SCDATE"
                 .Description = "Ship Cancel Date"
                 ' Date field with no Size.
-                .Type = 3
+                .Type = SAPbobsCOM.BoFieldTypes.db_Date
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -457,7 +457,7 @@ Public Class clsCreateUDF
                 .TableName = "ORDR"
                 .Name = "VALRABEX_RDDATE"
                 .Description = "Request Delivery Date"
-                .Type = 3
+                .Type = SAPbobsCOM.BoFieldTypes.db_Date
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
 
@@ -467,7 +467,7 @@ Public Class clsCreateUDF
                 .Name = "VALRABEX_ATPQNT"
                 .Description = "ATP Quantity"
                 ' Numeric with the default width, so only whole numbers are stored.
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -475,7 +475,7 @@ Public Class clsCreateUDF
                 .TableName = "ORDR"
                 .Name = "VALRABEX_SHDATE"
                 .Description = "Shipping Date"
-                .Type = 3
+                .Type = SAPbobsCOM.BoFieldTypes.db_Date
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -483,7 +483,7 @@ Public Class clsCreateUDF
                 .TableName = "ORDR"
                 .Name = "VALRABEX_PDDATE"
                 .Description = "Planned Delivery Date"
-                .Type = 3
+                .Type = SAPbobsCOM.BoFieldTypes.db_Date
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
 
@@ -511,7 +511,7 @@ Public Class clsCreateUDF
                 .TableName = "ORDR"
                 .Name = "VALRABEX_BLANKET"
                 .Description = "Blanket Order"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 8
                 ' This field stores "N" and "Y", while VALRABEX_FPAID stores "No" and "Yes". Each
                 ' reader has to use the codes of its own field.
@@ -530,7 +530,7 @@ Public Class clsCreateUDF
                 .TableName = "ORDR"
                 .Name = "VALRABEX_ORDERTYPE"
                 .Description = "Order Type Allocation"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 150 caps the allocation text at 150 characters.
                 .Size = 150
             End With
@@ -542,7 +542,7 @@ Public Class clsCreateUDF
                 .Name = "VALRABEX_SHPCNO"
                 .Description = "Container Shipment No"
                 ' Numeric, so the container shipment number is held as a whole number.
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
 
@@ -553,7 +553,7 @@ Public Class clsCreateUDF
                 .Description = "Container No"
                 ' Here VALRABEX_CNTNO is numeric. The field of the same name on RDR1 is alpha with
                 ' Size 254, so a value moved between header and lines has to be converted.
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
         Catch ex As Exception
@@ -577,7 +577,7 @@ Public Class clsCreateUDF
                 .Description = "Request Delivery Date"
                 ' Same name and type as VALRABEX_RDDATE on ORDR, so header and line each carry
                 ' their own requested date.
-                .Type = 3
+                .Type = SAPbobsCOM.BoFieldTypes.db_Date
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
 
@@ -618,7 +618,7 @@ Public Class clsCreateUDF
                 .TableName = "RDR1"
                 .Name = "VALRABEX_MODCODE"
                 .Description = "Model/Style Code"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' 254 is the widest an alpha field can be. Longer text would need a memo field
                 ' (Type 1).
                 .Size = 254
@@ -630,7 +630,7 @@ Public Class clsCreateUDF
                 .TableName = "RDR1"
                 .Name = "VALRABEX_MODCODED"
                 .Description = "Model/Style Code Display"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Same width as VALRABEX_MODCODE, so a code copied into the display field fits
                 ' without cutting.
                 .Size = 254
@@ -642,7 +642,7 @@ Public Class clsCreateUDF
                 .TableName = "RDR1"
                 .Name = "VALRABEX_SOCUT"
                 .Description = "Send Out Cut Ticket"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' VALRABEX_SOCUT, VALRABEX_SOSTAGE and VALRABEX_SOCODE also exist on OPOR with the
                 ' same type and Size 8. Keep both tables in step if either changes, so copied
                 ' values still fit.
@@ -654,7 +654,7 @@ Public Class clsCreateUDF
                 .TableName = "RDR1"
                 .Name = "VALRABEX_SOSTAGE"
                 .Description = "Send Out Stage"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 8
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -663,7 +663,7 @@ Public Class clsCreateUDF
                 .TableName = "RDR1"
                 .Name = "VALRABEX_SOCODE"
                 .Description = "Send Out Code"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 8
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -674,7 +674,7 @@ Public Class clsCreateUDF
                 ' The PDC number is stored as alpha text of up to eight characters. Numeric
                 ' comparisons need conversion first.
                 .Description = "PDC Number"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 8
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -683,7 +683,7 @@ Public Class clsCreateUDF
                 .TableName = "RDR1"
                 .Name = "VALRABEX_PDCLINENRO"
                 .Description = "PDC Line Number"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' The line number is also text of up to eight characters, so "10" sorts before
                 ' "9".
                 .Size = 8
@@ -694,7 +694,7 @@ Public Class clsCreateUDF
                 .TableName = "RDR1"
                 .Name = "VALRABEX_SIZERUNCODE"
                 .Description = "Size Run Code"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 254
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -704,7 +704,7 @@ Public Class clsCreateUDF
                 .TableName = "RDR1"
                 .Name = "VALRABEX_BARCODE"
                 .Description = "Operation BarCode"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 200 caps the barcode text at 200 characters.
                 .Size = 200
             End With
@@ -715,7 +715,7 @@ Public Class clsCreateUDF
                 .TableName = "RDR1"
                 .Name = "VALRABEX_CNTNO"
                 .Description = "Container No"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Alpha 254 here, while VALRABEX_CNTNO on ORDR is numeric.
                 .Size = 254
             End With
@@ -809,7 +809,7 @@ Public Class clsCreateUDF
                 .TableName = "OCRD"
                 .Name = "VALRABEX_EDI"
                 .Description = "Is EDI"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 ' No DefaultValue is given, so readers must handle an empty value as well as "Y"
                 ' and "N".
@@ -826,7 +826,7 @@ Public Class clsCreateUDF
                 .TableName = "OCRD"
                 .Name = "VALRABEX_FACTOR"
                 .Description = "Factor"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 15 caps the factor text at 15 characters.
                 .Size = 15
             End With
@@ -836,7 +836,7 @@ Public Class clsCreateUDF
                 .TableName = "OCRD"
                 .Name = "VALRABEX_FACACC"
                 .Description = "Factor Account"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 15
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -847,8 +847,8 @@ Public Class clsCreateUDF
                 .Description = "Label File Name"
                 ' Type 1 is db_Memo with SubType 0. It is not held to the 254-character alpha
                 ' limit.
-                .Type = 1
-                .SubType = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Memo
+                .SubType = SAPbobsCOM.BoFldSubTypes.st_None
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -856,7 +856,7 @@ Public Class clsCreateUDF
                 .TableName = "OCRD"
                 .Name = "VALRABEX_EDIRECID"
                 .Description = "EDI Receiver ID"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 15 caps the receiver ID at 15 characters.
                 .Size = 15
             End With
@@ -866,7 +866,7 @@ Public Class clsCreateUDF
                 .TableName = "OCRD"
                 .Name = "VALRABEX_FOBCODE"
                 .Description = "FOB Code"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 20 caps the FOB code at 20 characters.
                 .Size = 20
             End With
@@ -876,7 +876,7 @@ Public Class clsCreateUDF
                 .TableName = "OCRD"
                 .Name = "VALRABEX_EDIVEND"
                 .Description = "Edi Vendor"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 15
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -885,7 +885,7 @@ Public Class clsCreateUDF
                 .TableName = "OCRD"
                 .Name = "VALRABEX_EDI856L"
                 .Description = "EDI 856 Level"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 10
                 ' Codes are the strings "0" and "1" inside a Size 10 alpha field. With no default,
                 ' an empty value means neither level is set.
@@ -902,7 +902,7 @@ Public Class clsCreateUDF
                 .TableName = "OCRD"
                 .Name = "VALRABEX_EDI810L"
                 .Description = "EDI 810 Level"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 10
                 ' Same code set as VALRABEX_EDI856L. Keep the three level fields in step so one
                 ' reader can handle all of them.
@@ -919,7 +919,7 @@ Public Class clsCreateUDF
                 .TableName = "OCRD"
                 .Name = "VALRABEX_EDI850L"
                 .Description = "EDI 850 Level"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 10
                 ' Third field with the same "0" and "1" codes and no default.
                 .ValidValues.Value = "0"
@@ -935,7 +935,7 @@ Public Class clsCreateUDF
                 .TableName = "OCRD"
                 .Name = "VALRABEX_Alloc"
                 .Description = "Uses Allocation Module"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 .ValidValues.Value = "N"
                 .ValidValues.Description = "No"
@@ -954,7 +954,7 @@ Public Class clsCreateUDF
                 .TableName = "OCRD"
                 .Name = "VALRABEX_AllocPrior"
                 .Description = "Allocation Priority"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 150 caps the priority text at 150 characters.
                 .Size = 150
             End With
@@ -965,7 +965,7 @@ Public Class clsCreateUDF
                 .TableName = "OCRD"
                 .Name = "VALRABEX_DefWarehouse"
                 .Description = "Allocation Deafult Warehouse"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 8 matches the warehouse code fields added to OWHS.
                 .Size = 8
             End With
@@ -975,7 +975,7 @@ Public Class clsCreateUDF
                 .TableName = "OCRD"
                 .Name = "VALRABEX_WarehouseBin"
                 .Description = "Allocation Warehouse Bin"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Alpha 254, the widest alpha field.
                 .Size = 254
             End With
@@ -985,7 +985,7 @@ Public Class clsCreateUDF
                 .TableName = "OCRD"
                 .Name = "VALRABEX_EUComm"
                 .Description = "Belongs to Eu Community"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 .ValidValues.Value = "N"
                 .ValidValues.Description = "No"
@@ -1017,7 +1017,7 @@ Public Class clsCreateUDF
                 .TableName = "ITT1"
                 .Name = "VALRABEX_Operation"
                 .Description = "Operation"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 ' Same name, codes and default as VALRABEX_Operation on OITM.
                 .ValidValues.Value = "Y"
@@ -1035,7 +1035,7 @@ Public Class clsCreateUDF
                 .TableName = "ITT1"
                 .Name = "VALRABEX_AddCost"
                 .Description = "Is Add Cost"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 .ValidValues.Value = "Y"
                 .ValidValues.Description = "Yes"
@@ -1052,7 +1052,7 @@ Public Class clsCreateUDF
                 .TableName = "ITT1"
                 .Name = "VALRABEX_LinkOper"
                 .Description = "Link Operation ItemCode"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 50 caps the linked item code at 50 characters.
                 .Size = 50
             End With
@@ -1075,7 +1075,7 @@ Public Class clsCreateUDF
                 .Description = "TRAPlatz"
                 ' The numeric fields from here through VALRABEX_anzahl have no EditSize, so they
                 ' use the default width.
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -1083,7 +1083,7 @@ Public Class clsCreateUDF
                 .TableName = "ITT1"
                 .Name = "VALRABEX_TR2APlat"
                 .Description = "TR2APlatz"
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -1091,7 +1091,7 @@ Public Class clsCreateUDF
                 .TableName = "ITT1"
                 .Name = "VALRABEX_TEAPlatz"
                 .Description = "TEAPlatz"
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -1099,7 +1099,7 @@ Public Class clsCreateUDF
                 .TableName = "ITT1"
                 .Name = "VALRABEX_menge_je"
                 .Description = "menge_je"
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -1107,7 +1107,7 @@ Public Class clsCreateUDF
                 .TableName = "ITT1"
                 .Name = "VALRABEX_menge_ze"
                 .Description = "menge_zeitje"
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -1115,7 +1115,7 @@ Public Class clsCreateUDF
                 .TableName = "ITT1"
                 .Name = "VALRABEX_nutzen"
                 .Description = "nutzen"
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -1123,7 +1123,7 @@ Public Class clsCreateUDF
                 .TableName = "ITT1"
                 .Name = "VALRABEX_anzahl"
                 .Description = "anzahl"
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -1131,7 +1131,7 @@ Public Class clsCreateUDF
                 .TableName = "ITT1"
                 .Name = "VALRABEX_bde"
                 .Description = "bde"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 ' Yes is stored as "J" here, not "Y". Readers must test for "J".
                 .ValidValues.Value = "J"
@@ -1149,7 +1149,7 @@ Public Class clsCreateUDF
                 .TableName = "ITT1"
                 .Name = "VALRABEX_aplatz_i"
                 .Description = "aplatz_id"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 50 caps the text at 50 characters.
                 .Size = 50
             End With
@@ -1160,7 +1160,7 @@ Public Class clsCreateUDF
                 .TableName = "ITT1"
                 .Name = "VALRABEX_SAM"
                 .Description = "Standard Allowed Minute"
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
                 ' Numeric with EditSize 11, so up to eleven digits. OITM has a VALRABEX_SAM of the
                 ' same type and width.
                 .EditSize = 11
@@ -1171,7 +1171,7 @@ Public Class clsCreateUDF
                 .TableName = "ITT1"
                 .Name = "VALRABEX_SEC"
                 .Description = "Seconds"
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
                 ' Same type and width as VALRABEX_SEC on OITM.
                 .EditSize = 11
             End With
@@ -1181,7 +1181,7 @@ Public Class clsCreateUDF
                 .TableName = "ITT1"
                 .Name = "VALRABEX_ResCode"
                 .Description = "Producction Resource"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 15 matches VALRABEX_ResCode on OITM, so a resource code copied between item
                 ' and bill line fits.
                 .Size = 15
@@ -1207,7 +1207,7 @@ Public Class clsCreateUDF
                 .TableName = "OBIN"
                 .Name = "VALRABEX_IsAllocation"
                 .Description = "Bin to Hard Allocation"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 .ValidValues.Value = "Y"
                 .ValidValues.Description = "Yes"
@@ -1239,7 +1239,7 @@ Public Class clsCreateUDF
                 .TableName = "OITT"
                 .Name = "VALRABEX_PPCC"
                 .Description = "Prepack CardCode"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 15 caps the partner code at 15 characters.
                 .Size = 15
             End With
@@ -1249,7 +1249,7 @@ Public Class clsCreateUDF
                 .TableName = "OITT"
                 .Name = "VALRABEX_PPCCST"
                 .Description = "Prepack ShipTo"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 50 caps the ship-to text at 50 characters.
                 .Size = 50
             End With
@@ -1260,7 +1260,7 @@ Public Class clsCreateUDF
                 .TableName = "OITT"
                 .Name = "VALRABEX_PPCode"
                 .Description = "Prepack Code"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Alpha 254, the widest alpha field.
                 .Size = 254
             End With
@@ -1287,7 +1287,7 @@ Public Class clsCreateUDF
                 .TableName = "OHEM"
                 .Name = "VALRABEX_OperCode"
                 .Description = "Deafult Operation Code"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 50
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1296,7 +1296,7 @@ Public Class clsCreateUDF
                 .TableName = "OHEM"
                 .Name = "VALRABEX_Shift"
                 .Description = "Deafult Shift"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 50
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1323,7 +1323,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_COL"
                 .Description = "Color"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' The color, model, scale, size and variable fields all use the 254-character
                 ' maximum for alpha.
                 .Size = 254
@@ -1334,7 +1334,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_MOD"
                 .Description = "Model"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 254
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1343,7 +1343,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_SCL"
                 .Description = "Scale"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 254
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1352,7 +1352,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_SIZE"
                 .Description = "Size"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 254
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1363,7 +1363,7 @@ Public Class clsCreateUDF
                 .Description = "Size Visual Order"
                 ' Numeric with the default width, so the order is a whole number. Sorting on it is
                 ' numeric, so 9 comes before 10.
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -1371,7 +1371,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_VAR"
                 .Description = "Variable"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 254
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1380,7 +1380,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_COO"
                 .Description = "Country of Origin"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 100 caps the country text at 100 characters.
                 .Size = 100
             End With
@@ -1391,8 +1391,8 @@ Public Class clsCreateUDF
                 .Name = "VALRABEX_YEAR"
                 .Description = "Year"
                 ' Numeric with st_None and EditSize 4, so up to four digits.
-                .Type = 2
-                .SubType = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
+                .SubType = SAPbobsCOM.BoFldSubTypes.st_None
                 .EditSize = 4
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1402,7 +1402,7 @@ Public Class clsCreateUDF
                 .Name = "VALRABEX_SSD"
                 .Description = "Ship Start Date"
                 ' Date fields take no Size.
-                .Type = 3
+                .Type = SAPbobsCOM.BoFieldTypes.db_Date
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -1410,7 +1410,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_SCD"
                 .Description = "Ship Cancel Date"
-                .Type = 3
+                .Type = SAPbobsCOM.BoFieldTypes.db_Date
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -1418,7 +1418,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_SEASON"
                 .Description = "Season"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 8 caps the season text at eight characters.
                 .Size = 8
             End With
@@ -1428,7 +1428,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_ACT"
                 .Description = "Active"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 .ValidValues.Add()
             End With
@@ -1439,7 +1439,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_M_GROUP"
                 .Description = "Model Group"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 50 caps the model group at 50 characters.
                 .Size = 50
             End With
@@ -1449,7 +1449,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_M_TYPE"
                 .Description = "Model Type"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Single character with no value list or default. Any one character is accepted.
                 .Size = 1
             End With
@@ -1459,7 +1459,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_LineCode"
                 .Description = "Product Line Code"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 50
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1468,7 +1468,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_Operation"
                 .Description = "Operation"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 .ValidValues.Value = "Y"
                 .ValidValues.Description = "Yes"
@@ -1486,7 +1486,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_AvlbToSO"
                 .Description = "Available to Send Out"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 .ValidValues.Value = "Y"
                 .ValidValues.Description = "Yes"
@@ -1504,7 +1504,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_Coll"
                 .Description = "Product Collection"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 100
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1514,7 +1514,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_SubColl"
                 .Description = "Product Sub Collection"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 100
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1523,7 +1523,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_Comp"
                 .Description = "Product Composition"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 8 caps the composition text at eight characters.
                 .Size = 8
             End With
@@ -1533,7 +1533,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_SimGrp"
                 .Description = "Product Simbols Group"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 254
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1542,7 +1542,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_Brand"
                 .Description = "Product Brand"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 30 caps the brand text at 30 characters.
                 .Size = 30
             End With
@@ -1552,7 +1552,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_RMaterial"
                 .Description = "Raw Material"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 .ValidValues.Value = "Y"
                 .ValidValues.Description = "Yes"
@@ -1569,7 +1569,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_SEASON"
                 .Description = "Product Season"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 100
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1578,7 +1578,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_SAM"
                 .Description = "Standard Allowance Time"
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
                 ' Numeric with EditSize 11, the same type and width as VALRABEX_SAM on ITT1.
                 .EditSize = 11
             End With
@@ -1589,7 +1589,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_ResCode"
                 .Description = "Producction Resource"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 15 matches VALRABEX_ResCode on ITT1.
                 .Size = 15
             End With
@@ -1600,7 +1600,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_SEC"
                 .Description = "Seconds"
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
                 .EditSize = 11
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1610,7 +1610,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_ITYPE"
                 .Description = "Item Type"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 ' Four one-letter codes with descriptions from Ftrans. No default is set, so an
                 ' empty value means no item type.
@@ -1633,7 +1633,7 @@ Public Class clsCreateUDF
                 .TableName = "OITM"
                 .Name = "VALRABEX_PCKTYPE"
                 .Description = "Package Type"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 10 matches VALRABEX_PCKCODE on OPKG.
                 .Size = 10
             End With
@@ -1661,8 +1661,8 @@ Public Class clsCreateUDF
                 .Description = "Handling Time Item Warehouse"
                 ' Numeric with EditSize 4, so the handling time holds up to four digits, at most
                 ' 9999.
-                .Type = 2
-                .SubType = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
+                .SubType = SAPbobsCOM.BoFldSubTypes.st_None
                 .EditSize = 4
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1671,7 +1671,7 @@ Public Class clsCreateUDF
                 .TableName = "OWHS"
                 .Name = "VALRABEX_IDCU"
                 .Description = "Customer ID"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 12 caps the customer ID at 12 characters.
                 .Size = 12
             End With
@@ -1681,7 +1681,7 @@ Public Class clsCreateUDF
                 .TableName = "OWHS"
                 .Name = "VALRABEX_ITWHSE"
                 .Description = "Master Warehouse Code"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 8 is the width used for every warehouse code field in this class.
                 .Size = 8
             End With
@@ -1691,7 +1691,7 @@ Public Class clsCreateUDF
                 .TableName = "OWHS"
                 .Name = "VALRABEX_ISITW"
                 .Description = "In Transit Warehouse"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 .ValidValues.Value = "Y"
                 .ValidValues.Description = "Yes"
@@ -1708,7 +1708,7 @@ Public Class clsCreateUDF
                 .TableName = "OWHS"
                 .Name = "VALRABEX_ALWHSE"
                 .Description = "Allocated Master Whs Code"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 8, the same width as VALRABEX_ITWHSE.
                 .Size = 8
             End With
@@ -1718,7 +1718,7 @@ Public Class clsCreateUDF
                 .TableName = "OWHS"
                 .Name = "VALRABEX_ISALW"
                 .Description = "Is Allocated Warehouse"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 .ValidValues.Value = "Y"
                 .ValidValues.Description = "Yes"
@@ -1735,7 +1735,7 @@ Public Class clsCreateUDF
                 .TableName = "OWHS"
                 .Name = "VALRABEX_IN_ATP"
                 .Description = "Include in ATP"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 1
                 .ValidValues.Value = "Y"
                 .ValidValues.Description = "Yes"
@@ -1753,7 +1753,7 @@ Public Class clsCreateUDF
                 .TableName = "OWHS"
                 .Name = "VALRABEX_VENDOR"
                 .Description = "WAREHOUSE VENDOR"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 15 caps the vendor and customer codes at 15 characters each.
                 .Size = 15
             End With
@@ -1763,7 +1763,7 @@ Public Class clsCreateUDF
                 .TableName = "OWHS"
                 .Name = "VALRABEX_CUSTOMER"
                 .Description = "WAREHOUSE CUSTOMER"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 15
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1788,7 +1788,7 @@ Public Class clsCreateUDF
                 .TableName = "CRD1"
                 .Name = "VALRABEX_BPDC"
                 .Description = "Distribution Center"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 4 caps the distribution center code at four characters. A five-character
                 ' code will not fit.
                 .Size = 4
@@ -1799,7 +1799,7 @@ Public Class clsCreateUDF
                 .TableName = "CRD1"
                 .Name = "VALRABEX_BPSTORE"
                 .Description = "Store Name"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 50
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1826,7 +1826,7 @@ Public Class clsCreateUDF
                 ' 8.
                 .Name = "VALRABEX_SOCUT"
                 .Description = "Send Out Cut Ticket"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 8
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1835,7 +1835,7 @@ Public Class clsCreateUDF
                 .TableName = "OPOR"
                 .Name = "VALRABEX_SOSTAGE"
                 .Description = "Send Out Stage"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 8
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1844,7 +1844,7 @@ Public Class clsCreateUDF
                 .TableName = "OPOR"
                 .Name = "VALRABEX_SOCODE"
                 .Description = "Send Out Code"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 8
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -1854,8 +1854,8 @@ Public Class clsCreateUDF
                 .Name = "VALRABEX_EE"
                 .Description = "Embroidery Engraving"
                 ' Memo field, not held to 254 characters.
-                .Type = 1
-                .SubType = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Memo
+                .SubType = SAPbobsCOM.BoFldSubTypes.st_None
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -1863,7 +1863,7 @@ Public Class clsCreateUDF
                 .TableName = "OPOR"
                 .Name = "VALRABEX_OSSTATUS"
                 .Description = ""
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 30 caps the status text at 30 characters.
                 .Size = 30
             End With
@@ -1875,7 +1875,7 @@ Public Class clsCreateUDF
                 .Name = "VALRABEX_ETA"
                 .Description = ""
                 ' Date field with no Size.
-                .Type = 3
+                .Type = SAPbobsCOM.BoFieldTypes.db_Date
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
 
@@ -1898,7 +1898,7 @@ Public Class clsCreateUDF
                 .TableName = "OWOR"
                 .Name = "VALRABEX_CUTTIC"
                 .Description = "Cut Ticket No"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 8, the same width as VALRABEX_SOCUT on RDR1 and OPOR.
                 .Size = 8
             End With
@@ -1938,7 +1938,7 @@ Public Class clsCreateUDF
                 .Description = "Sales Order Orig. Line"
                 ' The line and quotation references below are numeric with the default width, so
                 ' they hold whole numbers.
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -1946,7 +1946,7 @@ Public Class clsCreateUDF
                 .TableName = "OWOR"
                 .Name = "VALRABEX_SQEntry"
                 .Description = "Sales Quotation DocEntry"
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -1954,7 +1954,7 @@ Public Class clsCreateUDF
                 .TableName = "OWOR"
                 .Name = "VALRABEX_SQNum"
                 .Description = "Sales Quotation Number"
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -1962,7 +1962,7 @@ Public Class clsCreateUDF
                 .TableName = "OWOR"
                 .Name = "VALRABEX_SQLine"
                 .Description = "Sales Quotation Line"
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
             oUserFieldsMD = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
@@ -1971,7 +1971,7 @@ Public Class clsCreateUDF
                 .Name = "VALRABEX_SBS"
                 .Description = "Segmentation by Size"
                 ' Numeric with the default width.
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
         Catch ex As Exception
@@ -1993,7 +1993,7 @@ Public Class clsCreateUDF
                 .TableName = "WOR1"
                 .Name = "VALRABEX_EXTCOSTC"
                 .Description = "Extra Cost Commnets"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Alpha 254, the widest alpha field.
                 .Size = 254
             End With
@@ -2017,7 +2017,7 @@ Public Class clsCreateUDF
                 .TableName = "OWTR"
                 .Name = "VALRABEX_SENDOUT"
                 .Description = "Send Out"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 254
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -2043,7 +2043,7 @@ Public Class clsCreateUDF
                 ' Comparisons on them are textual, so "10" sorts before "9" unless converted.
                 .Name = "VALRABEX_DOCTYPE"
                 .Description = "Document Type"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 254
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -2052,7 +2052,7 @@ Public Class clsCreateUDF
                 .TableName = "WTR1"
                 .Name = "VALRABEX_DOCENTRY"
                 .Description = "Document Entry"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 254
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -2061,7 +2061,7 @@ Public Class clsCreateUDF
                 .TableName = "WTR1"
                 .Name = "VALRABEX_DOCLINE"
                 .Description = "Document Line"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 254
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -2070,7 +2070,7 @@ Public Class clsCreateUDF
                 .TableName = "WTR1"
                 .Name = "VALRABEX_PRODGRP"
                 .Description = "Product Group"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Alpha 254, the widest alpha field.
                 .Size = 254
             End With
@@ -2095,7 +2095,7 @@ Public Class clsCreateUDF
                 .TableName = "OCLG"
                 .Name = "VALRABEX_PRDCODE"
                 .Description = "Product Code"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' The text fields on this table all use the 254-character alpha maximum.
                 .Size = 254
             End With
@@ -2105,7 +2105,7 @@ Public Class clsCreateUDF
                 .TableName = "OCLG"
                 .Name = "VALRABEX_SMPLCODE"
                 .Description = "Product Sample Code"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 254
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -2115,7 +2115,7 @@ Public Class clsCreateUDF
                 .TableName = "OCLG"
                 .Name = "VALRABEX_WORKF"
                 .Description = "Type workflow"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 254
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -2124,7 +2124,7 @@ Public Class clsCreateUDF
                 .TableName = "OCLG"
                 .Name = "VALRABEX_WORKF2"
                 .Description = "Type workflow 2"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 254
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -2133,7 +2133,7 @@ Public Class clsCreateUDF
                 .TableName = "OCLG"
                 .Name = "VALRABEX_PROYECT"
                 .Description = "Code proyect"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 254
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -2142,7 +2142,7 @@ Public Class clsCreateUDF
                 .TableName = "OCLG"
                 .Name = "VALRABEX_STATUS"
                 .Description = "Status"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 .Size = 254
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
@@ -2152,7 +2152,7 @@ Public Class clsCreateUDF
                 .Name = "VALRABEX_JOBID"
                 .Description = "Job Id"
                 ' Numeric with the default width, so the job ID is a whole number.
-                .Type = 2
+                .Type = SAPbobsCOM.BoFieldTypes.db_Numeric
             End With
             oCommon.AddUDF(oUserFieldsMD, sTable)
 
@@ -2177,7 +2177,7 @@ Public Class clsCreateUDF
                 .TableName = "CPRF"
                 .Name = "VALRABEX_MOD"
                 .Description = "Modified"
-                .Type = 0
+                .Type = SAPbobsCOM.BoFieldTypes.db_Alpha
                 ' Size 2 caps the value at two characters.
                 .Size = 2
             End With
