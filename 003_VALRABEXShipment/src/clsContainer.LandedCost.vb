@@ -267,7 +267,7 @@ Partial Public Class clsContainer
         Dim formObj1 As SAPbouiCOM.Form = Nothing
         Dim Matrix2 As SAPbouiCOM.Matrix = Nothing
         Dim oCheck As Integer = 0
-        Dim senor As Integer
+        Dim CntnrNum As Integer
         Dim selrow As Integer = -1
         Dim I As Integer = -1
         Try
@@ -298,13 +298,13 @@ Partial Public Class clsContainer
                 Exit Sub
             End If
 
-            senor = CInt(Matrix0.GetCellSpecific("CntnrNum", selrow).Value.ToString())
+            CntnrNum = CInt(Matrix0.GetCellSpecific("CntnrNum", selrow).Value.ToString())
 
-            If senor = -1 Then Exit Sub
+            If CntnrNum = -1 Then Exit Sub
 
             mFrmPackingagainstContainer = New clsPackingAgainstContainer()
             mFrmPackingagainstContainer.MenuEvent(pVal, bubbleEvent, pVal.MenuUID)
-            mFrmPackingagainstContainer.LoadData(senor.ToString().Trim, formObj1.DataSources.DBDataSources.Item("@VALRABEX_CNTM").GetValue("DocEntry", 0).ToString().Trim)
+            mFrmPackingagainstContainer.LoadData(CntnrNum.ToString().Trim, formObj1.DataSources.DBDataSources.Item("@VALRABEX_CNTM").GetValue("DocEntry", 0).ToString().Trim)
             mFrmPackingagainstContainer.ValidateNewLine(-1)
 
         Catch ex As Exception
