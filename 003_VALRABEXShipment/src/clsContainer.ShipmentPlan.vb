@@ -86,9 +86,9 @@ Partial Public Class clsContainer
             Dim Matrix = CType(oForm.Items.Item("4").Specific, SAPbouiCOM.Matrix)
             ' The scan runs from the bottom, so with several rows selected the lowest one on
             ' screen gives the block quantity.
-            For olmCou As Integer = Matrix.RowCount To 1 Step -1
-                If Matrix.IsRowSelected(olmCou) Then
-                    blockQty = Convert.ToDouble(Matrix.GetCellSpecific("Quantity1", olmCou).Value, CultureInfo.InvariantCulture) + Convert.ToDouble(Matrix.GetCellSpecific("Quantity2", olmCou).Value, CultureInfo.InvariantCulture)
+            For row As Integer = Matrix.RowCount To 1 Step -1
+                If Matrix.IsRowSelected(row) Then
+                    blockQty = Convert.ToDouble(Matrix.GetCellSpecific("Quantity1", row).Value, CultureInfo.InvariantCulture) + Convert.ToDouble(Matrix.GetCellSpecific("Quantity2", row).Value, CultureInfo.InvariantCulture)
                     Exit For
                 End If
 
@@ -97,8 +97,8 @@ Partial Public Class clsContainer
             ' avoids dividing by zero.
             If blockQty > 0.0 Then
                 Matrix = CType(oForm.Items.Item("15").Specific, SAPbouiCOM.Matrix)
-                For olmCou As Integer = Matrix.RowCount To 1 Step -1
-                    sysQty = sysQty + Convert.ToDouble(Matrix.GetCellSpecific("Quantity", olmCou).Value, CultureInfo.InvariantCulture)
+                For row As Integer = Matrix.RowCount To 1 Step -1
+                    sysQty = sysQty + Convert.ToDouble(Matrix.GetCellSpecific("Quantity", row).Value, CultureInfo.InvariantCulture)
                 Next
                 oForm.DataSources.UserDataSources.Item("SYS_65").ValueEx = sysQty
                 ' This is the share of the block already loaded, in percent. For example, 50
