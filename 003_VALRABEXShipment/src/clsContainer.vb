@@ -126,20 +126,20 @@ Partial Public Class clsContainer
             ' checkbox is not bound to a table field.
             oForm.DataSources.UserDataSources.Add("EditSource", SAPbouiCOM.BoDataType.dt_SHORT_TEXT, 1)
 
-            Dim x0 As SAPbouiCOM.Item = oForm.Items.Add("CkModCol", SAPbouiCOM.BoFormItemTypes.it_CHECK_BOX)
-            x0.Width = 200
-            x0.Top = oForm.Items.Item("18").Top
-            x0.Left = oForm.Items.Item("15").Left
+            Dim oCheckItem As SAPbouiCOM.Item = oForm.Items.Add("CkModCol", SAPbouiCOM.BoFormItemTypes.it_CHECK_BOX)
+            oCheckItem.Width = 200
+            oCheckItem.Top = oForm.Items.Item("18").Top
+            oCheckItem.Left = oForm.Items.Item("15").Left
             ' Ticking the checkbox does not switch the form into Update mode.
-            x0.AffectsFormMode = False
+            oCheckItem.AffectsFormMode = False
             ' In OK mode the checkbox is editable only when the Container27 query returns
             ' exactly "Y". Any other result, including no row, leaves it locked.
             If GetScalar(String.Format(GlobalObjects.DbRes.GetString("Container27")), Nothing) = "Y" Then
-                x0.SetAutoManagedAttribute(SAPbouiCOM.BoAutoManagedAttr.ama_Editable, SAPbouiCOM.BoAutoFormMode.afm_Ok, SAPbouiCOM.BoModeVisualBehavior.mvb_True)
+                oCheckItem.SetAutoManagedAttribute(SAPbouiCOM.BoAutoManagedAttr.ama_Editable, SAPbouiCOM.BoAutoFormMode.afm_Ok, SAPbouiCOM.BoModeVisualBehavior.mvb_True)
             Else
-                x0.SetAutoManagedAttribute(SAPbouiCOM.BoAutoManagedAttr.ama_Editable, SAPbouiCOM.BoAutoFormMode.afm_Ok, SAPbouiCOM.BoModeVisualBehavior.mvb_False)
+                oCheckItem.SetAutoManagedAttribute(SAPbouiCOM.BoAutoManagedAttr.ama_Editable, SAPbouiCOM.BoAutoFormMode.afm_Ok, SAPbouiCOM.BoModeVisualBehavior.mvb_False)
             End If
-            Dim oCheckBox As SAPbouiCOM.CheckBox = x0.Specific
+            Dim oCheckBox As SAPbouiCOM.CheckBox = oCheckItem.Specific
             oCheckBox.DataBind.SetBound(True, "", "EditSource")
             oCheckBox.Caption = "Update Container Qty Manually"
             Dim oDt As SAPbouiCOM.DataTable
@@ -231,11 +231,11 @@ Partial Public Class clsContainer
 
             ' The grid is hidden and only carries DT_4. It is placed 20 pixels below item "18"
             ' with the same width as matrix "9".
-            Dim x01 As SAPbouiCOM.Item = oForm.Items.Add("Grid", SAPbouiCOM.BoFormItemTypes.it_GRID)
-            x01.Top = oForm.Items.Item("18").Top + 20
-            x01.Width = oForm.Items.Item("9").Width
-            x01.Left = 250
-            x01.Visible = False
+            Dim oGridItem As SAPbouiCOM.Item = oForm.Items.Add("Grid", SAPbouiCOM.BoFormItemTypes.it_GRID)
+            oGridItem.Top = oForm.Items.Item("18").Top + 20
+            oGridItem.Width = oForm.Items.Item("9").Width
+            oGridItem.Left = 250
+            oGridItem.Visible = False
             Dim oGrid As SAPbouiCOM.Grid = oForm.Items.Item("Grid").Specific
             oGrid.DataTable = oForm.DataSources.DataTables.Item("DT_4")
 
