@@ -30,7 +30,7 @@ Public Class clsChangeUdfType
 
     Private Sub FormatForm()
         Dim oform As SAPbouiCOM.Form = Nothing
-        Dim omatrix As SAPbouiCOM.ComboBox = Nothing
+        Dim oCombo As SAPbouiCOM.ComboBox = Nothing
         Dim oLData As New clsComboData
         Try
             oform = SBO_Application.Forms.Item("VALRABEX_CHANGETYPE")
@@ -41,18 +41,18 @@ Public Class clsChangeUdfType
             oLData.LoadVALRABEXTable(CType(oform.Items.Item("cmbTable").Specific, SAPbouiCOM.ComboBox))
             oLData = Nothing
 
-            omatrix = CType(oform.Items.Item("cmbType").Specific, SAPbouiCOM.ComboBox)
-            omatrix.ValidValues.Add("A", "Alphanumeric")
-            omatrix.ValidValues.Add("N", "Numeric")
-            omatrix.ValidValues.Add("D", "Date/Time")
-            omatrix.ValidValues.Add("U", "Units and Totals")
-            omatrix.ValidValues.Add("G", "General")
+            oCombo = CType(oform.Items.Item("cmbType").Specific, SAPbouiCOM.ComboBox)
+            oCombo.ValidValues.Add("A", "Alphanumeric")
+            oCombo.ValidValues.Add("N", "Numeric")
+            oCombo.ValidValues.Add("D", "Date/Time")
+            oCombo.ValidValues.Add("U", "Units and Totals")
+            oCombo.ValidValues.Add("G", "General")
 
-            omatrix = CType(oform.Items.Item("cmbTaTyp").Specific, SAPbouiCOM.ComboBox)
+            oCombo = CType(oform.Items.Item("cmbTaTyp").Specific, SAPbouiCOM.ComboBox)
             ' The empty entry lets the UDO type stay blank.
-            omatrix.ValidValues.Add("", "")
-            omatrix.ValidValues.Add("1", "Master")
-            omatrix.ValidValues.Add("3", "Document")
+            oCombo.ValidValues.Add("", "")
+            oCombo.ValidValues.Add("1", "Master")
+            oCombo.ValidValues.Add("3", "Document")
 
         Catch ex As Exception
             Call GlobalFunctions.Util_GenErrorLog("FormatForm", ex, Nothing, Nothing, True)
