@@ -1066,7 +1066,7 @@ Public Class clsContainerWizard
     End Sub
 
     Private Sub Event_Validate(ByVal FormUID As String, ByRef pVal As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean)
-        Dim oCombo As SAPbouiCOM.EditText
+        Dim oEdit As SAPbouiCOM.EditText
         Dim strSQLitems As String = String.Empty
         Dim Packageitems As String = String.Empty
         Dim oDT12 As SAPbouiCOM.DataTable
@@ -1080,7 +1080,7 @@ Public Class clsContainerWizard
             ' Reacts only to a user edit of field 11 before validation, not to changes made by
             ' code.
             If pVal.BeforeAction = True And pVal.ItemUID = "11" And pVal.ItemChanged = True And pVal.InnerEvent = False Then
-                oCombo = oForm.Items.Item("11").Specific
+                oEdit = oForm.Items.Item("11").Specific
                 oDT12 = oForm.DataSources.DataTables.Item("8")
                 oGrid2 = oForm.Items.Item("8").Specific
                 For i = 0 To oGrid2.Rows.SelectedRows.Count - 1
@@ -1096,10 +1096,10 @@ Public Class clsContainerWizard
                 oDT12 = oForm.DataSources.DataTables.Item("9")
                 oGrid2 = oForm.Items.Item("9").Specific
                 strSQLitems = String.Format(DbRes.GetString("ContainerWizard03"), oForm.DataSources.UserDataSources.Item("CntrID").ValueEx, Packageitems, oCompany.CompanyDB)
-                If Not String.IsNullOrEmpty(oCombo.Value.ToString.Trim) Then
+                If Not String.IsNullOrEmpty(oEdit.Value.ToString.Trim) Then
                     ' ContainerWizard04 is appended to the ContainerWizard03 text as a further
                     ' clause. The two resources must stay valid together as one statement.
-                    strSQLitems = strSQLitems & "  " & String.Format(DbRes.GetString("ContainerWizard04"), oCombo.Value.ToString.Trim.Replace("'", "''"), oCompany.CompanyDB)
+                    strSQLitems = strSQLitems & "  " & String.Format(DbRes.GetString("ContainerWizard04"), oEdit.Value.ToString.Trim.Replace("'", "''"), oCompany.CompanyDB)
                 End If
                 oGrid2.DataTable = oDT12
                 oGrid2.DataTable.ExecuteQuery(strSQLitems)
