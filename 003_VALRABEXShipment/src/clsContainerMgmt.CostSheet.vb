@@ -17,8 +17,8 @@ Partial Public Class clsContainerMgmt
         oForm = SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item(gForm)
         Dim ActCost As Double
         Dim ExpCost As Double
-        Dim ocombo As SAPbouiCOM.DBDataSource
-        ocombo = oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM_OIPF")
+        Dim oDBDataSource As SAPbouiCOM.DBDataSource
+        oDBDataSource = oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM_OIPF")
         oMatrix = oForm.Items.Item("0_U_G").Specific
         Dim oMatrix1 As SAPbouiCOM.Matrix = oForm.Items.Item("1_U_G").Specific
         Try
@@ -96,7 +96,7 @@ Partial Public Class clsContainerMgmt
             oForm.Freeze(False)
             ActCost = Nothing
             ExpCost = Nothing
-            ocombo = Nothing
+            oDBDataSource = Nothing
 
         End Try
     End Sub
