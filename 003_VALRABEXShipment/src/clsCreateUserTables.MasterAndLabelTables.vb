@@ -49,7 +49,7 @@ Partial Public Class clsCreateUserTables
     Private Sub ContainerMaster()
         Dim sTable As String
         Dim oUDF As SAPbobsCOM.UserFieldsMD
-        Dim oMatrixUDO As clsCreateUserTables.CreateUDO
+        Dim oCreateUDO As clsCreateUserTables.CreateUDO
         oUDF = Nothing
         Try
             ' A master-data table type lets the container types be registered as the master-data
@@ -162,13 +162,13 @@ Partial Public Class clsCreateUserTables
             oCommon.AddUDF(oUDF, sTable)
 
             ''UDO Registration: Container Master
-            oMatrixUDO = New clsCreateUserTables.CreateUDO
+            oCreateUDO = New clsCreateUserTables.CreateUDO
             ' The UDO is registered only after CreateTable succeeded and every field call
             ' returned, because it is built on this table. Any exception in an earlier field
             ' skips the registration.
-            oMatrixUDO.CreateContainerMaster()
+            oCreateUDO.CreateContainerMaster()
             ' The registration object is used once and its reference dropped right away.
-            oMatrixUDO = Nothing
+            oCreateUDO = Nothing
         Catch ex As Exception
             ' An exception from any single field ends the method here. The fields after it and
             ' the UDO registration are then not attempted.
