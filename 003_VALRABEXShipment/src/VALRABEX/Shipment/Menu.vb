@@ -2019,7 +2019,7 @@ Public Class Menu
                 Case "CopyToShipping"
                     Dim UId As String
                     Dim SONo As String
-                    Dim ocKey As New ClsCopyFromSOPO
+                    Dim oCopyFromSOPO As New ClsCopyFromSOPO
                     Dim oKey As Object = Nothing
 
                     If pVal.BeforeAction = False And pVal.InnerEvent = False Then
@@ -2028,8 +2028,8 @@ Public Class Menu
                         SONo = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPOR").GetValue("DocEntry", 0)
                         UId = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPOR").GetValue("CardCode", 0)
                         If Not String.IsNullOrEmpty(SONo) Then
-                            ocKey.Load(SONo, "22", 1, False, "%")
-                            ocKey = Nothing
+                            oCopyFromSOPO.Load(SONo, "22", 1, False, "%")
+                            oCopyFromSOPO = Nothing
                         End If
                     End If
 
