@@ -2202,14 +2202,14 @@ Public Class Menu
                         oForm = SBO_Application.Forms.ActiveForm
                         If oForm.TypeEx = "VALRABEX_CNTM" Then
 
-                            Dim ocClas As New clsContainerMgmt
+                            Dim oContainerMgmt As New clsContainerMgmt
                             Dim oMessge As Integer = SBO_Application.MessageBox("Confirm to remove Shipment & Container Document No " & Trim(oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").GetValue("DocEntry", 0)) & "? After cancel document can't be accessed", 2, "Yes", "No")
                             If oMessge = 2 Then
                                 BubbleEvent = False
                             Else
                                 ' CheckDeleted returning True lets the client go ahead with the
                                 ' removal. False shows the error below and cancels it.
-                                If ocClas.CheckDeleted(oForm) Then
+                                If oContainerMgmt.CheckDeleted(oForm) Then
 
                                 Else
                                     SBO_Application.StatusBar.SetText("Shipment - Container Created. Document can't removed ", SAPbouiCOM.BoMessageTime.bmt_Short, SAPbouiCOM.BoStatusBarMessageType.smt_Error)
@@ -2217,7 +2217,7 @@ Public Class Menu
                                     Exit Sub
                                 End If
                             End If
-                            ocClas = Nothing
+                            oContainerMgmt = Nothing
                         End If
                     End If
                     oForm = Nothing
