@@ -1953,9 +1953,9 @@ Public Class Menu
 
                 Case "CntnrWizPackingList"
                     If Not pVal.BeforeAction Then
-                        Dim oConMgmt As New clsContainerWizard
-                        Call oConMgmt.ShowConatinerPacking(pVal, BubbleEvent, pVal.MenuUID)
-                        oConMgmt = Nothing
+                        Dim oContainerWizard As New clsContainerWizard
+                        Call oContainerWizard.ShowConatinerPacking(pVal, BubbleEvent, pVal.MenuUID)
+                        oContainerWizard = Nothing
                     End If
 
                 Case "PackingWizard"
