@@ -206,7 +206,7 @@ Module GlobalFunctions
     ''' False after showing the setup screen when the connection cannot be opened.
     ''' </summary>
     Function SQLConnect() As Boolean
-        Dim sqlTeb As clsSqlSetup
+        Dim oSqlSetup As clsSqlSetup
 
         Dim strDBUser As String
         Dim success As Boolean = True
@@ -221,17 +221,17 @@ Module GlobalFunctions
                 End If
             End If
 
-            sqlTeb = New clsSqlSetup
+            oSqlSetup = New clsSqlSetup
 
             success = True
 
-            strDBUser = sqlTeb.GetSQLUser()
+            strDBUser = oSqlSetup.GetSQLUser()
             ' An empty SQL user from the setup falls back to the company's database user.
             If strDBUser = "" Then strDBUser = oCompany.DbUserName
             ' The Report* globals are set before connecting, so they hold these values even
             ' when the open below fails.
             ReportDBUser = strDBUser
-            ReportDBPass = sqlTeb.GetSQLPassword()
+            ReportDBPass = oSqlSetup.GetSQLPassword()
             ReportServer = oCompany.Server
             ReportDB = oCompany.CompanyDB
 
@@ -240,10 +240,10 @@ Module GlobalFunctions
 
                     ' A trusted connection uses the Windows identity, and the stored user and
                     ' password are ignored.
-                    If sqlTeb.GetIsTrustConnection = "Y" Then
+                    If oSqlSetup.GetIsTrustConnection = "Y" Then
                         oConString = ("Data Source=" + oCompany.Server + ";Initial Catalog=" + oCompany.CompanyDB + "; Trusted_Connection=True;Application Name=Shipment;Workstation ID=" + My.Computer.Name)
                     Else
-                        oConString = ("Data Source=" + oCompany.Server + ";Initial Catalog=" + oCompany.CompanyDB + ";User ID=" + strDBUser + ";Password=" + sqlTeb.GetSQLPassword + ";Application Name=Shipment;Workstation ID=" + My.Computer.Name)
+                        oConString = ("Data Source=" + oCompany.Server + ";Initial Catalog=" + oCompany.CompanyDB + ";User ID=" + strDBUser + ";Password=" + oSqlSetup.GetSQLPassword + ";Application Name=Shipment;Workstation ID=" + My.Computer.Name)
                     End If
                     If (oConnection Is Nothing) Then
                         oConnection = New SqlConnection
@@ -251,7 +251,7 @@ Module GlobalFunctions
                 Else
                     oCSB = New System.Data.Odbc.OdbcConnectionStringBuilder
                     oCSB.Add("UID", strDBUser)
-                    oCSB.Add("PWD", sqlTeb.GetSQLPassword)
+                    oCSB.Add("PWD", oSqlSetup.GetSQLPassword)
                     oCSB.Add("SERVERNODE", oCompany.Server)
                     oCSB.Add("DATABASE", oCompany.CompanyDB)
                     If Environment.Is64BitProcess Then
@@ -276,7 +276,7 @@ Module GlobalFunctions
                 ' Any failure to open lands here. The user is sent to the SQL setup screen,
                 ' and the method returns False without logging.
                 SAPbouiCOM.Framework.Application.SBO_Application.MessageBox("Shipment - " + Ftrans("dbsettingsnotvalid"))
-                sqlTeb.MenuEvent_SQLSetupStart()
+                oSqlSetup.MenuEvent_SQLSetupStart()
                 success = False
             End Try
 
