@@ -668,7 +668,7 @@ Module GlobalFunctions
     Function GetQueryDataSet(ByVal pSQL As String) As DataSet
         Dim sqlCommand As SqlCommand
         Dim sqlData As SqlClient.SqlDataAdapter = New SqlClient.SqlDataAdapter
-        Dim dataSet_Renamed As DataSet = New DataSet
+        Dim oDataSet As DataSet = New DataSet
 
         GetQueryDataSet = Nothing
         Try
@@ -684,8 +684,8 @@ Module GlobalFunctions
 
             End With
             sqlData.SelectCommand = sqlCommand
-            sqlData.Fill(dataSet_Renamed)
-            Return dataSet_Renamed
+            sqlData.Fill(oDataSet)
+            Return oDataSet
         Catch ex As Exception
             Util_GenErrorLog("GetQueryDataSet", ex)
         End Try
