@@ -131,7 +131,7 @@ Partial Public Class clsContainerMgmt
     ''' table always matches line c of the data source.
     ''' </summary>
     Private Sub GetRowStockData()
-        Dim oRer As Object = Nothing
+        Dim oReader As Object = Nothing
         Try
 
             Dim ls_ObjType As String
@@ -167,24 +167,24 @@ Partial Public Class clsContainerMgmt
                         If oDBSource_Linea.GetValue("U_BaseEntry", c) <> "" Then
                             ls_query = String.Format(DbRes.GetString("ContainerMgmt17"), oDBSource_Linea.GetValue("U_BaseEntry", c).Trim, oDBSource_Linea.GetValue("U_BaseLine", c).Trim)
 
-                            oRer = GetQuery(ls_query)
+                            oReader = GetQuery(ls_query)
 
-                            If oRer.Read = True Then
+                            If oReader.Read = True Then
                                 ' Values are converted with the invariant culture, so a
                                 ' decimal point is read the same way whatever the client's
                                 ' regional settings are.
-                                lDT_Qty.SetValue("OrdQty", c, Convert.ToDouble(oRer.Item("OrdQty"), CultureInfo.InvariantCulture))
-                                lDT_Qty.SetValue("QtyRcvd", c, Convert.ToDouble(oRer.Item("OrdQty"), CultureInfo.InvariantCulture))
-                                lDT_Qty.SetValue("OnHand", c, Convert.ToDouble(oRer.Item("OnHand"), CultureInfo.InvariantCulture))
-                                lDT_Qty.SetValue("Price", c, Convert.ToDouble(oRer.Item("U_Price"), CultureInfo.InvariantCulture))
+                                lDT_Qty.SetValue("OrdQty", c, Convert.ToDouble(oReader.Item("OrdQty"), CultureInfo.InvariantCulture))
+                                lDT_Qty.SetValue("QtyRcvd", c, Convert.ToDouble(oReader.Item("OrdQty"), CultureInfo.InvariantCulture))
+                                lDT_Qty.SetValue("OnHand", c, Convert.ToDouble(oReader.Item("OnHand"), CultureInfo.InvariantCulture))
+                                lDT_Qty.SetValue("Price", c, Convert.ToDouble(oReader.Item("U_Price"), CultureInfo.InvariantCulture))
 
-                                lDT_Qty.SetValue("Weight", c, Convert.ToDouble(oRer.Item("BWeight1"), CultureInfo.InvariantCulture))
-                                lDT_Qty.SetValue("Volume", c, Convert.ToDouble(oRer.Item("BVolume"), CultureInfo.InvariantCulture))
-                                lDT_Qty.SetValue("TrnsCode", c, oRer.Item("TrnsCode"))
+                                lDT_Qty.SetValue("Weight", c, Convert.ToDouble(oReader.Item("BWeight1"), CultureInfo.InvariantCulture))
+                                lDT_Qty.SetValue("Volume", c, Convert.ToDouble(oReader.Item("BVolume"), CultureInfo.InvariantCulture))
+                                lDT_Qty.SetValue("TrnsCode", c, oReader.Item("TrnsCode"))
                             End If
                             ' Each reader is closed before the next line's query runs, so that
                             ' only one stays open.
-                            oRer.Close()
+                            oReader.Close()
                         End If
                     Next
                     lMtx_Draft.LoadFromDataSource()
@@ -196,19 +196,19 @@ Partial Public Class clsContainerMgmt
                     For c = 0 To oDBSource_Linea.Size - 1
 
                         ls_query = String.Format(DbRes.GetString("ContainerMgmt16"), oDBSource_Linea.GetValue("U_BaseEntry", c).Trim, oDBSource_Linea.GetValue("U_BaseLine", c).Trim)
-                        oRer = GetQuery(ls_query)
+                        oReader = GetQuery(ls_query)
 
 
-                        If oRer.Read = True Then
-                            lDT_Qty.SetValue("OrdQty", c, Convert.ToDouble(oRer.Item("OrdQty"), CultureInfo.InvariantCulture))
-                            lDT_Qty.SetValue("QtyShipp", c, Convert.ToDouble(oRer.Item("ShippedQty"), CultureInfo.InvariantCulture))
-                            lDT_Qty.SetValue("OnHand", c, Convert.ToDouble(oRer.Item("OnHand"), CultureInfo.InvariantCulture))
-                            lDT_Qty.SetValue("Price", c, Convert.ToDouble(oRer.Item("U_Price"), CultureInfo.InvariantCulture))
-                            lDT_Qty.SetValue("Weight", c, Convert.ToDouble(oRer.Item("BWeight1"), CultureInfo.InvariantCulture))
-                            lDT_Qty.SetValue("Volume", c, Convert.ToDouble(oRer.Item("BVolume"), CultureInfo.InvariantCulture))
-                            lDT_Qty.SetValue("TrnsCode", c, oRer.Item("TrnsCode").ToString.Trim)
+                        If oReader.Read = True Then
+                            lDT_Qty.SetValue("OrdQty", c, Convert.ToDouble(oReader.Item("OrdQty"), CultureInfo.InvariantCulture))
+                            lDT_Qty.SetValue("QtyShipp", c, Convert.ToDouble(oReader.Item("ShippedQty"), CultureInfo.InvariantCulture))
+                            lDT_Qty.SetValue("OnHand", c, Convert.ToDouble(oReader.Item("OnHand"), CultureInfo.InvariantCulture))
+                            lDT_Qty.SetValue("Price", c, Convert.ToDouble(oReader.Item("U_Price"), CultureInfo.InvariantCulture))
+                            lDT_Qty.SetValue("Weight", c, Convert.ToDouble(oReader.Item("BWeight1"), CultureInfo.InvariantCulture))
+                            lDT_Qty.SetValue("Volume", c, Convert.ToDouble(oReader.Item("BVolume"), CultureInfo.InvariantCulture))
+                            lDT_Qty.SetValue("TrnsCode", c, oReader.Item("TrnsCode").ToString.Trim)
                         End If
-                        oRer.Close()
+                        oReader.Close()
 
                     Next
                     lMtx_Draft.LoadFromDataSource()
@@ -224,9 +224,9 @@ Partial Public Class clsContainerMgmt
         Finally
             ' Closes a reader that is still open when an exception stops the loop between Read
             ' and Close.
-            If Not IsNothing(oRer) Then
-                If Not oRer.IsClosed Then oRer.Close()
-                oRer = Nothing
+            If Not IsNothing(oReader) Then
+                If Not oReader.IsClosed Then oReader.Close()
+                oReader = Nothing
             End If
 
 
