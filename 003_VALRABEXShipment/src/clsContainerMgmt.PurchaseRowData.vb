@@ -7,7 +7,7 @@ Partial Public Class clsContainerMgmt
         Dim oMatrix As SAPbouiCOM.Matrix
         Dim sPOType As String
         Dim sQuery As String, sSelFld As String
-        Dim oldr As Object = Nothing
+        Dim oReader As Object = Nothing
         Dim dsLine As SAPbouiCOM.DBDataSource, dsBase As SAPbouiCOM.DBDataSource
         Dim oFldRLNe As New ArrayList
         Dim dtTest As Date
@@ -28,18 +28,18 @@ Partial Public Class clsContainerMgmt
             Else
                 sQuery = String.Format(GlobalObjects.DbRes.GetString("Q378_1"), "RDR1", oCompany.CompanyDB)
             End If
-            oldr = GlobalFunctions.GetQuery(sQuery)
+            oReader = GlobalFunctions.GetQuery(sQuery)
             sSelFld = String.Empty
-            Do While oldr.Read
+            Do While oReader.Read
                 ' Builds a quoted, comma-separated column list, e.g. AliasIDs A and B give
                 ' "U_A","U_B", after the trailing comma is cut.
-                sSelFld = sSelFld + """" + "U_" + oldr.Item("AliasID") + """" + ","
-                oFldRLNe.Add(oldr.Item("AliasID"))
+                sSelFld = sSelFld + """" + "U_" + oReader.Item("AliasID") + """" + ","
+                oFldRLNe.Add(oReader.Item("AliasID"))
             Loop
             If sSelFld.Length > 0 Then
                 sSelFld = sSelFld.Substring(0, sSelFld.Length - 1)
             End If
-            oldr.Close()
+            oReader.Close()
 
             ' With no user fields, no lookups run, but the grid is still reloaded.
             If Not String.IsNullOrEmpty(sSelFld) Then
@@ -52,26 +52,26 @@ Partial Public Class clsContainerMgmt
                             Else
                                 sQuery = String.Format(GlobalObjects.DbRes.GetString("Q64_2"), "RDR1", lnBaseEntry.ToString, lnBaseLine.ToString, sSelFld)
                             End If
-                            oldr = GlobalFunctions.GetQuery(sQuery)
-                            Do While oldr.Read
+                            oReader = GlobalFunctions.GetQuery(sQuery)
+                            Do While oReader.Read
                                 For i As Integer = 0 To oFldRLNe.Count - 1
                                     ' Null source values leave the target field unchanged.
-                                    If Not IsDBNull(oldr.Item("U_" + oFldRLNe(i).ToString)) Then
+                                    If Not IsDBNull(oReader.Item("U_" + oFldRLNe(i).ToString)) Then
                                         ' Any value that parses as a date is written as eight
                                         ' digits, year first.
-                                        If DateTime.TryParse(oldr.Item("U_" + oFldRLNe(i).ToString), dtTest) Then
+                                        If DateTime.TryParse(oReader.Item("U_" + oFldRLNe(i).ToString), dtTest) Then
                                             ' Row index c matches the container line being
                                             ' processed.
-                                            dsBase.SetValue("U_" + oFldRLNe(i), c, Format(oldr("U_" + oFldRLNe(i)), "yyyyMMdd"))
+                                            dsBase.SetValue("U_" + oFldRLNe(i), c, Format(oReader("U_" + oFldRLNe(i)), "yyyyMMdd"))
                                         Else
-                                            dsBase.SetValue("U_" + oFldRLNe(i), c, oldr("U_" + oFldRLNe(i).ToString))
+                                            dsBase.SetValue("U_" + oFldRLNe(i), c, oReader("U_" + oFldRLNe(i).ToString))
                                         End If
                                     End If
                                 Next
                             Loop
                         End If
                     End If
-                    oldr.Close()
+                    oReader.Close()
                 Next c
             End If
             oMatrix.LoadFromDataSource()
@@ -80,11 +80,11 @@ Partial Public Class clsContainerMgmt
             GlobalFunctions.Util_GenErrorLog("GetPurRowData", ex, Nothing, Nothing, True)
         Finally
             ' Closes a reader left open when an exception interrupted the loop.
-            If Not IsNothing(oldr) Then
-                If Not oldr.IsClosed Then
-                    oldr.Close()
+            If Not IsNothing(oReader) Then
+                If Not oReader.IsClosed Then
+                    oReader.Close()
                 End If
-                oldr = Nothing
+                oReader = Nothing
             End If
         End Try
     End Sub
