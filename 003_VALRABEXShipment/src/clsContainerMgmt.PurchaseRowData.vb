@@ -9,7 +9,7 @@ Partial Public Class clsContainerMgmt
         Dim sQuery As String, sSelFld As String
         Dim oReader As Object = Nothing
         Dim dsLine As SAPbouiCOM.DBDataSource, dsBase As SAPbouiCOM.DBDataSource
-        Dim oFldRLNe As New ArrayList
+        Dim oFieldAliases As New ArrayList
         Dim dtTest As Date
         Dim lnBaseEntry As Integer, lnBaseLine As Integer
         Try
@@ -34,7 +34,7 @@ Partial Public Class clsContainerMgmt
                 ' Builds a quoted, comma-separated column list, e.g. AliasIDs A and B give
                 ' "U_A","U_B", after the trailing comma is cut.
                 sSelFld = sSelFld + """" + "U_" + oReader.Item("AliasID") + """" + ","
-                oFldRLNe.Add(oReader.Item("AliasID"))
+                oFieldAliases.Add(oReader.Item("AliasID"))
             Loop
             If sSelFld.Length > 0 Then
                 sSelFld = sSelFld.Substring(0, sSelFld.Length - 1)
@@ -54,17 +54,17 @@ Partial Public Class clsContainerMgmt
                             End If
                             oReader = GlobalFunctions.GetQuery(sQuery)
                             Do While oReader.Read
-                                For i As Integer = 0 To oFldRLNe.Count - 1
+                                For i As Integer = 0 To oFieldAliases.Count - 1
                                     ' Null source values leave the target field unchanged.
-                                    If Not IsDBNull(oReader.Item("U_" + oFldRLNe(i).ToString)) Then
+                                    If Not IsDBNull(oReader.Item("U_" + oFieldAliases(i).ToString)) Then
                                         ' Any value that parses as a date is written as eight
                                         ' digits, year first.
-                                        If DateTime.TryParse(oReader.Item("U_" + oFldRLNe(i).ToString), dtTest) Then
+                                        If DateTime.TryParse(oReader.Item("U_" + oFieldAliases(i).ToString), dtTest) Then
                                             ' Row index c matches the container line being
                                             ' processed.
-                                            dsBase.SetValue("U_" + oFldRLNe(i), c, Format(oReader("U_" + oFldRLNe(i)), "yyyyMMdd"))
+                                            dsBase.SetValue("U_" + oFieldAliases(i), c, Format(oReader("U_" + oFieldAliases(i)), "yyyyMMdd"))
                                         Else
-                                            dsBase.SetValue("U_" + oFldRLNe(i), c, oReader("U_" + oFldRLNe(i).ToString))
+                                            dsBase.SetValue("U_" + oFieldAliases(i), c, oReader("U_" + oFieldAliases(i).ToString))
                                         End If
                                     End If
                                 Next
