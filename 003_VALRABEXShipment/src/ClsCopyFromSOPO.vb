@@ -359,9 +359,9 @@ Public Class ClsCopyFromSOPO
                 SBO_Form.Visible = True
             Catch ex As Exception
                 Try
-                    Dim clsContainer As New clsContainerMgmt
-                    clsContainer.MenuEvents()
-                    clsContainer = Nothing
+                    Dim oContainerMgmt As New clsContainerMgmt
+                    oContainerMgmt.MenuEvents()
+                    oContainerMgmt = Nothing
                 Catch ex1 As Exception
                     Util_GenErrorLog("OpenFormToCopy", ex1,,, True)
                 End Try
