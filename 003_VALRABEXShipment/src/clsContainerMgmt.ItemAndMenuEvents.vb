@@ -208,7 +208,7 @@ Partial Public Class clsContainerMgmt
     End Sub
     Private Sub Event_ComboSelect(ByVal FormUID As String, ByRef pVal As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean)
         Dim oForm As SAPbouiCOM.Form = Nothing
-        Dim oCopyFromSO As New clsCopyFromPO
+        Dim oCopyFromPO As New clsCopyFromPO
         Dim btnCopy As SAPbouiCOM.Button
 
         Try
@@ -255,8 +255,8 @@ Partial Public Class clsContainerMgmt
                             Case "22"
                                 btnCopy = oForm.Items.Item("btnCopy").Specific
                                 oForm.DataSources.UserDataSources.Item("BaseVal").Value = "22"
-                                oCopyFromSO.Load()
-                                oCopyFromSO = Nothing
+                                oCopyFromPO.Load()
+                                oCopyFromPO = Nothing
                                 btnCopy.Caption = "Copy From"
                                 ' Leaving here skips the caption reset of btnLock below.
                                 Exit Sub
