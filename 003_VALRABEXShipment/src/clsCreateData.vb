@@ -28,7 +28,7 @@ Public Class clsCreateData
         Dim aCode(20) As String
         Dim oRndm As New Random
 
-        Dim aCode1 As New clsManageUDOdata
+        Dim oManageUDO As New clsManageUDOdata
         Dim aItems(0, 0) As clsManageUDOdata.stRecordLine
 
         UCC128_GetNewCode = ""
@@ -159,13 +159,13 @@ Public Class clsCreateData
             ' Stored without leading zeros, so 000000042 is stored as 43. The padding above
             ' restores them on the next call.
             aItems(0, 0).FieldValue = CStr(intValue)
-            aCode1.UpdateUDORecordMasterData("VALRABEX_APRTEX_SETUP", "1", aItems)
+            oManageUDO.UpdateUDORecordMasterData("VALRABEX_APRTEX_SETUP", "1", aItems)
 
         Catch ex As Exception
             Util_GenErrorLog("UCC128_GetNewCode", ex, , , True)
         Finally
             oDataTable = Nothing
-            aCode1 = Nothing
+            oManageUDO = Nothing
             aItems = Nothing
         End Try
 
