@@ -216,7 +216,7 @@ Partial Public Class clsContainerMgmt
     ''' </summary>
     Public Sub PrintContainer(ByVal FormUID As String)
 
-        Dim oParam As New clsCryRepPrinting
+        Dim oCrystal As New clsCryRepPrinting
         Dim oData As clsGetData = Nothing
         Dim htParam As New SortedList
         Dim lCount As Integer
@@ -261,8 +261,8 @@ Partial Public Class clsContainerMgmt
                 sSQL = String.Format(DbRes.GetString("GetCodeMCPrintContainer"), oCompany.CompanyDB)
                 Dim Code As String = GetScalar(sSQL, Nothing)
 
-                oParam.OpenCrystal(repName)
-                oParam.LoadReport(Code, htParam)
+                oCrystal.OpenCrystal(repName)
+                oCrystal.LoadReport(Code, htParam)
 
             End If
 
@@ -271,7 +271,7 @@ Partial Public Class clsContainerMgmt
         Finally
             oForm = Nothing
             oData = Nothing
-            oParam = Nothing
+            oCrystal = Nothing
         End Try
 
     End Sub
