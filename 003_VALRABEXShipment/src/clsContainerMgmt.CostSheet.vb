@@ -17,8 +17,8 @@ Partial Public Class clsContainerMgmt
         oForm = SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item(gForm)
         Dim ActCost As Double
         Dim ExpCost As Double
-        Dim ocombo As SAPbouiCOM.DBDataSource
-        ocombo = oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM_OIPF")
+        Dim oDBDataSource As SAPbouiCOM.DBDataSource
+        oDBDataSource = oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM_OIPF")
         oMatrix = oForm.Items.Item("0_U_G").Specific
         Dim oMatrix1 As SAPbouiCOM.Matrix = oForm.Items.Item("1_U_G").Specific
         Try
@@ -26,8 +26,8 @@ Partial Public Class clsContainerMgmt
             ' Both cost columns on every visible line are cleared before any charge is spread,
             ' so each run starts from zero.
             For j As Integer = 1 To oMatrix.VisualRowCount
-                oMatrix.Columns.Item("LCCost").Cells.Item(j).Specific.Value = "0.00".ToString
-                oMatrix.Columns.Item("ProjCost").Cells.Item(j).Specific.Value = "0.00".ToString
+                oMatrix.Columns.Item("LCCost").Cells.Item(j).Specific.Value = "0.00"
+                oMatrix.Columns.Item("ProjCost").Cells.Item(j).Specific.Value = "0.00"
             Next
             For i As Integer = 1 To oMatrix1.RowCount
                 If (Convert.ToDouble(oMatrix1.Columns.Item("C_0_3").Cells.Item(i).Specific.Value, CultureInfo.InvariantCulture) > 0) Then
@@ -96,7 +96,7 @@ Partial Public Class clsContainerMgmt
             oForm.Freeze(False)
             ActCost = Nothing
             ExpCost = Nothing
-            ocombo = Nothing
+            oDBDataSource = Nothing
 
         End Try
     End Sub
