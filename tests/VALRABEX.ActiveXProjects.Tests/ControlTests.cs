@@ -81,20 +81,27 @@ namespace VALRABEX.ActiveXProjects.Tests
             }
         }
 
-        [Fact]
-        public void BalanceShowsEachOperationsQuantitiesColouredByProgress()
+        /// <summary>Shows a Balance control on a form and loads the given cut ticket into it.</summary>
+        private Form ShowBalance(long cuttic, out Control grid)
         {
             Balance control = new Balance();
             IBalance balance = control;
-            using (Form form = UI.Show(control))
+            Form form = UI.Show(control);
+            balance.p_connectionstring = conn;
+            balance.p_connectiontype = "H";
+            balance.p_cuttic = cuttic;
+            balance.p_fwith = 1000;
+            balance.p_idlang = 2;
+            balance.ctrlBalanceLoad();
+            grid = control.Controls[0];
+            return form;
+        }
+
+        [Fact]
+        public void BalanceShowsEachOperationsQuantitiesColouredByProgress()
+        {
+            using (Form form = ShowBalance(1, out Control grid))
             {
-                balance.p_connectionstring = conn;
-                balance.p_connectiontype = "H";
-                balance.p_cuttic = 1;
-                balance.p_fwith = 1000;
-                balance.p_idlang = 2;
-                balance.ctrlBalanceLoad();
-                Control grid = control.Controls[0];
                 Assert.True(UI.Pump(() => grid.Visible));
 
                 Control[] cells = UI.All(grid).ToArray();
@@ -114,21 +121,10 @@ namespace VALRABEX.ActiveXProjects.Tests
             }
             // A second control made within the same second repeats the first one's channel name, and says so in a message box.
             using (UI.OnForm("MessageBox", f => f.Close()))
+            using (Form form = ShowBalance(2, out Control grid))
             {
-                Balance unplanned = new Balance();
-                IBalance unplannedBalance = unplanned;
-                using (Form form = UI.Show(unplanned))
-                {
-                    unplannedBalance.p_connectionstring = conn;
-                    unplannedBalance.p_connectiontype = "H";
-                    unplannedBalance.p_cuttic = 2;
-                    unplannedBalance.p_fwith = 1000;
-                    unplannedBalance.p_idlang = 2;
-                    unplannedBalance.ctrlBalanceLoad();
-                    Control grid = unplanned.Controls[0];
-                    Assert.True(UI.Pump(() => grid.Visible, 3000));
-                    Assert.Contains(UI.All(grid), c => c.Text.StartsWith("Estilo: M002 - Linen shirt") && c.Text.EndsWith("Avance %: 0"));
-                }
+                Assert.True(UI.Pump(() => grid.Visible, 3000));
+                Assert.Contains(UI.All(grid), c => c.Text.StartsWith("Estilo: M002 - Linen shirt") && c.Text.EndsWith("Avance %: 0"));
             }
         }
 
