@@ -9,9 +9,10 @@ Public Class ClsContainerActivity
         Dim oForm As SAPbouiCOM.Form
 
         Try
-            ' Forms.Item throws when the list form is not open, so an open form is only made
-            ' visible and the catch below loads it.
+            ' Forms.Item throws when the list form is not open, so an open form is reloaded for
+            ' the given product and made visible, and otherwise the catch below loads it.
             oForm = SBO_Application.Forms.Item("VALRABEX_ACTLIST")
+            Translate(strProductCode) : LoadActivities(strProductCode)
             oForm.Visible = True
         Catch ex As Exception
             Try
