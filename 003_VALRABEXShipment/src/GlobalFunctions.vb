@@ -633,8 +633,8 @@ Module GlobalFunctions
 
     ''' <summary>
     ''' Unlike the other helpers, this does not reconnect, so oConnection must already be open.
-    ''' Errors show a status bar message and are logged but not rethrown, so the caller cannot
-    ''' tell that the statement failed.
+    ''' Errors show a status bar message and are logged. They are rethrown only when pTrans is
+    ''' given, so a caller without a transaction cannot tell that the statement failed.
     ''' </summary>
     Sub ExecuteQuery(ByVal pSQL As String, Optional ByVal pTrans As Object = Nothing)
         Dim DAcommand As Object
@@ -659,6 +659,7 @@ Module GlobalFunctions
         Catch ex As Exception
             SAPbouiCOM.Framework.Application.SBO_Application.StatusBar.SetText("Shipment - " + Ftrans("queryerror"), SAPbouiCOM.BoMessageTime.bmt_Short, SAPbouiCOM.BoStatusBarMessageType.smt_Error)
             Util_GenErrorLog("Query Error, in ExecuteQuery", ex)
+            If pTrans IsNot Nothing Then Throw
         End Try
     End Sub
 
@@ -869,7 +870,7 @@ Module GlobalFunctions
 
     ''' <summary>
     ''' Writes the last line of setupDB.txt into U_VersionApp of record "1". Any error is
-    ''' swallowed, so a failed update leaves no trace.
+    ''' logged and not rethrown.
     ''' </summary>
     Public Sub UpdateVersionApp()
         Dim oUDO As New clsManageUDOdata
@@ -890,6 +891,7 @@ Module GlobalFunctions
 
             oUDO.UpdateUDORecordMasterData("VALRABEX_APRTEX_SETUP", "1", rec)
         Catch ex As Exception
+            Util_GenErrorLog("UpdateVersionApp", ex)
 
         End Try
     End Sub
@@ -1196,11 +1198,11 @@ Module GlobalFunctions
                     Select Case m_Char.Trim
 
                         Case "."
-                            strValue = strValue.Replace(",", "")
-                            strValue = strValue.Replace(".", ",")
-                        Case ","
                             strValue = strValue.Replace(".", "")
                             strValue = strValue.Replace(",", ".")
+                        Case ","
+                            strValue = strValue.Replace(",", "")
+                            strValue = strValue.Replace(".", ",")
 
                     End Select
                 End If
@@ -1275,13 +1277,12 @@ Module GlobalFunctions
 
 
     ''' <summary>
-    ''' Matches on TypeEx. If several forms of the same type are open, SingleOrDefault throws,
-    ''' and this logs an error and returns False even though forms exist.
+    ''' Matches on TypeEx. Returns True when at least one form of that type is open.
     ''' </summary>
     Public Function ExistFormB1(ByVal formname As String) As Boolean
 
         Try
-            Dim Exist As Object = SAPbouiCOM.Framework.Application.SBO_Application.Forms.Cast(Of Object).Where(Function(e) e.TypeEx = formname).SingleOrDefault
+            Dim Exist As Object = SAPbouiCOM.Framework.Application.SBO_Application.Forms.Cast(Of Object).Where(Function(e) e.TypeEx = formname).FirstOrDefault
             If IsNothing(Exist) Then
 
                 Return False
