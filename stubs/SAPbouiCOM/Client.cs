@@ -202,7 +202,7 @@ namespace SAPbouiCOM
             if (!uid.StartsWith("51") || uid.Length != 5) return null;
             var tables = app.DI.Select("SELECT \"TableName\" FROM \"OUTB\" WHERE \"ObjectType\" = 0 ORDER BY \"TableName\"");
             for (int i = 1; i <= tables.Rows.Count; i++)
-                if ((i < 10 ? "5120" + i : i < 100 ? "512" + i : "513" + i.ToString("000").Substring(1, 2)) == uid) return Convert.ToString(tables.Rows[i - 1][0]);
+                if (Convert.ToString(51200 + i) == uid) return Convert.ToString(tables.Rows[i - 1][0]);
             return null;
         }
 

@@ -175,7 +175,7 @@ Public Class Menu
         Dim oOldName As String = e.OldName
         ' The check is case-sensitive, so an old name ending in ".AI" is skipped here even though
         ' the watcher's "*.ai" pattern lets it through.
-        If oOldName.Substring(oOldName.Length - 3).Contains(".ai") Then
+        If oOldName.Substring(oOldName.Length - 3).Contains(".ai") AndAlso oOldName.IndexOf("\") >= 0 Then
             ' source is late bound to the FileSystemWatcher that raised the event, and its Path is
             ' the AttachPath value given at start-up.
             Dim oPath As String = source.Path.ToString
@@ -208,8 +208,8 @@ Public Class Menu
             While Not oRecordSet.EoF
                 ' The menu ID is always five characters and depends only on the row's position i,
                 ' so the row order of the Q17 query decides which ID each table name gets. For
-                ' example, i = 7 gives "51207", i = 42 gives "51242" and i = 157 gives "513" &
-                ' "57" = "51357".
+                ' example, i = 7 gives "51207", i = 42 gives "51242" and i = 157 gives 51200 +
+                ' 157 = "51357".
                 Select Case i.ToString.Length
                     Case 1
                         ' arrayMenuItem maps the TName value to its menu ID.
@@ -220,9 +220,8 @@ Public Class Menu
                     Case 2
                         arrayMenuItem.Add(oRecordSet.Fields.Item("TName").Value.ToString(), "512" & Convert.ToString(i))
                     Case 3
-                        ' For three-digit positions only the last two digits of i are kept,
-                        ' because Substring(1, 2) of "157" is "57".
-                        arrayMenuItem.Add(oRecordSet.Fields.Item("TName").Value.ToString(), "513" & Convert.ToString(i).Substring(1, 2))
+                        ' For three-digit positions the ID is 51200 + i, so "157" gives "51357".
+                        arrayMenuItem.Add(oRecordSet.Fields.Item("TName").Value.ToString(), Convert.ToString(51200 + i))
 
                 End Select
                 ' i grows for every row even when no Case matched, so from the 1000th row on the
@@ -252,7 +251,7 @@ Public Class Menu
             ApplicationVersion = GetCompanyVersion()
 
         Catch ex As Exception
-            MsgBox(Ftrans("cannotconnectsap") & ". " & oCompany.GetLastErrorDescription)
+            MsgBox(Ftrans("cannotconnectsap") & ". " & If(oCompany Is Nothing, ex.Message, oCompany.GetLastErrorDescription))
         End Try
     End Sub
 
@@ -2066,26 +2065,26 @@ Public Class Menu
                         Dim oEdit As SAPbouiCOM.EditText = oForm.Items.Item("3").Specific
                         ' Freeze stops redrawing while the fields are filled, and the Finally
                         ' below unfreezes the form.
-                        oForm.Freeze(True)
-                        oEdit.Value = ocardcode.Trim
-
-                        oItem = oForm.Items.Item("10000104")
-                        oCombo = oItem.Specific
-                        oCombo.Select(0, SAPbouiCOM.BoSearchKey.psk_Index)
-
-                        oForm = SBO_Application.Forms.ActiveForm
-                        oEdit = oForm.Items.Item("6").Specific
-                        oEdit.Value = GetDocumentNum("OPDN", oDocNum.Trim)
-                        oForm.Items.Item("1").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
-
-                        oForm = SBO_Application.Forms.ActiveForm
-                        oForm.Items.Item("53").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
-
-                        oMatrix = oForm.Items.Item("54").Specific
-                        oSQLString = String.Format(DbRes.GetString("GRPOLandedCost01"), oDocNum)
-                        oRs = GetQuery(oSQLString)
-
                         Try
+                            oForm.Freeze(True)
+                            oEdit.Value = ocardcode.Trim
+
+                            oItem = oForm.Items.Item("10000104")
+                            oCombo = oItem.Specific
+                            oCombo.Select(0, SAPbouiCOM.BoSearchKey.psk_Index)
+
+                            oForm = SBO_Application.Forms.ActiveForm
+                            oEdit = oForm.Items.Item("6").Specific
+                            oEdit.Value = GetDocumentNum("OPDN", oDocNum.Trim)
+                            oForm.Items.Item("1").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
+
+                            oForm = SBO_Application.Forms.ActiveForm
+                            oForm.Items.Item("53").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
+
+                            oMatrix = oForm.Items.Item("54").Specific
+                            oSQLString = String.Format(DbRes.GetString("GRPOLandedCost01"), oDocNum)
+                            oRs = GetQuery(oSQLString)
+
                             ' oRs is late bound and must offer Read, Item and Close. Every query
                             ' row is compared with every matrix line, and each line whose column
                             ' "1" text matches AlcName is filled, so one row can fill several
@@ -2117,7 +2116,7 @@ Public Class Menu
                         Finally
                             ' The reader is closed and the form unfrozen even when filling a line
                             ' fails.
-                            oRs.Close()
+                            If oRs IsNot Nothing Then oRs.Close()
                             oForm.Freeze(False)
                         End Try
                     End If
