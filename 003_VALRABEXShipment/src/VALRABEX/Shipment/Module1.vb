@@ -133,7 +133,7 @@ Module Module1
                         ' Item 1 is blocked on any form that carries the style-status table,
                         ' except VALRABEX_SSTATUS itself.
                         If oDBDataSource.TableName = "@VALRABEX_STYLE_STATUS" And oForm.UniqueID <> "VALRABEX_SSTATUS" Then
-                            If pVal.ItemUID = 1 Then
+                            If pVal.ItemUID = "1" Then
                                 SAPbouiCOM.Framework.Application.SBO_Application.StatusBar.SetText(package_for_SAP & " - " & Ftrans("cantmodifySttyleStatus"), SAPbouiCOM.BoMessageTime.bmt_Medium, SAPbouiCOM.BoStatusBarMessageType.smt_Error)
                                 BubbleEvent = False
                                 ' Return skips the form dispatch below, so the screen handler
@@ -141,7 +141,7 @@ Module Module1
                                 Return
                             End If
                         ElseIf oDBDataSource.TableName = "@VALRABEX_UPCLABEL" Then
-                            If pVal.ItemUID = 1 Then
+                            If pVal.ItemUID = "1" Then
                                 ' Only one UPC label type may have U_Print "C". With rows C, X, C,
                                 ' the click is blocked at the third row.
                                 For l As Integer = 0 To oDBDataSource.Size - 1
@@ -162,7 +162,7 @@ Module Module1
             ' Each event gets a new handler object, so instance fields do not carry over from one
             ' event to the next.
             Select Case pVal.FormTypeEx
-                Case "142", "139", "651"
+                Case "142", "139", "143", "651"
                     'clsSapForms
                     Dim oLang As clsSapForms
                     oLang = New clsSapForms
@@ -413,7 +413,7 @@ Module Module1
             ' again in its place, as an error. If no other message has been seen yet, only the
             ' package prefix appears.
             If InStr(Text, "UI_API -7780", vbBinaryCompare) > 0 Then
-                SAPbouiCOM.Framework.Application.SBO_Application.StatusBar.SetText(package_for_SAP & " - " & _LastStatusBarMessage, _LastStatusBarMessageType, SAPbouiCOM.BoStatusBarMessageType.smt_Error)
+                SAPbouiCOM.Framework.Application.SBO_Application.StatusBar.SetText(package_for_SAP & " - " & _LastStatusBarMessage, SAPbouiCOM.BoMessageTime.bmt_Medium, SAPbouiCOM.BoStatusBarMessageType.smt_Error)
             Else
                 ' Only messages without the -7780 text are saved, so a repeated -7780 never
                 ' replaces the message that would be shown again.
