@@ -12,6 +12,10 @@ Public Class clsChangeUdfType
     ''' rather than taking parameters.
     ''' </summary>
     Private mTable, mType, mSubType, mField, mFieldName As String
+    ''' <summary>
+    ''' Set by RemoveUDF when the field could not be removed.
+    ''' </summary>
+    Private mRemoveFailed As Boolean
 
     Public Sub MenuEvent()
         Try
@@ -214,6 +218,11 @@ Public Class clsChangeUdfType
                     NewTable.SetValue("father", 0, oData.Rows(0).Item("Father"))
                     NewTable.SetValue("child", 0, "")
                     NewTable.SetValue("udotype", 0, oData.Rows(0).Item("UdoType"))
+                Else
+                    NewTable.SetValue("udoname", 0, "")
+                    NewTable.SetValue("father", 0, "")
+                    NewTable.SetValue("child", 0, "")
+                    NewTable.SetValue("udotype", 0, "")
                 End If
 
             Else
@@ -259,6 +268,7 @@ Public Class clsChangeUdfType
             oUfd.GetByKey(sTable, CInt(sUdf))
             lFieldType = oUfd.Type
             lFieldSubType = oUfd.SubType
+            GlobalFunctions.Util_ReleaseObject(oUfd)
 
             ' This "type" value is what ValidateForm checks, so a field has to be picked before
             ' saving is allowed.
@@ -329,7 +339,7 @@ Public Class clsChangeUdfType
 
     ''' <summary>
     ''' Reads the selections into the member fields, then replaces the field only when the new
-    ''' subtype differs from the stored one.
+    ''' type or subtype differs from the stored one.
     ''' </summary>
     Private Sub ChangeUdfType(ByRef BubbleEvent As Boolean)
         Dim sSql As String
@@ -354,9 +364,9 @@ Public Class clsChangeUdfType
             oData = GlobalFunctions.GetQueryDT(sSql)
 
             If oData.Rows.Count > 0 Then
-                ' Only the new subtype is compared with the stored EditType. When they are equal,
-                ' nothing is changed and no message is shown.
-                If mSubType.Trim <> oData.Rows(0).Item("EditType").ToString.Trim Then
+                ' The new type is compared with the current one, and the new subtype with the
+                ' stored EditType. When both are equal, nothing is changed and no message is shown.
+                If mType <> CType(oForm.DataSources.DataTables.Item("DT_Header").GetValue("type", 0), String).Trim OrElse mSubType.Trim <> oData.Rows(0).Item("EditType").ToString.Trim Then
                     SBO_Application.StatusBar.SetText("Apparel and Footwear - " & GlobalFunctions.Ftrans("updating") & "...", SAPbouiCOM.BoMessageTime.bmt_Medium, SAPbouiCOM.BoStatusBarMessageType.smt_Warning)
                     ' The stored values must be read before the field is removed, because removing
                     ' the field drops its column and the data in it.
@@ -365,6 +375,11 @@ Public Class clsChangeUdfType
                     ' save, the rollback also undoes the removal and the recreation.
                     oCompany.StartTransaction()
                     RemoveUDF()
+                    If mRemoveFailed Then
+                        oCompany.EndTransaction(SAPbobsCOM.BoWfTransOpt.wf_RollBack)
+                        BubbleEvent = False
+                        Exit Sub
+                    End If
                     ' Recreated with the same AliasID and no user-name suffix, so the "U_" column
                     ' names read by LoadUDOValues still match the new field when values are
                     ' written back.
@@ -508,9 +523,12 @@ Public Class clsChangeUdfType
                         End If
                     End If
 
+                Case Else
+                    ' No UDO to write the values back through.
+                    Return False
             End Select
 
-            ' Also reached when udotype is neither "1" nor "3", in which case nothing is written.
+            ' Reached only for udotype "1" or "3".
             Return True
         Catch ex As Exception
             Call GlobalFunctions.Util_GenErrorLog("SaveUDOValues", ex, Nothing, Nothing, True)
@@ -523,15 +541,19 @@ Public Class clsChangeUdfType
 
     Private Sub RemoveUDF()
         Dim oUfd As SAPbobsCOM.UserFieldsMD = Nothing
+        mRemoveFailed = False
         Try
             oUfd = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserFields)
             If oUfd.GetByKey(mTable, CInt(mField)) Then
                 If oUfd.Remove <> 0 Then
+                    mRemoveFailed = True
                     SBO_Application.StatusBar.SetText("Apparel and Footwear - " & oCompany.GetLastErrorDescription, SAPbouiCOM.BoMessageTime.bmt_Medium, SAPbouiCOM.BoStatusBarMessageType.smt_Error)
                 End If
             End If
         Catch ex As Exception
             Call GlobalFunctions.Util_GenErrorLog("UpdateUDF", ex, Nothing, Nothing, True)
+        Finally
+            GlobalFunctions.Util_ReleaseObject(oUfd)
         End Try
     End Sub
 
