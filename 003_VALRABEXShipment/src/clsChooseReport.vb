@@ -175,6 +175,7 @@ Public Class clsChooseReport
         Finally
             oForm = Nothing
             oDt = Nothing
+            If oReports IsNot Nothing Then oReports.Close()
             oReports = Nothing
         End Try
     End Sub
@@ -211,6 +212,7 @@ Public Class clsChooseReport
         Finally
             oForm = Nothing
             oDt = Nothing
+            If oReports IsNot Nothing Then oReports.Close()
             oReports = Nothing
         End Try
     End Sub
