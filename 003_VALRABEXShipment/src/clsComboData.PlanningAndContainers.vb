@@ -43,7 +43,7 @@ Partial Public Class clsComboData
             ' combo unselected.
             If pCombo.ValidValues.Count > 0 Then
                 If index > -1 Then
-                    pCombo.SelectExclusive(index, SAPbouiCOM.BoSearchKey.psk_ByDescription)
+                    pCombo.SelectExclusive(index, SAPbouiCOM.BoSearchKey.psk_Index)
                 End If
             End If
 
@@ -84,6 +84,8 @@ Partial Public Class clsComboData
 
         Catch ex As Exception
             Util_GenErrorLog("LoadSeasons", ex, , , True)
+        Finally
+            If oRec IsNot Nothing AndAlso Not oRec.IsClosed Then oRec.Close()
         End Try
 
     End Sub
