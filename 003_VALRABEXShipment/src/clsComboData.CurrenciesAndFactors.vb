@@ -70,7 +70,7 @@ Partial Public Class clsComboData
         Catch ex As Exception
             Util_GenErrorLog("LoadBPAllocPriority", ex, Nothing, Nothing, True)
         Finally
-            oRecordset.Close()
+            If oRecordset IsNot Nothing Then oRecordset.Close()
         End Try
     End Sub
 
@@ -102,7 +102,7 @@ Partial Public Class clsComboData
         Finally
             ' On the normal path the recordset is already closed, so it is closed here only
             ' when an exception was thrown before that.
-            If Not oRecordset.IsClosed Then
+            If oRecordset IsNot Nothing AndAlso Not oRecordset.IsClosed Then
                 oRecordset.Close()
             End If
         End Try
