@@ -82,7 +82,7 @@ Partial Public Class clsComboData
         Finally
             ' The normal path has already closed the reader, so it is only closed again here if
             ' that was skipped.
-            If Not oRS.IsClosed Then oRS.Close()
+            If oRS IsNot Nothing AndAlso Not oRS.IsClosed Then oRS.Close()
         End Try
     End Sub
     Sub LoadEA(ByRef pCombo As ButtonCombo)
@@ -126,7 +126,7 @@ Partial Public Class clsComboData
         Catch ex As Exception
             Call Util_GenErrorLog("LoadSeasons", ex, , , True)
         Finally
-            If Not oRS.IsClosed Then oRS.Close()
+            If oRS IsNot Nothing AndAlso Not oRS.IsClosed Then oRS.Close()
         End Try
     End Sub
     Sub LoadModelGroup(ByRef pCombo As ComboBox, Optional ByRef as_prodline As String = Nothing)
@@ -148,7 +148,7 @@ Partial Public Class clsComboData
             Else
                 ' Q74 takes the product line as placeholder {0} and the company database as {1},
                 ' unlike the other queries.
-                strSQL = String.Format(GlobalObjects.DbRes.GetString("Q74"), as_prodline, oCompany.CompanyDB)
+                strSQL = String.Format(GlobalObjects.DbRes.GetString("Q74"), as_prodline.Replace("'", "''"), oCompany.CompanyDB)
                 lb_tasalta = False
 
             End If
@@ -248,7 +248,7 @@ Partial Public Class clsComboData
         Catch ex As Exception
             Call Util_GenErrorLog("LoadYearsModel", ex, , , True)
         Finally
-            If Not oRS.IsClosed Then oRS.Close()
+            If oRS IsNot Nothing AndAlso Not oRS.IsClosed Then oRS.Close()
         End Try
     End Sub
     Sub LoadPriceLists(ByVal pCombo As ComboBox, Optional ByRef pDT As DataTable = Nothing, Optional ByVal AddLastPriceList As Boolean = False)
@@ -282,7 +282,7 @@ Partial Public Class clsComboData
         Catch ex As Exception
             Call Util_GenErrorLog("LoadPriceLists", ex, , , True)
         Finally
-            If Not oRS.IsClosed Then oRS.Close()
+            If oRS IsNot Nothing AndAlso Not oRS.IsClosed Then oRS.Close()
         End Try
     End Sub
 
