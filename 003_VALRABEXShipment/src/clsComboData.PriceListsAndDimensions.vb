@@ -83,7 +83,7 @@ Partial Public Class clsComboData
         Catch ex As Exception
             Util_GenErrorLog("LoadPriceLists", ex, Nothing, Nothing, True)
         Finally
-            oRs.Close()
+            If oRs IsNot Nothing Then oRs.Close()
         End Try
     End Sub
 
@@ -104,7 +104,7 @@ Partial Public Class clsComboData
         Catch ex As Exception
             Util_GenErrorLog("LoadPriceListsCboCol", ex, Nothing, Nothing, True)
         Finally
-            oRs.Close()
+            If oRs IsNot Nothing Then oRs.Close()
         End Try
     End Sub
 
@@ -131,7 +131,7 @@ Partial Public Class clsComboData
         Catch ex As Exception
             Util_GenErrorLog("LoadDistributionRule", ex, Nothing, Nothing, True)
         Finally
-            oRs.Close()
+            If oRs IsNot Nothing Then oRs.Close()
         End Try
     End Sub
 
