@@ -2,9 +2,10 @@ Imports VALRABEX.Globals
 
 Partial Public Class clsComboData
     Public Sub LoadCustomsGroup(ByRef pCombo As SAPbouiCOM.ComboBox)
+        Dim rcordset
         Try
             Dim str As String = String.Format(DbRes.GetString("Q623"), oCompany.CompanyDB)
-            Dim rcordset = GetQuery(str)
+            rcordset = GetQuery(str)
             If rcordset.HasRows = True Then
                 While rcordset.Read = True
                     pCombo.ValidValues.Add(rcordset("CstGrpCode"), rcordset("CstGrpName"))
@@ -19,6 +20,8 @@ Partial Public Class clsComboData
         Catch ex As Exception
             ' A failure is logged and not rethrown, so the combo may be left partly filled.
             Util_GenErrorLog("LoadCustomsGroup", ex, , , True)
+        Finally
+            If Not IsNothing(rcordset) AndAlso Not rcordset.IsClosed Then rcordset.Close()
         End Try
     End Sub
 
@@ -42,17 +45,18 @@ Partial Public Class clsComboData
 
     Public Sub LoadWarehouses(ByRef pCombo As SAPbouiCOM.ComboBox)
         Dim cond As String = ""
+        Dim rcordset
         Try
-            ' Only the first character of the version is read. For example, "900000" gives 9,
-            ' which adds the Inactive filter, while "880000" gives 8 and lists all warehouses.
-            If CInt(ApplicationVersion.ToString.Substring(0, 1)) > 8 Then
+            ' The major version is all but the last five digits. For example, 900000 gives 9,
+            ' which adds the Inactive filter, while 880000 gives 8 and lists all warehouses.
+            If ApplicationVersion \ 100000 > 8 Then
                 cond = " and ""Inactive""='N'"
             End If
 
 
             ' The filter fills placeholder {0} of the query and the company database fills {1}.
             Dim str As String = String.Format(DbRes.GetString("Q250"), cond, oCompany.CompanyDB)
-            Dim rcordset = GetQuery(str)
+            rcordset = GetQuery(str)
             If rcordset.HasRows = True Then
                 While rcordset.Read = True
                     pCombo.ValidValues.Add(rcordset("WhsCode"), rcordset("WhsName"))
@@ -61,6 +65,8 @@ Partial Public Class clsComboData
             rcordset.Close()
         Catch ex As Exception
             Util_GenErrorLog("LoadWarehouses", ex, , , True)
+        Finally
+            If Not IsNothing(rcordset) AndAlso Not rcordset.IsClosed Then rcordset.Close()
         End Try
     End Sub
 
