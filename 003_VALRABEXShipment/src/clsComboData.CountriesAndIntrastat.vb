@@ -24,6 +24,7 @@ Partial Public Class clsComboData
 
             ' The recordset is typed as Object, so HasRows, Read, Item and Close are resolved at
             ' run time.
+            Using oRecordSet
             With oRecordSet
                 If .HasRows = True Then
                     Do Until .Read = False
@@ -36,6 +37,7 @@ Partial Public Class clsComboData
                 End If
             End With
             oRecordSet.Close()
+            End Using
 
             For i = 0 To UBound(pCombo)
                 If pCombo(i).ValidValues.Count > 0 _
@@ -369,6 +371,7 @@ Partial Public Class clsComboData
 
             oItemGroups = GetQuery(strSQL)
 
+            Using oItemGroups
             With oItemGroups
                 If .HasRows = True Then
                     Do Until .Read = False
@@ -378,6 +381,7 @@ Partial Public Class clsComboData
                 End If
             End With
             oItemGroups.Close()
+            End Using
 
             If pSelect = False AndAlso pCombo.ValidValues.Count > 0 Then
 
