@@ -223,6 +223,8 @@ Partial Public Class clsComboData
 
         Catch ex As Exception
             Call Util_GenErrorLog("LoadProdLinesModel", ex)
+        Finally
+            If oRecordSet IsNot Nothing AndAlso Not oRecordSet.IsClosed Then oRecordSet.Close()
         End Try
     End Sub
 
@@ -281,7 +283,7 @@ Partial Public Class clsComboData
             oRecordSet.Close()
 
             If pSelectFirst = True AndAlso pCombo.ValidValues.Count > 0 Then
-                pCombo.SelectExclusive(0, BoSearchKey.psk_ByValue)
+                pCombo.SelectExclusive(0, BoSearchKey.psk_Index)
             End If
 
         Catch ex As Exception
