@@ -27,7 +27,7 @@ Partial Public Class clsComboData
             ' only the rows added before the failure.
             Util_GenErrorLog("LoadQALevel", ex, Nothing, Nothing, True)
         Finally
-            rs.Close()
+            If rs IsNot Nothing Then rs.Close()
         End Try
     End Sub
 
@@ -46,7 +46,7 @@ Partial Public Class clsComboData
         Catch ex As Exception
             Util_GenErrorLog("LoadQADefectsbyCat", ex, Nothing, Nothing, True)
         Finally
-            rs.Close()
+            If rs IsNot Nothing Then rs.Close()
         End Try
     End Sub
 
@@ -72,7 +72,7 @@ Partial Public Class clsComboData
         Catch ex As Exception
             Util_GenErrorLog("LoadQACategory", ex, Nothing, Nothing, True)
         Finally
-            rs.Close()
+            If rs IsNot Nothing Then rs.Close()
         End Try
     End Sub
 
@@ -97,7 +97,7 @@ Partial Public Class clsComboData
         Catch ex As Exception
             Util_GenErrorLog("LoadBPGroup", ex, Nothing, Nothing, True)
         Finally
-            rs.Close()
+            If rs IsNot Nothing Then rs.Close()
         End Try
     End Sub
 
@@ -121,14 +121,14 @@ Partial Public Class clsComboData
         Catch ex As Exception
             Util_GenErrorLog("LoadOTBGroup", ex, Nothing, Nothing, True)
         Finally
-            rs.Close()
+            If rs IsNot Nothing Then rs.Close()
         End Try
     End Sub
 
 
     Public Sub LoadVALRABEXTable(ByVal pCombo As SAPbouiCOM.ComboBox)
         Dim sQuery As String
-        Dim rs As Object
+        Dim rs As Object = Nothing
         Try
             ' The blank entry goes in before the query rows. The later SelectExclusive(0) then
             ' selects this blank, not a table.
@@ -146,12 +146,14 @@ Partial Public Class clsComboData
             End If
         Catch ex As Exception
             Util_GenErrorLog("LoadCurrencies", ex, Nothing, Nothing, True)
+        Finally
+            If rs IsNot Nothing Then rs.Close()
         End Try
     End Sub
 
     Public Sub LoadVALRABEXField(ByVal pCombo As SAPbouiCOM.ComboBox, ByVal pTableName As String)
         Dim sQuery As String
-        Dim rs As Object
+        Dim rs As Object = Nothing
         Try
             ' Cleared first so that choosing another table never leaves fields from the previous
             ' table in the list.
@@ -172,6 +174,8 @@ Partial Public Class clsComboData
             End If
         Catch ex As Exception
             Util_GenErrorLog("LoadCurrencies", ex, Nothing, Nothing, True)
+        Finally
+            If rs IsNot Nothing Then rs.Close()
         End Try
     End Sub
 
