@@ -247,8 +247,8 @@ Partial Public Class clsContainer
             'update purchase or delivery order line numbers according to newly saved data, using rowTemp
             For rowM As Integer = 0 To dtBlock.Rows.Count - 1
                 ' The first saved row with the same container number gives the date. With no
-                ' match, ValrabexDate keeps the value from an earlier block row, or its initial
-                ' value.
+                ' match, ValrabexDate stays empty and no ship date is written.
+                ValrabexDate = Nothing
                 For row As Integer = 0 To dtSaved.Rows.Count - 1
                     If dtSaved.GetValue("CntnrNum", row) = dtBlock.GetValue("CntnrNum", rowM) Then
                         ValrabexDate = dtSaved.GetValue("DelvDate", row)
@@ -262,17 +262,19 @@ Partial Public Class clsContainer
                         oOrder = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oPurchaseOrders)
                     End If
                     If oOrder.GetByKey(dtBlock.GetValue("DocEntry", rowM)) Then
-                        ' LineNum is used as the line position, then compared with the line's own
-                        ' LineNum. The container number and date are written only when the two
-                        ' match.
-                        oOrder.Lines.SetCurrentLine(dtBlock.GetValue("LineNum", rowM))
+                        ' The line whose own LineNum equals the block's LineNum is searched for.
+                        ' The container number and date are written only when it is found.
+                        For j = 0 To oOrder.Lines.Count - 1
+                            oOrder.Lines.SetCurrentLine(j)
+                            If oOrder.Lines.LineNum = Convert.ToInt32(dtBlock.GetValue("LineNum", rowM)) Then Exit For
+                        Next
                         If oOrder.Lines.LineNum = Convert.ToInt32(dtBlock.GetValue("LineNum", rowM)) Then
                             ' The stored value is the shipment id, a dash, then the block's
                             ' container number. For example, shipment "S1" and container "3" give
                             ' "S1-3".
                             oOrder.Lines.UserFields.Fields.Item("U_VALRABEX_CNTNO").Value = cntnrid & "-" & dtBlock.GetValue("CntnrNum", rowM)
                             Try
-                                If ValrabexDate.ToString() <> "" Then
+                                If ValrabexDate <> DateTime.MinValue Then
                                     oOrder.Lines.ShipDate = ValrabexDate
                                 End If
                             Catch ex As Exception
@@ -292,9 +294,11 @@ Partial Public Class clsContainer
                                 Exit Function
                             End If
                         End If
+                    Else
+                        Continue For
                     End If
-                    ' This Update is reached for every block row with a container number, even
-                    ' when GetByKey above found no order.
+                    ' This Update is reached for every block row with a container number whose
+                    ' order was found by GetByKey above.
                     ret = oOrder.Update()
                     If ret <> 0 Then
                         errMsg = GlobalCompany.oCompany.GetLastErrorDescription
