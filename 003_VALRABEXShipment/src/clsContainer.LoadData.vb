@@ -12,7 +12,7 @@ Partial Public Class clsContainer
         Dim DT_1, DT_3, DT_4 As SAPbouiCOM.DataTable
         Dim oFormMain As SAPbouiCOM.Form
         Dim oRS As Object = Nothing
-        Dim objRecordSet As SAPbobsCOM.Recordset
+        Dim objRecordSet As SAPbobsCOM.Recordset = Nothing
         Try
             oFormMain = SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item("VALRABEX_CNTM")
             oForm = SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item("VALRABEX_CNTSLP")
@@ -94,6 +94,7 @@ Partial Public Class clsContainer
             DT_4.Rows.Clear()
             If oRS.HasRows = True Then
                 While oRS.Read = True
+                    mItemCode = ""
                     objRecordSet.DoQuery(String.Format(GlobalObjects.DbRes.GetString("Container05"), oRS.Item("ItemCode").ToString.Replace("'", "''")))
                     If objRecordSet.EoF = False Then
                         objRecordSet.MoveFirst()
@@ -160,6 +161,7 @@ Partial Public Class clsContainer
                 If Not oRS.IsClosed Then oRS.Close()
                 oRS = Nothing
             End If
+            GlobalFunctions.Util_ReleaseObject(objRecordSet)
             oFormMain = Nothing
         End Try
 
