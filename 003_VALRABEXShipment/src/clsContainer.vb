@@ -109,6 +109,7 @@ Partial Public Class clsContainer
     Private Sub FormLoad()
         Dim otxt As SAPbouiCOM.EditText = Nothing
         Dim oRS As SAPbobsCOM.Recordset
+        Dim bFrozen As Boolean = False
         Try
             ' Resets the shared row index so no selection is carried over from an earlier
             ' instance of the form.
@@ -158,6 +159,7 @@ Partial Public Class clsContainer
             oDt3.Rows.Clear()
 
             oForm.Freeze(True)
+            bFrozen = True
 
             ' The unit query must return UnitCode and UnitName columns. ValidValues.Add
             ' rejects a value already in the list, so duplicate codes in the result raise an
@@ -241,10 +243,12 @@ Partial Public Class clsContainer
 
             CreatePopUpMenues()
 
-            ' The form is unfrozen only on the success path.
+            ' The form is unfrozen here on success and in the catch block on error.
             oForm.Freeze(False)
+            bFrozen = False
         Catch ex As Exception
             Util_GenErrorLog("FormLoad", ex, Nothing, Nothing, True)
+            If bFrozen Then oForm.Freeze(False)
         End Try
     End Sub
     Public Sub LoadShipVia()
