@@ -77,7 +77,7 @@ Public Class clsContainerMaster
             Matrix0.FlushToDataSource()
 
             If pVal.BeforeAction = True And pVal.ItemUID = "mtx1" And pVal.ItemChanged = True And pVal.InnerEvent = False And _
-            (pVal.ColUID = "Code" Or pVal.ColUID = "Name" Or pVal.ColUID = "Comments" Or pVal.ColUID = "PGroup" Or pVal.ColUID = "Quantity") Then
+            (pVal.ColUID = "Code" Or pVal.ColUID = "Name" Or pVal.ColUID = "Comments" Or pVal.ColUID = "PGroup" Or pVal.ColUID = "Quantity" Or pVal.ColUID = "Quantity2") Then
 
                 ' The Operation column is a per-row save flag. Blank means a row never saved and
                 ' becomes "A" (add). "F" means saved and unchanged and becomes "U" (update). "A"
@@ -157,6 +157,7 @@ Public Class clsContainerMaster
 
         Dim roItems As SAPbobsCOM.Recordset = Nothing
         Dim mtx As SAPbouiCOM.Columns = Nothing
+        Dim coXMLChoose As Object = Nothing
 
         Try
 
@@ -166,7 +167,6 @@ Public Class clsContainerMaster
             Matrix0 = oForm.Items.Item("mtx1").Specific
             Dim dtParent As SAPbouiCOM.DataTable = oForm.DataSources.DataTables.Item("DT_0")
             roItems = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
-            Dim coXMLChoose As Object
 
             roItems.DoQuery(String.Format(GlobalObjects.DbRes.GetString("ContainerMaster02")))
             If roItems.EoF = False Then
@@ -220,8 +220,6 @@ Public Class clsContainerMaster
                 End While
             End If
 
-            coXMLChoose.Close()
-
             ' Width 0 hides these columns while keeping their values in the matrix.
             Matrix0.Columns.Item("Used").Width = 0
             Matrix0.Columns.Item("Operation").Width = 0
@@ -232,6 +230,12 @@ Public Class clsContainerMaster
             GlobalFunctions.Util_GenErrorLog("FormLoad", ex)
         Finally
             oForm.Freeze(False)
+            If coXMLChoose IsNot Nothing Then
+                coXMLChoose.Close()
+            End If
+            If roItems IsNot Nothing Then
+                GlobalFunctions.Util_ReleaseObject(roItems)
+            End If
             roItems = Nothing
             mtx = Nothing
         End Try
@@ -455,9 +459,9 @@ Public Class clsContainerMaster
             End If
         Catch ex As Exception
             GlobalFunctions.Util_GenErrorLog("Check_Row_Before_Insert", ex)
-            ' On error this returns False, which SaveUpdateMaster reads as "row exists". Adds are
-            ' then skipped, but an update can still run.
+            ' On error the exception is passed on, so SaveUpdateMaster stops and returns False.
             Check_Row_Before_Insert = False
+            Throw
         Finally
             GlobalFunctions.Util_ReleaseObject(rSet)
         End Try
@@ -488,8 +492,8 @@ Public Class clsContainerMaster
                 If String.IsNullOrEmpty(dtMatrix.GetValue("Code", i).ToString().Trim()) = False Then
 
                     ' A row is added only when its Code is absent from the table and its flag is
-                    ' "A". A row flagged "A" whose Code already exists is neither added nor
-                    ' updated, because the update branch needs "U".
+                    ' "A". A row flagged "A" whose Code already exists stops the save with an
+                    ' error.
                     If Check_Row_Before_Insert("@VALRABEX_CPKG", """Code"" = '" & dtMatrix.GetValue("Code", i).ToString().Trim().Replace("'", "''") & "'") = True AndAlso dtMatrix.GetValue("Operation", i).ToString().Trim() = "A" Then
                         'Add
                         stRecord(0, 0).FiedName = "Code"
@@ -519,6 +523,12 @@ Public Class clsContainerMaster
                         ' "F" marks the row as saved. A later edit turns it into "U", and the
                         ' update check below then skips this row in the same pass.
                         dtMatrix.SetValue("Operation", i, "F")
+                    End If
+
+                    If dtMatrix.GetValue("Operation", i).ToString().Trim() = "A" Then
+                        SAPbouiCOM.Framework.Application.SBO_Application.StatusBar.SetText("Shipment - " & GlobalFunctions.Ftrans("duplicate") & " " & sCodeSer, SAPbouiCOM.BoMessageTime.bmt_Medium, SAPbouiCOM.BoStatusBarMessageType.smt_Error)
+                        Matrix0.LoadFromDataSource()
+                        Return False
                     End If
 
                     If Check_Row_Before_Insert("@VALRABEX_CPKG", """Code"" = '" & dtMatrix.GetValue("Code", i).ToString().Trim().Replace("'", "''") & "'") = False AndAlso dtMatrix.GetValue("Operation", i).ToString().Trim() = "U" Then
