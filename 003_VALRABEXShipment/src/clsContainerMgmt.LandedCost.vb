@@ -60,11 +60,11 @@ Partial Public Class clsContainerMgmt
 
         Catch ex As Exception
             Util_GenErrorLog("AddColumn_LandedCost", ex, Nothing, Nothing, True)
-            If oRecordSet.IsClosed = False Then
+            If oRecordSet IsNot Nothing AndAlso oRecordSet.IsClosed = False Then
                 oRecordSet.Close()
             End If
         Finally
-            If oRecordSet.IsClosed = False Then
+            If oRecordSet IsNot Nothing AndAlso oRecordSet.IsClosed = False Then
                 oRecordSet.Close()
             End If
         End Try
@@ -90,38 +90,38 @@ Partial Public Class clsContainerMgmt
                         ' ones unchanged.
                         dLcCost = Convert.ToDouble(oMatrix.Columns.Item("LCCost").Cells.Item(jIdx).Specific.Value, CultureInfo.InvariantCulture)
                         dTotLC = Convert.ToDouble(oMatrix.Columns.Item("TotalLC").Cells.Item(jIdx).Specific.Value, CultureInfo.InvariantCulture)
-                        oMatrix.Columns.Item("LCCost").Cells.Item(jIdx).Specific.Value = (dLcCost + dFactor).ToString
-                        oMatrix.Columns.Item("ProjCost").Cells.Item(jIdx).Specific.Value = (dTotLC + dFactor).ToString
+                        oMatrix.Columns.Item("LCCost").Cells.Item(jIdx).Specific.Value = (dLcCost + dFactor).ToString(CultureInfo.InvariantCulture)
+                        oMatrix.Columns.Item("ProjCost").Cells.Item(jIdx).Specific.Value = (dTotLC + dFactor).ToString(CultureInfo.InvariantCulture)
                     Next
                 Case "Q"
                     For iIdx As Integer = 1 To oMatrix.VisualRowCount
                         dFreight = Convert.ToDouble(oMatrix.Columns.Item("C_0_7").Cells.Item(iIdx).Specific.Value, CultureInfo.InvariantCulture)
                         dLcCost = Convert.ToDouble(oMatrix.Columns.Item("LCCost").Cells.Item(iIdx).Specific.Value, CultureInfo.InvariantCulture)
                         dTotLC = Convert.ToDouble(oMatrix.Columns.Item("TotalLC").Cells.Item(iIdx).Specific.Value, CultureInfo.InvariantCulture)
-                        oMatrix.Columns.Item("LCCost").Cells.Item(iIdx).Specific.Value = (dLcCost + (dFreight * dFactor)).ToString
-                        oMatrix.Columns.Item("ProjCost").Cells.Item(iIdx).Specific.Value = (dTotLC + (dFreight * dFactor)).ToString
+                        oMatrix.Columns.Item("LCCost").Cells.Item(iIdx).Specific.Value = (dLcCost + (dFreight * dFactor)).ToString(CultureInfo.InvariantCulture)
+                        oMatrix.Columns.Item("ProjCost").Cells.Item(iIdx).Specific.Value = (dTotLC + (dFreight * dFactor)).ToString(CultureInfo.InvariantCulture)
                     Next
                 Case "W"
                     For iIdx As Integer = 1 To oMatrix.VisualRowCount
                         dFreight = Convert.ToDouble(oMatrix.Columns.Item("C_0_32").Cells.Item(iIdx).Specific.Value, CultureInfo.InvariantCulture)
                         dLcCost = Convert.ToDouble(oMatrix.Columns.Item("LCCost").Cells.Item(iIdx).Specific.Value, CultureInfo.InvariantCulture)
                         dTotLC = Convert.ToDouble(oMatrix.Columns.Item("TotalLC").Cells.Item(iIdx).Specific.Value, CultureInfo.InvariantCulture)
-                        oMatrix.Columns.Item("LCCost").Cells.Item(iIdx).Specific.Value = (dLcCost + (dFreight * dFactor)).ToString
-                        oMatrix.Columns.Item("ProjCost").Cells.Item(iIdx).Specific.Value = (dTotLC + (dFreight * dFactor)).ToString
+                        oMatrix.Columns.Item("LCCost").Cells.Item(iIdx).Specific.Value = (dLcCost + (dFreight * dFactor)).ToString(CultureInfo.InvariantCulture)
+                        oMatrix.Columns.Item("ProjCost").Cells.Item(iIdx).Specific.Value = (dTotLC + (dFreight * dFactor)).ToString(CultureInfo.InvariantCulture)
                     Next
                 Case "V"
                     For jIdx As Integer = 1 To oMatrix.VisualRowCount
                         dLcCost = Convert.ToDouble(oMatrix.Columns.Item("LCCost").Cells.Item(jIdx).Specific.Value, CultureInfo.InvariantCulture)
                         dTotLC = Convert.ToDouble(oMatrix.Columns.Item("TotalLC").Cells.Item(jIdx).Specific.Value, CultureInfo.InvariantCulture)
-                        oMatrix.Columns.Item("LCCost").Cells.Item(jIdx).Specific.Value = (dLcCost + (dTotLC * dFactor)).ToString
-                        oMatrix.Columns.Item("ProjCost").Cells.Item(jIdx).Specific.Value = (dTotLC + (dTotLC * dFactor)).ToString
+                        oMatrix.Columns.Item("LCCost").Cells.Item(jIdx).Specific.Value = (dLcCost + (dTotLC * dFactor)).ToString(CultureInfo.InvariantCulture)
+                        oMatrix.Columns.Item("ProjCost").Cells.Item(jIdx).Specific.Value = (dTotLC + (dTotLC * dFactor)).ToString(CultureInfo.InvariantCulture)
                     Next
                 Case Else
                     For jIdx As Integer = 1 To oMatrix.VisualRowCount
                         dLcCost = Convert.ToDouble(oMatrix.Columns.Item("LCCost").Cells.Item(jIdx).Specific.Value, CultureInfo.InvariantCulture)
                         dTotLC = Convert.ToDouble(oMatrix.Columns.Item("TotalLC").Cells.Item(jIdx).Specific.Value, CultureInfo.InvariantCulture)
-                        oMatrix.Columns.Item("LCCost").Cells.Item(jIdx).Specific.Value = (dLcCost + (dTotLC * dFactor)).ToString
-                        oMatrix.Columns.Item("ProjCost").Cells.Item(jIdx).Specific.Value = (dTotLC + (dTotLC * dFactor)).ToString
+                        oMatrix.Columns.Item("LCCost").Cells.Item(jIdx).Specific.Value = (dLcCost + (dTotLC * dFactor)).ToString(CultureInfo.InvariantCulture)
+                        oMatrix.Columns.Item("ProjCost").Cells.Item(jIdx).Specific.Value = (dTotLC + (dTotLC * dFactor)).ToString(CultureInfo.InvariantCulture)
                     Next
             End Select
         Catch ex As Exception
