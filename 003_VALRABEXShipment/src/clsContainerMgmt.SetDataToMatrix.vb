@@ -17,8 +17,6 @@ Partial Public Class clsContainerMgmt
         Try
             Dim oMatrix As SAPbouiCOM.Matrix
             Dim sSQL As String
-            Dim oRecordSet As SAPbobsCOM.Recordset
-            oRecordSet = Global.VALRABEX.Globals.GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
             Dim oDBSrc_Line As SAPbouiCOM.DBDataSource
             oDBSrc_Line = aForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM_LINE")
             Dim oDT_Qty As SAPbouiCOM.DataTable
@@ -41,6 +39,9 @@ Partial Public Class clsContainerMgmt
                 For iTem As Integer = (oDBSrc_Line.Size - 1) To 0 Step -1
                     If oDBSrc_Line.GetValue("U_BaseEntry", iTem).Trim = "" Then
                         oDBSrc_Line.RemoveRecord(iTem)
+                        If iTem < oDT_Qty.Rows.Count Then
+                            oDT_Qty.Rows.Remove(iTem)
+                        End If
                     End If
                 Next
             End If
@@ -148,12 +149,13 @@ Partial Public Class clsContainerMgmt
                 aForm.Mode = SAPbouiCOM.BoFormMode.fm_UPDATE_MODE
             End If
         Catch ex As Exception
-            If oTempRec.IsClosed = False Then
+            Util_GenErrorLog("SetDataToMatrixNew", ex, Nothing, Nothing, True)
+            If oTempRec IsNot Nothing AndAlso oTempRec.IsClosed = False Then
                 oTempRec.Close()
             End If
         Finally
             ' Runs on every exit, including the early return, so the reader is always closed.
-            If oTempRec.IsClosed = False Then
+            If oTempRec IsNot Nothing AndAlso oTempRec.IsClosed = False Then
                 oTempRec.Close()
             End If
         End Try
