@@ -22,6 +22,10 @@ Partial Public Class clsContainerMgmt
             ' is open, and it ignores which form raised the event.
             oForm = SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item("VALRABEX_CNTM")
             oMatrix = oForm.Items.Item("0_U_G").Specific
+            oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Quantity", 0, CStr(PckQty))
+            oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Amount", 0, CStr(stff))
+            oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Weight", 0, CStr(Wght))
+            oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Volume", 0, CStr(Vol))
             For rwCnt = oMatrix.RowCount To 1 Step -1
                 Dim qty As String = CStr(oMatrix.Columns.Item("C_0_7").Cells.Item(rwCnt).Specific.Value)
                 If String.IsNullOrEmpty(qty) Then
@@ -56,7 +60,7 @@ Partial Public Class clsContainerMgmt
                     stff += Convert.ToDouble(stufPrice, CultureInfo.InvariantCulture) * Convert.ToDouble(qty, CultureInfo.InvariantCulture)
                 End If
                 ' Totals are written back after every row, so once the loop ends they cover all
-                ' rows. With no rows nothing is written and the header keeps its old values. An
+                ' rows. With no rows the header keeps the zero totals written before the loop. An
                 ' exception keeps the totals of the rows done so far.
                 oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Quantity", 0, CStr(PckQty))
                 oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Amount", 0, CStr(stff))
@@ -182,7 +186,7 @@ Partial Public Class clsContainerMgmt
         Catch ex As Exception
             Util_GenErrorLog("GetDestinationFolder", ex)
         Finally
-            If Not oRset.IsClosed Then
+            If oRset IsNot Nothing AndAlso Not oRset.IsClosed Then
                 oRset.Close()
             End If
         End Try
@@ -195,12 +199,13 @@ Partial Public Class clsContainerMgmt
         Dim ret As Boolean = True
 
         Try
-            ' An exception here still leaves the result True.
+            ' An exception here makes the result False.
             If GetDestinationFolder().Trim = "" Then
                 ret = False
                 SAPbouiCOM.Framework.Application.SBO_Application.SetStatusBarMessage(Ftrans("selectattfolder"), SAPbouiCOM.BoMessageTime.bmt_Short, True)
             End If
         Catch ex As Exception
+            ret = False
             Util_GenErrorLog("CheckDestinationFolder", ex)
         End Try
 
@@ -285,14 +290,14 @@ Partial Public Class clsContainerMgmt
                 Else
                     If stat = "U" Then
 
-                        ' The status is set to A before the copy. If File.Copy throws, this row
-                        ' already shows A and the remaining rows are not processed.
+                        ' The file is copied before the status is set to A. If File.Copy throws, this
+                        ' row keeps its status and the remaining rows are not processed.
+                        ' An existing file at the destination is overwritten.
+                        File.Copy(strSrc, strDst, True)
                         oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM_FILE").SetValue("U_Status", i - 1, "A")
                         strFPth = oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM_FILE").GetValue("U_Status", (i - 1))
                         ' Reloads the matrix from the data source so it shows the new status.
                         oMat.LoadFromDataSource()
-                        ' An existing file at the destination is overwritten.
-                        File.Copy(strSrc, strDst, True)
                     End If
                 End If
             Next
