@@ -167,6 +167,7 @@ Public Class clsContainerWizard
                 Next
 
             End If
+            Call Util_ReleaseObject(oRs)
 
             ' Edits in field 11 do not switch the form out of OK mode.
             oForm.Items.Item("11").AffectsFormMode = False
@@ -529,7 +530,7 @@ Public Class clsContainerWizard
             ' Rebuilds the container rows and packed lines from the group rows still left in
             ' oDT16. The line quantities of one container code add up until they pass its
             ' capacity, which opens another container of the same type. In this loop the running
-            ' total restarts at 0 after an overflow.
+            ' total restarts at the overflowing line's quantity.
             If (pVal.ItemUID = "18") And (oForm.PaneLevel = 4) And pVal.BeforeAction = False Then
                 ItmTTLW = 0
                 CntnerQtyTtl = 0
@@ -539,6 +540,9 @@ Public Class clsContainerWizard
 
                     If oGrid5.Rows.Count = 0 Then
                         Exit For
+                    End If
+                    If i >= oGrid5.Rows.Count Then
+                        i = oGrid5.Rows.Count - 1
                     End If
                     If Not String.IsNullOrEmpty(oDT16.GetValue("CntnrCode", i).ToString) Then
                         CntnRow = oDT16.GetValue("CntnrCode", oGrid5.GetDataTableRowIndex(i))
@@ -566,7 +570,7 @@ Public Class clsContainerWizard
                                     oDT120.SetValue("Container Type", oDT120.Rows.Count - 1, oDT16.GetValue("CntnrCode", oGrid5.GetDataTableRowIndex(i)))
                                     OldRowE = oDT16.GetValue("CntnrCode", i).ToString
                                     CntnrChk = False
-                                    ItmTTLW = 0
+                                    ItmTTLW = Convert.ToDouble(oDT16.GetValue("Quantity", oGrid5.GetDataTableRowIndex(ib)), CultureInfo.InvariantCulture)
                                 End If
                                 oDT14.Rows.Add(1)
                                 oDT14.SetValue("ItemCode", oDT14.Rows.Count - 1, oDT16.GetValue("ItemCode", oGrid5.GetDataTableRowIndex(ib)))
@@ -670,8 +674,8 @@ Public Class clsContainerWizard
                             End If
                             ' Rows are removed from oDT15 inside the inner loop, so the count can
                             ' fall below the index fixed at loop start. This pulls the index back
-                            ' to the last row once it has passed the count.
-                            If i > oGrid4.Rows.Count Then
+                            ' to the last row once it reaches the count.
+                            If i >= oGrid4.Rows.Count Then
                                 i = oGrid4.Rows.Count - 1
                             End If
                             oDT16.Rows.Clear()
@@ -770,6 +774,7 @@ Public Class clsContainerWizard
                                     End If
                                     Updatestr = String.Empty
                                     TtlQty = 0
+                                    lastSelectedItem.Clear()
                                     Array.Clear(StrArr, 0, StrArr.Length)
                                 End If
 
@@ -788,7 +793,7 @@ Public Class clsContainerWizard
                                 If oGrid5.Rows.Count = 0 Then
                                     Exit For
                                 End If
-                                If i2 > oGrid4.Rows.Count Then
+                                If i2 >= oGrid5.Rows.Count Then
                                     i2 = oGrid5.Rows.Count - 1
                                 End If
                                 If Not String.IsNullOrEmpty(oDT16.GetValue("CntnrCode", oGrid5.GetDataTableRowIndex(i2))) Then
@@ -885,7 +890,10 @@ Public Class clsContainerWizard
                                     ContainerType = "1"
                                 End If
                                 If oGrid3.Rows.Count > 0 Then
-                                    TQtyTotal = TQtyTotal + Convert.ToDouble(oGrid3.DataTable.GetValue("Quantity", oGrid3.GetDataTableRowIndex(0)), CultureInfo.InvariantCulture)
+                                    TQtyTotal = 0
+                                    For q As Integer = 0 To oGrid3.Rows.Count - 1
+                                        TQtyTotal = TQtyTotal + Convert.ToDouble(oGrid3.DataTable.GetValue("Quantity", oGrid3.GetDataTableRowIndex(q)), CultureInfo.InvariantCulture)
+                                    Next
                                 End If
                                 If ContainerType <> Nothing Then
                                     oForm.DataSources.UserDataSources.Item("TQty").ValueEx = TQtyTotal
@@ -955,7 +963,7 @@ Public Class clsContainerWizard
                     End If
                 Case "2"
                     ' Status is set back to N only after the query succeeds. If loading fails, the
-                    ' empty Catch leaves Status at Y, and the next item press on this pane tries
+                    ' Catch logs the error and leaves Status at Y, and the next item press on this pane tries
                     ' the query again.
                     If oForm.DataSources.UserDataSources.Item("Status").ValueEx = "Y" Then
                         '*******************************************************
@@ -992,6 +1000,7 @@ Public Class clsContainerWizard
                             Next
                             oForm.DataSources.UserDataSources.Item("Status").ValueEx = "N"
                         Catch ex As Exception
+                            Call Util_GenErrorLog("Event_ItemPressed", ex, Nothing, Nothing, True)
                         Finally
                             oForm.Freeze(False)
                         End Try
@@ -1036,6 +1045,7 @@ Public Class clsContainerWizard
                             oForm.DataSources.UserDataSources.Item("Status").ValueEx = "N"
                             oForm.DataSources.UserDataSources.Item("DlvDate").ValueEx = "" 'refresh delivery date filter
                         Catch ex As Exception
+                            Call Util_GenErrorLog("Event_ItemPressed", ex, Nothing, Nothing, True)
                         Finally
                             oForm.Freeze(False)
                         End Try
@@ -1333,6 +1343,9 @@ Public Class clsContainerWizard
             sqlStr = String.Format(DbRes.GetString("ContainerWizard07"), If(CnTnrType, "").Replace("'", "''"), oCompany.CompanyDB)
             ContainerType = GetScalar(sqlStr, Nothing)
             If Not ContainerType = Nothing Then
+                If Convert.ToDouble(ContainerType, CultureInfo.InvariantCulture) <= 0 Then
+                    ContainerType = "1"
+                End If
                 oForm.DataSources.UserDataSources.Item("TQty").ValueEx = ItemsQtyTotal
                 oForm.DataSources.UserDataSources.Item("TQtyRatio").ValueEx = ((ItemsQtyTotal / Convert.ToDouble(ContainerType, CultureInfo.InvariantCulture)) * 100)
             End If
