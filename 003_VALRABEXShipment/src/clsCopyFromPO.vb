@@ -245,6 +245,7 @@ Public Class clsCopyFromPO
             Util_GenErrorLog("SetColumnDetails", ex)
         Finally
             oClsGetData = Nothing
+            Util_ReleaseObject(rs)
             oForm.Freeze(False)
 
         End Try
@@ -432,7 +433,9 @@ Public Class clsCopyFromPO
         Catch ex As Exception
             Util_GenErrorLog("CopyItems", ex)
         Finally
-            frmContMgmt.Freeze(False)
+            If frmContMgmt IsNot Nothing Then
+                frmContMgmt.Freeze(False)
+            End If
             frmFromPO = Nothing
             frmContMgmt = Nothing
             oMatrix = Nothing
