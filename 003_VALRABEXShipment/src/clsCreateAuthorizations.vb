@@ -59,6 +59,15 @@ Public Class clsCreateAuthorizations
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Releases the object and takes a new, empty one from oCompany, so no value set for an
+    ''' earlier entry carries over into the next Add.
+    ''' </summary>
+    Private Sub RenewPermissionObject(ByRef pUserPer As SAPbobsCOM.UserPermissionTree)
+        Util_ReleaseObject(pUserPer)
+        pUserPer = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserPermissionTree)
+    End Sub
+
 #Region "Setup"
 
     ''' <summary>
@@ -69,9 +78,9 @@ Public Class clsCreateAuthorizations
     ''' </summary>
     Private Sub Setup(ByRef pUserPer As SAPbobsCOM.UserPermissionTree)
         Try
-            ' Takes a new object from oCompany instead of using the one passed in. Through ByRef
+            ' Releases the object passed in and takes a new one from oCompany. Through ByRef
             ' the caller's variable now refers to this instance.
-            pUserPer = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserPermissionTree)
+            RenewPermissionObject(pUserPer)
             ' GetByKey returns True when an entry with this PermissionID exists, and only then is
             ' the block skipped. The root sets no ParentID, so it sits at the top of the tree.
             If Not pUserPer.GetByKey("AppTex") Then
@@ -129,6 +138,7 @@ Public Class clsCreateAuthorizations
             ' Design Management group. The entries down to "Instruction Chart" attach either to it
             ' or to its Workflow and Product Composition sub-groups.
             If Not pUserPer.GetByKey("AppTexDM") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexDM"
                 pUserPer.Name = "Design Management"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -155,6 +165,7 @@ Public Class clsCreateAuthorizations
             ' The Workflow sub-group must be added before its children "AppTexDMWPhase" and
             ' "AppTexDMWPhaseR".
             If Not pUserPer.GetByKey("AppTexDMWrkfl") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexDMWrkfl"
                 pUserPer.Name = "Workflow"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -182,6 +193,7 @@ Public Class clsCreateAuthorizations
             ' The Product Composition sub-group must be added before the four entries that name
             ' "AppTexDMPC" as parent.
             If Not pUserPer.GetByKey("AppTexDMPC") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexDMPC"
                 pUserPer.Name = "Product Composition"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -299,6 +311,7 @@ Public Class clsCreateAuthorizations
 #Region "ApptexEmbroidery"
             ' Embroidery group under setup. Logos, Location, Position and Color Way hang under it.
             If Not pUserPer.GetByKey("AppTexEmb") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexEmb"
                 pUserPer.Name = "Embroidery - Engraving"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -342,6 +355,7 @@ Public Class clsCreateAuthorizations
             ' Costing and Manufacturing group. Only entries whose ParentID is "AppTexDMCnM" appear
             ' inside it.
             If Not pUserPer.GetByKey("AppTexDMCnM") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexDMCnM"
                 pUserPer.Name = "Costing and Manufacturing"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -475,6 +489,7 @@ Public Class clsCreateAuthorizations
             ' Setup-side Open to Buy group. It is separate from "AppTexPlanOTB", which the
             ' Planning section adds under "AppTexPlan".
             If Not pUserPer.GetByKey("AppTexOTB") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexOTB"
                 pUserPer.Name = "Open to Buy and Merchandise Planning"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -499,16 +514,16 @@ Public Class clsCreateAuthorizations
             End If
 #End Region
 #Region "Costing and Manufacturing"
-            If Not pUserPer.GetByKey("AppTexDMCnMang") Then
-                pUserPer.PermissionID = "AppTexDMCnMang"
+            If Not pUserPer.GetByKey("AppTexDMCnMQStyle") Then
+                pUserPer.PermissionID = "AppTexDMCnMQStyle"
                 pUserPer.Name = "Quick Style Creation / Update"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
                 pUserPer.ParentID = "AppTexSetup"
                 pUserPer.UserPermissionForms.FormType = "VALRABEX.Shipment.StyleMigrationwizard"
                 AddAuthorization(pUserPer)
             End If
-            If Not pUserPer.GetByKey("AppTexDMCnMang") Then
-                pUserPer.PermissionID = "AppTexDMCnMang"
+            If Not pUserPer.GetByKey("AppTexDMCnMFactor") Then
+                pUserPer.PermissionID = "AppTexDMCnMFactor"
                 pUserPer.Name = "Factor Setup"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
                 pUserPer.ParentID = "AppTexSetup"
@@ -520,6 +535,7 @@ Public Class clsCreateAuthorizations
             ' "AppTexSetInv" is the setup-side Inventory group. It is a separate entry from
             ' "AppTexInv" in the Inventory section, so children must name the one they belong to.
             If Not pUserPer.GetByKey("AppTexSetInv") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexSetInv"
                 pUserPer.Name = "Inventory"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -604,6 +620,7 @@ Public Class clsCreateAuthorizations
             ' Items Segmentation sits under the setup Inventory group, so it must come after
             ' "AppTexSetInv" is added.
             If Not pUserPer.GetByKey("AppTexSeg") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexSeg"
                 pUserPer.Name = "Items Segmentation"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -645,6 +662,7 @@ Public Class clsCreateAuthorizations
             End If
 #End Region
             If Not pUserPer.GetByKey("AppTexUPCMng") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexUPCMng"
                 pUserPer.Name = "UPC Block Management"
                 pUserPer.ParentID = "AppTexSetInv"
@@ -681,6 +699,7 @@ Public Class clsCreateAuthorizations
             ' "AppTexSetShip" is the setup-side shipment group. "AppTexShipment" in the Shipment
             ' section has the same display name but is a separate entry under the root.
             If Not pUserPer.GetByKey("AppTexSetShip") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexSetShip"
                 pUserPer.Name = "Shipment Management"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -736,8 +755,9 @@ Public Class clsCreateAuthorizations
     ''' </summary>
     Private Sub DesignandConcept(ByRef pUserPer As SAPbobsCOM.UserPermissionTree)
         Try
-            ' Like Setup, takes a new instance and leaves it in the caller's variable.
-            pUserPer = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserPermissionTree)
+            ' Like Setup, releases the current instance, takes a new one and leaves it in the
+            ' caller's variable.
+            RenewPermissionObject(pUserPer)
             If Not pUserPer.GetByKey("AppTexDNC") Then
                 pUserPer.PermissionID = "AppTexDNC"
                 pUserPer.Name = "Design and Concept"
@@ -778,7 +798,7 @@ Public Class clsCreateAuthorizations
     ''' </summary>
     Private Sub RawMaterials(ByRef pUserPer As SAPbobsCOM.UserPermissionTree)
         Try
-            pUserPer = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserPermissionTree)
+            RenewPermissionObject(pUserPer)
             If Not pUserPer.GetByKey("AppTexRM") Then
                 pUserPer.PermissionID = "AppTexRM"
                 pUserPer.Name = "Raw Materials"
@@ -807,7 +827,7 @@ Public Class clsCreateAuthorizations
     ''' </summary>
     Private Sub Planning(ByRef pUserPer As SAPbobsCOM.UserPermissionTree)
         Try
-            pUserPer = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserPermissionTree)
+            RenewPermissionObject(pUserPer)
             If Not pUserPer.GetByKey("AppTexPlan") Then
                 pUserPer.PermissionID = "AppTexPlan"
                 pUserPer.Name = "Planning"
@@ -852,7 +872,7 @@ Public Class clsCreateAuthorizations
     ''' </summary>
     Private Sub Approvals(ByRef pUserPer As SAPbobsCOM.UserPermissionTree)
         Try
-            pUserPer = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.oUserPermissionTree)
+            RenewPermissionObject(pUserPer)
             If Not pUserPer.GetByKey("AppTexAppr") Then
                 pUserPer.PermissionID = "AppTexAppr"
                 pUserPer.Name = "Approvals"
@@ -886,12 +906,13 @@ Public Class clsCreateAuthorizations
 #Region "Inventory"
 
     ''' <summary>
-    ''' Unlike the sections above, this one takes no new instance. It goes on with the one Approvals
-    ''' left in the variable.
+    ''' Unlike the sections above, this one takes no new instance at the start. It goes on with the
+    ''' one Approvals left in the variable, and renews it only before adding an entry with no screen.
     ''' </summary>
     Private Sub Inventory(ByRef pUserPer As SAPbobsCOM.UserPermissionTree)
         Try
             If Not pUserPer.GetByKey("AppTexInv") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexInv"
                 pUserPer.Name = "Inventory"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -916,6 +937,7 @@ Public Class clsCreateAuthorizations
             End If
             ' The PrePacks group must precede "AppTexPrePackAdd", which names it as parent.
             If Not pUserPer.GetByKey("AppTexPrePack") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexPrePack"
                 pUserPer.Name = "PrePacks"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -932,6 +954,7 @@ Public Class clsCreateAuthorizations
             End If
             ' The Item Management group must precede "AppTexBPCtlog".
             If Not pUserPer.GetByKey("AppTexIteMngMnt") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexIteMngMnt"
                 pUserPer.Name = "Item Management"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -948,6 +971,7 @@ Public Class clsCreateAuthorizations
             End If
 
             If Not pUserPer.GetByKey("AppTexUPCPrint") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexUPCPrint"
                 pUserPer.Name = "UPC Label Printing"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -968,6 +992,7 @@ Public Class clsCreateAuthorizations
             ' The Pick and Pack group holds the delivery wizard, packaging wizard and departments
             ' screens. Their ids differ ("AppTexDelWiz" and "AppOTexDelWiz"), so both are added.
             If Not pUserPer.GetByKey("AppTexPickPack") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexPickPack"
                 pUserPer.Name = "Pick and Pack"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -1062,6 +1087,7 @@ Public Class clsCreateAuthorizations
                 AddAuthorization(pUserPer)
             End If
             If Not pUserPer.GetByKey("AppTexINVAlloc") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexINVAlloc"
                 pUserPer.Name = "Stock Allocation"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -1089,6 +1115,7 @@ Public Class clsCreateAuthorizations
             End If
             ' The Factoring group under Sales must precede "AppTexFactAssign".
             If Not pUserPer.GetByKey("AppTexFactoring") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexFactoring"
                 pUserPer.Name = "Factoring"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -1152,12 +1179,13 @@ Public Class clsCreateAuthorizations
 
 #Region "Production"
     ''' <summary>
-    ''' Production branch under the root. It reuses the instance left by Shipment, and every screen
-    ''' sits directly under "AppTexProd".
+    ''' Production branch under the root. It looks up its root with the instance left by Shipment,
+    ''' and every screen sits directly under "AppTexProd".
     ''' </summary>
     Private Sub Production(ByRef pUserPer As SAPbobsCOM.UserPermissionTree)
         Try
             If Not pUserPer.GetByKey("AppTexProd") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexProd"
                 pUserPer.Name = "Production"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -1275,6 +1303,7 @@ Public Class clsCreateAuthorizations
     Private Sub Reports(ByRef pUserPer As SAPbobsCOM.UserPermissionTree)
         Try
             If Not pUserPer.GetByKey("AppTexRP") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexRP"
                 pUserPer.Name = "Reports"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -1333,6 +1362,7 @@ Public Class clsCreateAuthorizations
             ' Inventory reports group "AppTexRPI". It is separate from the Inventory section's
             ' "AppTexInv" and the setup "AppTexSetInv".
             If Not pUserPer.GetByKey("AppTexRPI") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexRPI"
                 pUserPer.Name = "Inventory"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -1366,6 +1396,7 @@ Public Class clsCreateAuthorizations
             ' Despite "Inv" in its id, this is the Sales reports group. Its children use the
             ' "AppTexRPInv" prefix and name it as their parent.
             If Not pUserPer.GetByKey("AppTexRPInv") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexRPInv"
                 pUserPer.Name = "Sales"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -1430,6 +1461,7 @@ Public Class clsCreateAuthorizations
             End If
             ' Shipment reports group under Reports, holding the shipment status screen.
             If Not pUserPer.GetByKey("AppTexRPShip") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexRPShip"
                 pUserPer.Name = "Shipment"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
@@ -1459,6 +1491,7 @@ Public Class clsCreateAuthorizations
     Private Sub Controlling(ByRef pUserPer As SAPbobsCOM.UserPermissionTree)
         Try
             If Not pUserPer.GetByKey("AppTexCon") Then
+                RenewPermissionObject(pUserPer)
                 pUserPer.PermissionID = "AppTexCon"
                 pUserPer.Name = "Controlling"
                 pUserPer.Options = SAPbobsCOM.BoUPTOptions.bou_FullReadNone
