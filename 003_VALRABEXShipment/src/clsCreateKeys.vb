@@ -9,7 +9,7 @@ Public Class clsCreateKeys
     Private Sub AddUserKey(ByRef SBO_Company As SAPbobsCOM.Company, ByVal sTableName As String)
         Dim lRetCode As Integer
         Dim sErrDesc As String = ""
-        Dim oUserKeysMD As SAPbobsCOM.UserKeysMD
+        Dim oUserKeysMD As SAPbobsCOM.UserKeysMD = Nothing
 
         'Inform user that the key creation has started
         SAPbouiCOM.Framework.Application.SBO_Application.StatusBar.SetText("Shipment - " & sTableName & " Keys", CType(5, SAPbouiCOM.BoMessageTime), SAPbouiCOM.BoStatusBarMessageType.smt_Warning)
@@ -68,6 +68,8 @@ Public Class clsCreateKeys
         Catch ex As System.Exception
             ' The failure is logged and not rethrown, so AddKeys still goes on to the next table.
             Util_GenErrorLog(sTableName, ex, Nothing, Nothing, True)
+        Finally
+            Util_ReleaseObject(oUserKeysMD)
         End Try
     End Sub
 End Class
