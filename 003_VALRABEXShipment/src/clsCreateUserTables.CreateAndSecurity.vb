@@ -181,7 +181,6 @@ Partial Public Class clsCreateUserTables
                     .CanLog = SAPbobsCOM.BoYesNoEnum.tNO
                     .CanYearTransfer = SAPbobsCOM.BoYesNoEnum.tNO
 
-                    .ChildTables.Add()
                     .ChildTables.TableName = "VALRABEX_APRTEX_SETUP1"
 
                     .ChildTables.Add()
@@ -192,6 +191,7 @@ Partial Public Class clsCreateUserTables
 
                     .ChildTables.Add()
                     .ChildTables.TableName = "VALRABEX_APRTEX_SETUP4"
+                    .ChildTables.Add()
 
                 End With
                 AddUDO(oUserObjectMD, "CreateApparelAndTextilSetup")
@@ -261,7 +261,6 @@ Partial Public Class clsCreateUserTables
                     .FindColumns.Add()
                     ' All seven child tables must exist before this registration. The order of the
                     ' ChildTables entries is the order in which they are attached to the object.
-                    .ChildTables.Add()
                     .ChildTables.TableName = "VALRABEX_CNTM_LINE"
                     .ChildTables.Add()
                     .ChildTables.TableName = "VALRABEX_CNTM_FILE"
@@ -275,6 +274,7 @@ Partial Public Class clsCreateUserTables
                     .ChildTables.TableName = "VALRABEX_CNTM_PKG1"
                     .ChildTables.Add()
                     .ChildTables.TableName = "VALRABEX_CNTM_OIPF"
+                    .ChildTables.Add()
                 End With
 
                 AddUDO(oUserObjectMD, "CreateContainer")
@@ -368,10 +368,10 @@ Partial Public Class clsCreateUserTables
                     .FindColumns.ColumnDescription = "Planning Name"
                     .FindColumns.Add()
 
-                    .ChildTables.Add()
                     .ChildTables.TableName = "VALRABEX_TEMPPLANNING"
                     .ChildTables.Add()
                     .ChildTables.TableName = "VALRABEX_CURRPLANNING"
+                    .ChildTables.Add()
                 End With
                 ' The second argument is only a label handed to AddUDO. It does not need to match
                 ' this method's name.
