@@ -36,8 +36,8 @@ Partial Public Class clsCreateUserTables
 
                     ' The child table is linked by its table name, so it has to match the name of
                     ' the line table.
-                    .ChildTables.Add()
                     .ChildTables.TableName = "VALRABEX_UPCBLK_LIN"
+                    .ChildTables.Add()
                 End With
                 AddUDO(oUDO, "UPCBlock")
 
@@ -84,8 +84,8 @@ Partial Public Class clsCreateUserTables
                     .FindColumns.ColumnDescription = "DocEntry"
                     .FindColumns.Add()
 
-                    .ChildTables.Add()
                     .ChildTables.TableName = "VALRABEX_CRSETUPPAR"
+                    .ChildTables.Add()
                 End With
 
                 AddUDO(oUDO, "CreateCrystalReportSetup")
@@ -120,7 +120,6 @@ Partial Public Class clsCreateUserTables
                     .CanYearTransfer = SAPbobsCOM.BoYesNoEnum.tNO
                     ' The setup has four child tables, one per name. A caller reaches them through
                     ' the child name passed to the clsManageUDOdata line methods.
-                    .ChildTables.Add()
                     .ChildTables.TableName = "VALRABEX_APRTEX_SETUP1"
                     .ChildTables.Add()
                     .ChildTables.TableName = "VALRABEX_APRTEX_SETUP2"
@@ -128,6 +127,7 @@ Partial Public Class clsCreateUserTables
                     .ChildTables.TableName = "VALRABEX_APRTEX_SETUP3"
                     .ChildTables.Add()
                     .ChildTables.TableName = "VALRABEX_APRTEX_SETUP4"
+                    .ChildTables.Add()
 
                 End With
                 AddUDO(oUDO, "CreateShipmentSetup")
