@@ -238,9 +238,13 @@ Public Class clsCryRepPrinting
             oForm.Freeze(True)
 
 
-            ' Unlike the other overloads, this one does not look for an existing item first, so
-            ' WrapPrint is added on every call.
-            oItem = oForm.Items.Add("WrapPrint", BoFormItemTypes.it_ACTIVE_X)
+            ' Reuses the WrapPrint item when it is already on the form; if the lookup throws, it
+            ' is added.
+            Try
+                oItem = oForm.Items.Item("WrapPrint")
+            Catch ex As Exception
+                oItem = oForm.Items.Add("WrapPrint", BoFormItemTypes.it_ACTIVE_X)
+            End Try
 
             oForm.Height = SBO_Application.Desktop.Height - 100
             oForm.Width = SBO_Application.Desktop.Width - 30
