@@ -201,6 +201,8 @@ Public Class clsDbMaintenance
             SBO_Application.StatusBar.SetText("Apparel and Footwear - " & GlobalFunctions.Ftrans("updatesuce"), SAPbouiCOM.BoMessageTime.bmt_Medium, SAPbouiCOM.BoStatusBarMessageType.smt_Success)
         Catch ex As Exception
             GlobalFunctions.Util_GenErrorLog("UpdateUdoName", ex, , , True)
+        Finally
+            GlobalFunctions.Util_ReleaseObject(uoUdo)
         End Try
 
 
@@ -251,6 +253,7 @@ Public Class clsDbMaintenance
 
         Catch ex As Exception
             GlobalFunctions.Util_GenErrorLog("UpdateDataBase", ex, , , True)
+            If oProgBar IsNot Nothing Then oProgBar.Stop()
         Finally
             clsTables = Nothing
             clsInsert = Nothing
