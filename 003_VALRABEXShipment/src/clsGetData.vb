@@ -264,6 +264,7 @@ Exit_Function:
             Exit Function
         Catch ex As Exception
             Util_GenErrorLog("GetItemStockData", ex, Nothing, Nothing, True)
+            If Not reader Is Nothing Then reader.Close()
             Exit Function
         End Try
     End Function
@@ -441,7 +442,7 @@ Exit_Function:
         Catch ex As Exception
             Util_GenErrorLog("GetItemCaracteristics", ex, Nothing, Nothing, True)
         Finally
-            reader.Close()
+            If Not reader Is Nothing Then reader.Close()
         End Try
 
         Return retorno
@@ -487,6 +488,7 @@ Exit_Function:
 
         Catch ex As Exception
             Util_GenErrorLog("GetModelAFSeg", ex, Nothing, Nothing, True)
+            If Not reader Is Nothing Then reader.Close()
         End Try
     End Function
 
@@ -535,6 +537,7 @@ Exit_Function:
 
         Catch ex As Exception
             Util_GenErrorLog("GetModelAFSeg", ex, Nothing, Nothing, True)
+            If Not reader Is Nothing Then reader.Close()
         End Try
     End Function
 
@@ -568,6 +571,7 @@ Exit_Function:
 
         Catch ex As Exception
             Util_GenErrorLog("GetModelProdGroup", ex, Nothing, Nothing, True)
+            If Not reader Is Nothing Then reader.Close()
         End Try
     End Function
 
@@ -642,7 +646,7 @@ Exit_Function:
         Finally
             ' IsClosed prevents a second Close when the body already closed the reader. It also
             ' covers the case where an exception skipped that Close.
-            If Not oRS.IsClosed Then oRS.Close()
+            If Not oRS Is Nothing AndAlso Not oRS.IsClosed Then oRS.Close()
             oRS = Nothing
         End Try
 
@@ -675,7 +679,7 @@ Exit_Function:
         Catch ex As Exception
             Util_GenErrorLog("GetCurrencyandPrice", ex, Nothing, Nothing, True)
         Finally
-            If Not oRS.IsClosed Then oRS.Close()
+            If Not oRS Is Nothing AndAlso Not oRS.IsClosed Then oRS.Close()
             oRS = Nothing
         End Try
 
