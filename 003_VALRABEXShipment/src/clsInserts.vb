@@ -215,10 +215,10 @@ Public Class clsInserts
     ''' </summary>
     Public Sub SetupMandatoryOITM()
         Dim oMD As New clsManageUDOdata
-        ' lsize is 55, so the array holds 56 field rows (indexes 0 to 55) of three cells each.
-        ' Adding a field means raising 56 and filling the next index. An index left unfilled
+        ' lsize is 56, so the array holds 57 field rows (indexes 0 to 56) of three cells each.
+        ' Adding a field means raising 57 and filling the next index. An index left unfilled
         ' would be passed with empty names and values.
-        Const lsize = 56 - 1
+        Const lsize = 57 - 1
         Dim udoRecordLines(lsize, 2) As clsManageUDOdata.stRecordLine
 
         Try
@@ -458,12 +458,12 @@ Public Class clsInserts
                 udoRecordLines(31, 2).FiedName = "U_Mdtory"
                 udoRecordLines(31, 2).FieldValue = "N"
 
-                udoRecordLines(32, 0).FiedName = "U_DBField"
-                udoRecordLines(32, 0).FieldValue = "SalPackUn" 'Sales Qty per Pkg UnitMsr
-                udoRecordLines(32, 1).FiedName = "U_Desc"
-                udoRecordLines(32, 1).FieldValue = Ftrans("qtyperpackuom")
-                udoRecordLines(32, 2).FiedName = "U_Mdtory"
-                udoRecordLines(32, 2).FieldValue = "N"
+                udoRecordLines(56, 0).FiedName = "U_DBField"
+                udoRecordLines(56, 0).FieldValue = "SalPackUn" 'Sales Qty per Pkg UnitMsr
+                udoRecordLines(56, 1).FiedName = "U_Desc"
+                udoRecordLines(56, 1).FieldValue = Ftrans("qtyperpackuom")
+                udoRecordLines(56, 2).FiedName = "U_Mdtory"
+                udoRecordLines(56, 2).FieldValue = "N"
 
                 udoRecordLines(32, 0).FiedName = "U_DBField"
                 udoRecordLines(32, 0).FieldValue = "slen"
@@ -633,7 +633,7 @@ Public Class clsInserts
                 udoRecordLines(55, 2).FiedName = "U_Mdtory"
                 udoRecordLines(55, 2).FieldValue = "N"
 
-                ' The whole 56 by 3 array goes in as one batch under record "1".
+                ' The whole 57 by 3 array goes in as one batch under record "1".
                 oMD.AddUDORecordMasterDataLines("VALRABEX_APRTEX_SETUP", "1", "VALRABEX_APRTEX_SETUP1", udoRecordLines, "Code")
 
                 oMD = Nothing
@@ -1764,7 +1764,7 @@ Public Class clsInserts
                     udoRecordLinesMD1(2, 1).FiedName = "U_ParDesc"
                     udoRecordLinesMD1(2, 1).FieldValue = "Employee From"
                     udoRecordLinesMD1(3, 0).FiedName = "U_ParName"
-                    udoRecordLinesMD1(3, 0).FieldValue = "empid_from"
+                    udoRecordLinesMD1(3, 0).FieldValue = "empid_to"
                     udoRecordLinesMD1(3, 1).FiedName = "U_ParDesc"
                     udoRecordLinesMD1(3, 1).FieldValue = "Employee To"
                     oMD.AddUDORecordMasterDataLines("VALRABEX_CRSETUP", udoCodeMD, "VALRABEX_CRSETUPPAR", udoRecordLinesMD1, "Code")
@@ -1812,7 +1812,7 @@ Public Class clsInserts
                     udoRecordLinesMD1(2, 1).FiedName = "U_ParDesc"
                     udoRecordLinesMD1(2, 1).FieldValue = "Employee From"
                     udoRecordLinesMD1(3, 0).FiedName = "U_ParName"
-                    udoRecordLinesMD1(3, 0).FieldValue = "empid_from"
+                    udoRecordLinesMD1(3, 0).FieldValue = "empid_to"
                     udoRecordLinesMD1(3, 1).FiedName = "U_ParDesc"
                     udoRecordLinesMD1(3, 1).FieldValue = "Employee To"
                     oMD.AddUDORecordMasterDataLines("VALRABEX_CRSETUP", udoCodeMD, "VALRABEX_CRSETUPPAR", udoRecordLinesMD1, "Code")
@@ -1989,6 +1989,7 @@ Public Class clsInserts
                 oRs8.DoQuery(sQuery8)
                 ' This is the code of the existing row, read from the first column.
                 udoCodeMD = CStr(oRs8.Fields.Item(0).Value)
+                Util_ReleaseObject(oRs8)
 
                 ' This is a single-cell array holding only the Name field.
                 ' UpdateUDORecordMasterData gets nothing else to change on the existing
@@ -3158,7 +3159,7 @@ Public Class clsInserts
                     udoRecordLinesMD1(2, 1).FiedName = "U_ParDesc"
                     udoRecordLinesMD1(2, 1).FieldValue = "Employee From"
                     udoRecordLinesMD1(3, 0).FiedName = "U_ParName"
-                    udoRecordLinesMD1(3, 0).FieldValue = "empid_from"
+                    udoRecordLinesMD1(3, 0).FieldValue = "empid_to"
                     udoRecordLinesMD1(3, 1).FiedName = "U_ParDesc"
                     udoRecordLinesMD1(3, 1).FieldValue = "Employee To"
                     oMD.AddUDORecordMasterDataLines("VALRABEX_CRSETUP", udoCodeMD, "VALRABEX_CRSETUPPAR", udoRecordLinesMD1, "Code")
@@ -3313,7 +3314,7 @@ Public Class clsInserts
                     udoRecordLinesMD1(4, 1).FiedName = "U_ParDesc"
                     udoRecordLinesMD1(4, 1).FieldValue = "Order No From"
                     udoRecordLinesMD1(5, 0).FiedName = "U_ParName"
-                    udoRecordLinesMD1(5, 0).FieldValue = "POF"
+                    udoRecordLinesMD1(5, 0).FieldValue = "POT"
                     udoRecordLinesMD1(5, 1).FiedName = "U_ParDesc"
                     udoRecordLinesMD1(5, 1).FieldValue = "Order No To"
                     udoRecordLinesMD1(6, 0).FiedName = "U_ParName"
@@ -3377,7 +3378,7 @@ Public Class clsInserts
                     udoRecordLinesMD1(4, 1).FiedName = "U_ParDesc"
                     udoRecordLinesMD1(4, 1).FieldValue = "Order No From"
                     udoRecordLinesMD1(5, 0).FiedName = "U_ParName"
-                    udoRecordLinesMD1(5, 0).FieldValue = "POF"
+                    udoRecordLinesMD1(5, 0).FieldValue = "POT"
                     udoRecordLinesMD1(5, 1).FiedName = "U_ParDesc"
                     udoRecordLinesMD1(5, 1).FieldValue = "Order No To"
                     udoRecordLinesMD1(6, 0).FiedName = "U_ParName"
