@@ -9,6 +9,7 @@ Public Class clsManageUDTables
         Try
             Dim li_field As Integer
             Dim li_row As Integer
+            Dim lb_found As Boolean
             Dim lo_userTable As SAPbobsCOM.UserTable
 
             lo_userTable = GlobalCompany.oCompany.UserTables.Item(as_tablename)
@@ -16,6 +17,7 @@ Public Class clsManageUDTables
             ' The second dimension indexes rows and the first indexes fields, so every row has
             ' the same number of field slots.
             For li_row = 0 To as_field_data.GetLength(1) - 1 Step 1
+                lb_found = True
                 For li_field = 0 To as_field_data.GetLength(0) - 1 Step 1
                     Select Case as_field_data(li_field, li_row).FiedName
                         Case "Code"
@@ -24,7 +26,10 @@ Public Class clsManageUDTables
                             lo_userTable.Code = GetNextCode("@" & as_tablename)
                             ' GetByKey loads that row into the reused object, so a row's Code
                             ' entry should come before its other fields.
-                            lo_userTable.GetByKey(as_field_data(li_field, li_row).FieldValue)
+                            If Not lo_userTable.GetByKey(as_field_data(li_field, li_row).FieldValue) Then
+                                lb_found = False
+                                Exit For
+                            End If
                         Case "Name"
                             lo_userTable.Name = as_field_data(li_field, li_row).FieldValue
                         Case Else
@@ -33,7 +38,7 @@ Public Class clsManageUDTables
                 Next li_field
 
                 'Update table
-                If lo_userTable.Update() <> 0 Then
+                If lb_found AndAlso lo_userTable.Update() <> 0 Then
                     ' A failed update only shows the message; later rows are still processed.
                     SAPbouiCOM.Framework.Application.SBO_Application.MessageBox(GlobalCompany.oCompany.GetLastErrorDescription)
                 End If
