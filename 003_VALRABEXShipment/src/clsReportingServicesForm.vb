@@ -118,9 +118,11 @@ Public Class clsReportingServicesForm
     ''' </summary>
     Public Sub FindAndDeleteNode(ByVal oXmlNodeFirst As Xml.XmlNode, ByVal strMenuUID As String)
         Dim oXmlNode As Xml.XmlNode
+        Dim i As Integer
 
         Try
-            For Each oXmlNode In oXmlNodeFirst.ChildNodes
+            For i = oXmlNodeFirst.ChildNodes.Count - 1 To 0 Step -1
+                oXmlNode = oXmlNodeFirst.ChildNodes(i)
                 If oXmlNode.Name = "Menu" Then
                     If oXmlNode.Attributes.Item("UniqueID").InnerText = strMenuUID.Trim Then
                         oXmlNode.ParentNode.RemoveChild(oXmlNode)
@@ -446,13 +448,17 @@ Public Class clsReportingServicesForm
 
             ' Each row is loaded with GetLineData and then read and written at the data source's
             ' last offset (Size - 1). CheckBeforeAdd and AddNewLine use the same pattern.
+            Dim intNextLineId As Integer = 0
             For i = 1 To oMatrix.VisualRowCount
                 oMatrix.GetLineData(i)
                 oDBSource.SetValue("Code", oDBSource.Size - 1, strCode)
                 ' Only rows without a LineId get one; LineIds of saved rows are left unchanged.
                 If Trim(oDBSource.GetValue("LineId", oDBSource.Size - 1)) = "" Then
-                    oDBSource.SetValue("LineId", oDBSource.Size - 1, GetNextLineID(strCode))
+                    If intNextLineId = 0 Then intNextLineId = CInt(Val(GetNextLineID(strCode)))
+                    oDBSource.SetValue("LineId", oDBSource.Size - 1, CStr(intNextLineId))
+                    intNextLineId += 1
                 End If
+                oMatrix.SetLineData(i)
             Next
 
             oMatrix.FlushToDataSource()

@@ -257,6 +257,7 @@ namespace SAPbouiCOM
         void Clear();
         void AutoResizeColumns();
         void GetLineData(int RowNumber);
+        void SetLineData(int RowNumber);
     }
 
     public interface CommonSetting { bool EnableArrowKey { get; set; } }

@@ -176,6 +176,17 @@ namespace SAPbouiCOM
                 if (db != null && db.HasField(c.Bind.Alias)) db.SetCurrent(c.Bind.Alias, Get(c, RowNumber));
             }
         }
+
+        /// <summary>Copies the current record of the bound data sources into a row's cells.</summary>
+        public void SetLineData(int RowNumber)
+        {
+            CheckRow(RowNumber);
+            foreach (var c in Cols.Where(c => c.Bind.DataBound))
+            {
+                var db = Form.DS.DB.Find(c.Bind.TableName);
+                if (db != null && db.HasField(c.Bind.Alias)) Set(c, RowNumber, db.Current(c.Bind.Alias));
+            }
+        }
     }
 
     public class ColumnsClass : Columns
