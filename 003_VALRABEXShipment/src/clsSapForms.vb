@@ -119,7 +119,7 @@ Public Class clsSapForms
                 Call Translate(FormUID)
 
                 Select Case oForm.TypeEx
-                    Case "139", "142"
+                    Case "139", "142", "143"
                         'Copy To Shipping and Container
                         If oForm.TypeEx = "142" Then
                             Dim oMenuItem As SAPbouiCOM.MenuCreationParams
