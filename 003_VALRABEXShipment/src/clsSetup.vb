@@ -583,7 +583,8 @@ Public Class clsSetup
                             ' A duplicate resets the cell's selection and stops before the
                             ' description lookup. The duplicate code is therefore never copied
                             ' into the row.
-                            myCombo.Select(0, SAPbouiCOM.BoSearchKey.psk_ByDescription)
+                            myCombo.Select(0, SAPbouiCOM.BoSearchKey.psk_Index)
+                            objDBD.SetValue("U_SCode", pVal.Row - 1, "")
                             BubbleEvent = False
                             Exit Sub
                         End If
@@ -654,7 +655,7 @@ Public Class clsSetup
         Finally
             objForm.Freeze(False)
             ' The reader is closed only if the normal path did not already close it.
-            If oRs.IsClosed = False Then
+            If oRs IsNot Nothing AndAlso oRs.IsClosed = False Then
                 oRs.Close()
             End If
             objForm = Nothing
@@ -1044,12 +1045,9 @@ Public Class clsSetup
                 'Validate that the UPC does no have a Prepack Separator
                 '============================================================
                 Select Case pVal.ItemUID
-                    ' After the save has been done, season lines with no code are dropped from the
-                    ' form's data source. The logging flag is then reloaded from the saved setup
-                    ' through Q227.
+                    ' After the save has been done, the logging flag is reloaded from the saved
+                    ' setup through Q227.
                     Case "1"
-
-                        BeforeUpdate()
 
                         strSQLQuery = String.Format(DbRes.GetString("Q226"), oCompany.CompanyDB)
 
@@ -1111,6 +1109,8 @@ Public Class clsSetup
                         ' Checks run only when there are changes to save. In OK mode the press
                         ' goes through unchecked.
                         If objForm.Mode = SAPbouiCOM.BoFormMode.fm_UPDATE_MODE Then
+                            ' Season lines with no code are dropped before the save.
+                            BeforeUpdate()
                             ' CheckData can set BubbleEvent to False. This handler keeps going
                             ' with the exchange rate check in either case.
                             CheckData(BubbleEvent)
@@ -1315,9 +1315,10 @@ Public Class clsSetup
                         objUserSplitCusSep = objForm.Items.Item("chkusercs").Specific
                         ob = objForm.Items.Item("txbserd").Specific
                         lbl = objForm.Items.Item("lblserd").Specific
-                        ' Checking chkuser shows the date field, unchecks chkusercs and clears the
-                        ' stored date, so a new date must be entered.
-                        If objUserSER.Checked = True Then
+                        ' Before the press the box still holds its old state. Checking chkuser shows
+                        ' the date field, unchecks chkusercs and clears the stored date, so a new date
+                        ' must be entered. Unchecking it hides the date field and clears the date.
+                        If objUserSER.Checked = False Then
                             ob.Item.Visible = True
                             lbl.Item.Visible = True
                             objUserSplitCusSep.Checked = False
@@ -1329,6 +1330,9 @@ Public Class clsSetup
                             oval = ob.Active
                             ob.Active = False
                             oval = ob.Active
+                            ob.Item.Visible = False
+                            lbl.Item.Visible = False
+                            objForm.DataSources.DBDataSources.Item("@VALRABEX_APRTEX_SETUP").SetValue("U_SERDate", 0, "")
                         End If
                     Case "chkusercs"
                         Dim objUserSER As SAPbouiCOM.CheckBox
@@ -1700,7 +1704,7 @@ Public Class clsSetup
 
     End Sub
     ''' <summary>
-    ''' Runs after the save (see Event_ItemPressed). It drops season lines with an empty code from
+    ''' Runs before the save (see Event_ItemPressed). It drops season lines with an empty code from
     ''' SETUP4 and returns how many lines remain, or 0 on error.
     ''' </summary>
     Private Function BeforeUpdate() As Integer
@@ -1717,6 +1721,7 @@ Public Class clsSetup
             objForm.Freeze(True)
             objMatrix = objForm.Items.Item("mtxpas").Specific
             objDBD = objForm.DataSources.DBDataSources.Item("@VALRABEX_APRTEX_SETUP4")
+            objMatrix.FlushToDataSource()
 
             'Remove the lines that do not have season
             For i = objDBD.Size - 1 To 0 Step -1
