@@ -191,9 +191,8 @@ Public Class clsSqlSetup
                     If pVal.BeforeAction = False Then Exit Sub
                     If oForm.Mode <> SAPbouiCOM.BoFormMode.fm_UPDATE_MODE Then Exit Sub
 
-                    SetSQLUserAndPassword(oDataTable.GetValue("sqluser", 0), oDataTable.GetValue("new", 0), _
-                                            oForm.Items.Item("chk_trust").Specific.Checked)
-                    SQLConnect()
+                    If SetSQLUserAndPassword(oDataTable.GetValue("sqluser", 0), oDataTable.GetValue("new", 0), _
+                                            oForm.Items.Item("chk_trust").Specific.Checked) Then SQLConnect()
 
                 Case "btncon"
                     If pVal.BeforeAction Then Exit Sub
@@ -229,7 +228,7 @@ Public Class clsSqlSetup
 
     Private Sub ClearSQLPassword()
         Dim iRes As Integer
-        Dim oRs As SAPbobsCOM.Recordset
+        Dim oRs As SAPbobsCOM.Recordset = Nothing
         Dim sStr As String
 
         Try
@@ -247,6 +246,7 @@ Public Class clsSqlSetup
         Catch Ex As Exception
 
             Util_GenErrorLog("ClearSQLPassword", Ex)
+            Util_ReleaseObject(oRs)
 
         End Try
     End Sub
@@ -338,10 +338,10 @@ Public Class clsSqlSetup
 
 #Region "Encrypt"
 
-    Private Sub SetSQLUserAndPassword(ByVal user As String, ByVal pPass As String, ByVal ab_trust As Boolean)
+    Private Function SetSQLUserAndPassword(ByVal user As String, ByVal pPass As String, ByVal ab_trust As Boolean) As Boolean
 
         Dim sStr As String
-        Dim oRs As SAPbobsCOM.Recordset
+        Dim oRs As SAPbobsCOM.Recordset = Nothing
         Dim des As New TripleDESCryptoServiceProvider
         Dim sPass As String
 
@@ -361,12 +361,14 @@ Public Class clsSqlSetup
             oRs.DoQuery(sStr)
 
             Util_ReleaseObject(oRs)
+            Return True
 
         Catch ex As Exception
             Util_GenErrorLog("SetSQLPassword", ex)
+            Util_ReleaseObject(oRs)
         End Try
 
-    End Sub
+    End Function
 
 #End Region
 
