@@ -288,7 +288,6 @@ Public Class clsWizardPackingSlip
                         oForm.Items.Item("btn_next").Enabled = True
                     Case "2"
                         oForm.Items.Item("btn_bck").Enabled = False
-                        oForm.Items.Item("btnFinish").Enabled = True
                         oForm.Items.Item("btn_next").Enabled = True
                 End Select
 
@@ -504,14 +503,14 @@ Public Class clsWizardPackingSlip
         Try
             For i = 0 To pDT.Rows.Count - 1
                 If pDT.GetValue(pCheckField, i) = pCheckValue Then
-                    ' Only checked rows are tested, and only for an empty value. The first row
-                    ' that fails stops the scan.
+                    ' Only checked rows are tested, for an empty value or a zero quantity. The
+                    ' first row that fails stops the scan.
                     If String.IsNullOrEmpty(pDT.GetValue(pFieldPKgType, i)) Then
                         retvalue = i
                         Exit For
                     End If
 
-                    If String.IsNullOrEmpty(pDT.GetValue(pFieldPKgQty, i)) Then
+                    If String.IsNullOrEmpty(pDT.GetValue(pFieldPKgQty, i)) OrElse System.Convert.ToDouble(pDT.GetValue(pFieldPKgQty, i), System.Globalization.CultureInfo.InvariantCulture) = 0 Then
                         retvalue = i
                         Exit For
                     End If
@@ -710,9 +709,9 @@ Public Class clsWizardPackingSlip
                 For v As Integer = 0 To ds10.Rows.Count - 1
 
                     mtxPkgType.InsertRecord(mtxPkgType.Size)
-                    ' InsertRecord at Size appends, and LineId is the new size. The record at
-                    ' index n gets LineId n + 1; with 2 records before, the new one gets LineId 3.
-                    mtxPkgType.SetValue("LineId", mtxPkgType.Size - 1, mtxPkgType.Size)
+                    ' InsertRecord at Size appends, and LineId is one above the highest LineId of
+                    ' the records already there.
+                    mtxPkgType.SetValue("LineId", mtxPkgType.Size - 1, GetNextLineId(mtxPkgType))
                     mtxPkgType.SetValue("U_PackageNum", mtxPkgType.Size - 1, ds09.GetValue("U_PackageNum", i))
                     mtxPkgType.SetValue("U_CntnerNum", mtxPkgType.Size - 1, ds09.GetValue("U_CntnerNum", i))
                     mtxPkgType.SetValue("U_PackageTyp", mtxPkgType.Size - 1, ds09.GetValue("U_PackageTyp", i))
@@ -740,7 +739,7 @@ Public Class clsWizardPackingSlip
                     Exit Sub
                 Else
                     mtxPkgCont.InsertRecord(mtxPkgCont.Size)
-                    mtxPkgCont.SetValue("LineId", mtxPkgCont.Size - 1, mtxPkgCont.Size)
+                    mtxPkgCont.SetValue("LineId", mtxPkgCont.Size - 1, GetNextLineId(mtxPkgCont))
                     mtxPkgCont.SetValue("U_CntnerNum", mtxPkgCont.Size - 1, ds10.GetValue("U_CntnerNum", v))
                     mtxPkgCont.SetValue("U_ItemCode", mtxPkgCont.Size - 1, ds10.GetValue("U_ItemCode", v))
                     mtxPkgCont.SetValue("U_Quantity", mtxPkgCont.Size - 1, ds10.GetValue("U_Quantity", v))
@@ -775,6 +774,20 @@ Public Class clsWizardPackingSlip
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' Returns one above the highest LineId in pDS, leaving out the record just appended at the end.
+    ''' </summary>
+    Private Function GetNextLineId(ByVal pDS As SAPbouiCOM.DBDataSource) As Integer
+        Dim maxId As Integer = 0
+        Dim lineId As Integer
+        For r As Integer = 0 To pDS.Size - 2
+            If Integer.TryParse(pDS.GetValue("LineId", r).Trim, lineId) AndAlso lineId > maxId Then
+                maxId = lineId
+            End If
+        Next
+        Return maxId + 1
+    End Function
 
     ''' <summary>
     ''' Adds the package type choose-from-list and binds it to the PackageType column of grid 8. Any
@@ -1154,11 +1167,11 @@ Public Class clsWizardPackingSlip
                 flgHavSpaceinpack = False
                 SpaceQty = 0.0
 
-                ' Each pass scans all of table 8 for rows of the current colour, so the grouping
-                ' does not depend on row order.
+                ' Each pass scans all of table 8 for checked rows of the current colour, so the
+                ' grouping does not depend on row order.
                 For l As Integer = 0 To oDTF08.Rows.Count - 1
 
-                    If oMatrix.DataTable.GetValue("Color", l) = arrayDistinct(i) Then
+                    If oMatrix.DataTable.GetValue("Color", l) = arrayDistinct(i) AndAlso oMatrix.DataTable.GetValue("Select", l) = "Y" Then
 
 
                         RemainingQty = System.Convert.ToDouble(oMatrix.DataTable.GetValue("Quantity", l), System.Globalization.CultureInfo.InvariantCulture)
@@ -1206,11 +1219,10 @@ Public Class clsWizardPackingSlip
                         'Create one new pack and add the remaining.
                         If CoveredQty < RemainingQty AndAlso flgHavSpaceinpack = False Then
 
-                            ' Unlike PackStandard, the remainder always adds to SpaceQty here. The
-                            ' flag then only says whether this remainder alone is below PackQty.
-                            ' Example: PackQty 10 and rows of 4 and 3 of one colour give one
-                            ' package holding 4, then 7.
-                            SpaceQty = SpaceQty + (RemainingQty - CoveredQty)
+                            ' The new package holds only this remainder and stays open while it
+                            ' is below PackQty. Example: PackQty 10 and rows of 4 and 3 of one
+                            ' colour give one package holding 4, then 7.
+                            SpaceQty = RemainingQty - CoveredQty
 
                             Call AddHeaderPackage(l)
                             Call AddPackageContent(l, RemainingQty - CoveredQty)
@@ -1228,11 +1240,21 @@ Public Class clsWizardPackingSlip
                             'Case : Remaining Qty less than Packetiy, and line already process
                             'Add the remaining qty to existing order
 
+                            ' An open package takes only what still fits; the rest starts a new
+                            ' package.
+                            If flgHavSpaceinpack AndAlso RemainingQty - CoveredQty > PackQty - SpaceQty Then
+                                Qty = PackQty - SpaceQty
+                                Call AddPackageContent(l, Qty)
+                                CoveredQty += Qty
+                                SpaceQty = 0.0
+                                Call AddHeaderPackage(l)
+                            End If
+
                             SpaceQty = SpaceQty + (RemainingQty - CoveredQty)
 
                             Call AddPackageContent(l, RemainingQty - CoveredQty)
 
-                            If PackQty > RemainingQty - CoveredQty Then
+                            If PackQty > SpaceQty Then
                                 flgHavSpaceinpack = True
                             Else
                                 flgHavSpaceinpack = False
@@ -1336,7 +1358,7 @@ Public Class clsWizardPackingSlip
 
                 For l As Integer = 0 To oDTF08.Rows.Count - 1
 
-                    If oMatrix.DataTable.GetValue("Size", l) = arrayDistinct(i) Then
+                    If oMatrix.DataTable.GetValue("Size", l) = arrayDistinct(i) AndAlso oMatrix.DataTable.GetValue("Select", l) = "Y" Then
 
 
                         RemainingQty = System.Convert.ToDouble(oMatrix.DataTable.GetValue("Quantity", l), System.Globalization.CultureInfo.InvariantCulture)
@@ -1382,7 +1404,7 @@ Public Class clsWizardPackingSlip
                         'Create one new pack and add the remaining.
                         If CoveredQty < RemainingQty AndAlso flgHavSpaceinpack = False Then
 
-                            SpaceQty = SpaceQty + (RemainingQty - CoveredQty)
+                            SpaceQty = RemainingQty - CoveredQty
 
                             Call AddHeaderPackage(l)
                             Call AddPackageContent(l, RemainingQty - CoveredQty)
@@ -1400,11 +1422,21 @@ Public Class clsWizardPackingSlip
                             'Case : Remaining Qty less than Packetiy, and line already process
                             'Add the remaining qty to existing order
 
+                            ' An open package takes only what still fits; the rest starts a new
+                            ' package.
+                            If flgHavSpaceinpack AndAlso RemainingQty - CoveredQty > PackQty - SpaceQty Then
+                                Qty = PackQty - SpaceQty
+                                Call AddPackageContent(l, Qty)
+                                CoveredQty += Qty
+                                SpaceQty = 0.0
+                                Call AddHeaderPackage(l)
+                            End If
+
                             SpaceQty = SpaceQty + (RemainingQty - CoveredQty)
 
                             Call AddPackageContent(l, RemainingQty - CoveredQty)
 
-                            If PackQty > RemainingQty - CoveredQty Then
+                            If PackQty > SpaceQty Then
                                 flgHavSpaceinpack = True
                             Else
                                 flgHavSpaceinpack = False
@@ -1495,11 +1527,12 @@ Public Class clsWizardPackingSlip
             dt10.Rows.Clear()
             oMatrixPkgCont.DataTable = dt10
 
-            ' Every row of table 8 is packed here, whether or not its Select box is checked; only
-            ' the validation above reads Select. Rows are taken in table order, so a package left
-            ' open by one row can receive items from the next. That package keeps the type and
-            ' weight of the row that opened it.
+            ' Only rows of table 8 whose Select box is checked are packed here. Rows are taken in
+            ' table order, so a package left open by one row can receive items from the next.
+            ' That package keeps the type and weight of the row that opened it.
             For l As Integer = 0 To oDTF08.Rows.Count - 1
+
+                If oMatrix.DataTable.GetValue("Select", l) <> "Y" Then Continue For
 
 
                 RemainingQty = System.Convert.ToDouble(oMatrix.DataTable.GetValue("Quantity", l), System.Globalization.CultureInfo.InvariantCulture)
@@ -1573,12 +1606,21 @@ Public Class clsWizardPackingSlip
                     'Case : Remaining Qty less than Packetiy, and line already process
                     'Add the remaining qty to existing order
 
-                    If SpaceQty + (RemainingQty - CoveredQty) > PackQty Then
-                        ' In this branch only a total above PackQty closes the package, so an
-                        ' exact fill keeps the flag set. Example: SpaceQty 4, remainder 6 and
-                        ' PackQty 10 give SpaceQty 10 with the flag still true.
+                    If SpaceQty + (RemainingQty - CoveredQty) >= PackQty Then
+                        ' A total of PackQty or more closes the open package. It takes only what
+                        ' still fits, and any rest starts a new package that stays open. Example:
+                        ' SpaceQty 4, remainder 8 and PackQty 10 put 6 in the open package and 2
+                        ' in a new one.
+                        Qty = PackQty - SpaceQty
                         SpaceQty = 0.0
                         flgHavSpaceinpack = False
+                        If RemainingQty - CoveredQty > Qty Then
+                            Call AddPackageContent(l, Qty)
+                            CoveredQty += Qty
+                            SpaceQty = RemainingQty - CoveredQty
+                            flgHavSpaceinpack = True
+                            Call AddHeaderPackage(l)
+                        End If
 
                     Else
                         SpaceQty = SpaceQty + (RemainingQty - CoveredQty)
@@ -1590,7 +1632,7 @@ Public Class clsWizardPackingSlip
 
 
                     ' Reached when a package is open or nothing is left on the line. The remainder
-                    ' joins the newest package and no header is added.
+                    ' joins the newest package, which is opened above when the open one is full.
                     Call AddPackageContent(l, RemainingQty - CoveredQty)
                     CoveredQty = 0.0
 
