@@ -336,6 +336,7 @@ Public Class clsCryRepSetup
 
             ' Every matrix row is given the header's code, and a LineId only where it is
             ' blank, so existing line IDs are kept.
+            Dim intNextLineId As Integer = 0
             For lngRow = 1 To oMatrix.VisualRowCount
 
                 oMatrix.GetLineData(lngRow)
@@ -343,8 +344,11 @@ Public Class clsCryRepSetup
                 oDBDatasource.SetValue("Code", oDBDatasource.Size - 1, strCode)
 
                 If Trim(oDBDatasource.GetValue("LineId", oDBDatasource.Size - 1)) = "" Then
-                    oDBDatasource.SetValue("LineId", oDBDatasource.Size - 1, GetNextLineID(strCode))
+                    If intNextLineId = 0 Then intNextLineId = CInt(Val(GetNextLineID(strCode)))
+                    oDBDatasource.SetValue("LineId", oDBDatasource.Size - 1, CStr(intNextLineId))
+                    intNextLineId += 1
                 End If
+                oMatrix.SetLineData(lngRow)
             Next
 
             ' Matrix values are written into the data source last, right before the save goes
@@ -425,7 +429,7 @@ Public Class clsCryRepSetup
             strSQL = String.Format(DbRes.GetString("Q1469"), Replace(pCode, "'", "''"), oCompany.CompanyDB)
             Return GetScalar(strSQL, Nothing)
         Catch ex As Exception
-            ' Returning "" on error leaves the LineId blank in BeforeAddUpdate.
+            ' Returning "" on error makes BeforeAddUpdate number the new lines from 0.
             GetNextLineID = ""
             Util_GenErrorLog("GetNextLineID", ex, Nothing, Nothing, True)
         End Try
