@@ -95,9 +95,9 @@ Public Class ShipmentMasterDataTests
         Dim a As New AddOn()
         a.Execute("INSERT INTO ""OPOR"" (""DocEntry"", ""DocNum"", ""CardCode"") VALUES (7, 7, 'V100')")
         a.Execute("INSERT INTO ""POR1"" (""DocEntry"", ""LineNum"", ""ItemCode"", ""Quantity"") VALUES (7, 0, 'SH-01', 40)")
-        For Each menu In {"2050", "2305"}
+        For Each menu In {"2050", "2305", "2306"}
             a.Session.Menu(menu)
-            Dim m As SAPbouiCOM.Matrix = a.Session.Form(If(menu = "2050", "139", "142")).Items.Item("38").Specific
+            Dim m As SAPbouiCOM.Matrix = a.Session.Form(If(menu = "2050", "139", If(menu = "2305", "142", "143"))).Items.Item("38").Specific
             Assert.Equal("Reserved Qty", m.Columns.Item("U_ReservedQty").TitleObject.Caption)
             Assert.False(m.Columns.Item("U_ReservedQty").Editable)
             Assert.False(m.Columns.Item("U_VALRABEX_CNTNO").Editable)
