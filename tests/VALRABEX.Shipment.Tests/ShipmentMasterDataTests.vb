@@ -38,14 +38,18 @@ Public Class ShipmentMasterDataTests
         a.Session.Press("VALRABEX_CPKG", "1")
         a.Session.Cell("VALRABEX_CPKG", "mtx1", "Name", 1, "Twenty ft")
         a.Session.Press("VALRABEX_CPKG", "1")
+        ' An edit of the second quantity alone is saved too.
+        a.Session.Cell("VALRABEX_CPKG", "mtx1", "Quantity2", 1, "200")
+        a.Session.Press("VALRABEX_CPKG", "1")
 
-        Dim r = a.Rows("SELECT ""Name"", ""U_Volume"", ""U_PGroup"", ""U_Quantity"", ""U_Width"" FROM ""@VALRABEX_CPKG""").Rows
+        Dim r = a.Rows("SELECT ""Name"", ""U_Volume"", ""U_PGroup"", ""U_Quantity"", ""U_Width"", ""U_Quantity2"" FROM ""@VALRABEX_CPKG""").Rows
         Assert.Equal(1, r.Count)
         Assert.Equal("Twenty ft", r(0)(0))
         ' Decimal dimensions are kept: 6 x 2.5 x 3.
         Assert.Equal({45.0, 2.5}, {Convert.ToDouble(r(0)(1)), Convert.ToDouble(r(0)(4))})
         Assert.Equal("100", r(0)(2))
         Assert.Equal(500.0, Convert.ToDouble(r(0)(3)))
+        Assert.Equal(200.0, Convert.ToDouble(r(0)(5)))
     End Sub
 
     <Fact>
