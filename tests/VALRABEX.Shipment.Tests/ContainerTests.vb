@@ -69,6 +69,22 @@ Public Class ContainerTests
     End Sub
 
     <Fact>
+    Public Sub ContainerSlipStampsAnOrderLineWhoseNumberIsNotItsPosition()
+        Dim a As New AddOn(licensed:=True)
+        Plan(a)
+        ' Order 1's second line is line 2, as after its line 1 was deleted.
+        a.Execute("UPDATE ""RDR1"" SET ""LineNum"" = 2 WHERE ""DocEntry"" = 1 AND ""LineNum"" = 1")
+        a.Execute("UPDATE ""@VALRABEX_CNTM_LINE"" SET ""U_BaseLine"" = '2' WHERE ""LineId"" = 2")
+        OpenSlip(a)
+        a.Session.ChooseFromList("VALRABEX_CNTSLP", "4", "CntnerTyp", 1, "20FT")
+        a.Session.Select("VALRABEX_CNTSLP", "9", 2)
+        a.Session.Press("VALRABEX_CNTSLP", "10")
+        a.Session.Press("VALRABEX_CNTSLP", "1")
+
+        Assert.Equal(",SH1-1,", String.Join(",", a.Rows("SELECT COALESCE(""U_VALRABEX_CNTNO"", '') FROM ""RDR1"" ORDER BY ""DocEntry"", ""LineNum""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
+    End Sub
+
+    <Fact>
     Public Sub ContainerSlipRefusesMoreThanTheLineHoldsAndAClosedPlan()
         Dim a As New AddOn(licensed:=True)
         Plan(a)
