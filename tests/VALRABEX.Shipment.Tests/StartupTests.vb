@@ -20,6 +20,9 @@ Public Class StartupTests
         Dim fields As String = "SELECT group_concat(""AliasID"") FROM (SELECT ""AliasID"" FROM ""CUFD"" WHERE ""TableID"" = ? ORDER BY ""FieldID"")"
         Assert.Equal("Report,FormUID,Service,Active,Type,CrstPath", a.Scalar(fields, "@VALRABEX_REPSERV"))
         Assert.Equal("ParName,ParDesc,Fixed,FromDS,FromDF", a.Scalar(fields, "@VALRABEX_REPSERVPAR"))
+        ' Every screen of the authorization tree has one entry of its own; group entries hold none.
+        Assert.Equal("AppTexCRS", a.Scalar("SELECT group_concat(""PermId"") FROM ""UPT1"" WHERE ""FormId"" = 'VALRABEX_CRSETUP'"))
+        Assert.Equal(1L, a.Scalar("SELECT COUNT(*) FROM ""UPT1"" WHERE ""FormId"" = 'VALRABEX_FACTOR_SETUP'"))
     End Sub
 
     <Fact>
