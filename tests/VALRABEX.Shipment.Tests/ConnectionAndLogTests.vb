@@ -58,14 +58,16 @@ Public Class ConnectionAndLogTests
         End Using
     End Sub
 
-    ''' <summary>An error met in a job (a refused SQL-setup save) shows in the log window.</summary>
+    ''' <summary>An error met in a job (a refused SQL-setup save) shows in the log window, and no connection follows it.</summary>
     <Fact>
     Public Sub AnErrorOfAJobShowsInTheLog()
         Dim a As New AddOn()
         a.Execute("CREATE TRIGGER ""nosetup"" BEFORE UPDATE ON ""@VALRABEX_APRTEX_SETUP"" BEGIN SELECT RAISE(ABORT, 'setup refused'); END")
         a.Session.Menu("VALRABEX_SQLSETUP")
         a.Session.Set("VALRABEX_SQLSETUP", "txtuser", "shipuser")
+        a.Shown.Clear()
         a.Session.Press("VALRABEX_SQLSETUP", "1")
+        Assert.DoesNotContain("StatusBar (Success): Shipment - Connected to the database server", a.Shown)
         a.Session.Menu("VALRABEX_LOG")
         Assert.Equal("1", a.Value("VALRABEX_LOG", "matlog"))
         Assert.Equal("Error", a.Value("VALRABEX_LOG", "matlog", "type", 1))
