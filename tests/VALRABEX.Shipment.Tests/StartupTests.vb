@@ -16,6 +16,9 @@ Public Class StartupTests
         Assert.Equal(7L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_CNTM_STATUS"""))
         Assert.Equal("VALRABEX_CNTM", a.Scalar("SELECT ""U_FormUID"" FROM ""@VALRABEX_CRSETUP"" WHERE ""U_Report"" = 'Shipment_container.rpt'"))
         Assert.Equal(16L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_APRTEX_SETUP2"""))
+        ' The sales quantity per package is in the mandatory field list, and no report repeats a parameter name.
+        Assert.Equal(1L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_APRTEX_SETUP1"" WHERE ""U_DBField"" = 'SalPackUn'"))
+        Assert.Equal(0L, a.Scalar("SELECT COUNT(*) FROM (SELECT 1 FROM ""@VALRABEX_CRSETUPPAR"" GROUP BY ""Code"", ""U_ParName"" HAVING COUNT(*) > 1)"))
         ' The reporting-service tables the reports path writes, with the fields it writes.
         Dim fields As String = "SELECT group_concat(""AliasID"") FROM (SELECT ""AliasID"" FROM ""CUFD"" WHERE ""TableID"" = ? ORDER BY ""FieldID"")"
         Assert.Equal("Report,FormUID,Service,Active,Type,CrstPath", a.Scalar(fields, "@VALRABEX_REPSERV"))
