@@ -220,6 +220,28 @@ Public Class ContainerTests
     End Sub
 
     <Fact>
+    Public Sub PackingWizardFillsAnOpenPackageOnlyUpToItsUnits()
+        Dim a As New AddOn(licensed:=True)
+        Plan(a)
+        Container(a)
+        a.Execute("UPDATE ""@VALRABEX_CNTM_CPK1"" SET ""U_Quantity"" = 7 WHERE ""LineId"" = 1")
+        a.Session.Menu("VALRABEX_CNTM")
+        a.Session.Menu("1290")
+        a.Session.RightClick("VALRABEX_CNTM", "grdCntnr", 0)
+        a.Session.Menu("PackingWizard")
+        a.Session.Cell("VALRABEX_PACKCWIZ", "grid1", "Select", 4, "Y")
+        a.Session.Cell("VALRABEX_PACKCWIZ", "grid1", "Select", 9, "Y")
+        a.Session.Press("VALRABEX_PACKCWIZ", "btn_next")
+        a.Session.ChooseFromList("VALRABEX_PACKCWIZ", "8", "PackageType", 4, "1")
+        a.Session.ChooseFromList("VALRABEX_PACKCWIZ", "8", "PackageType", 6, "1")
+        a.Session.Press("VALRABEX_PACKCWIZ", "btnFinish")
+
+        ' Boxes of 5 units: the 7 of A1 leave box 2 holding 2, which takes 3 of A2; the last 1 of
+        ' A2 goes into box 3.
+        Assert.Equal("1 A1 5,2 A1 2,2 A2 3,3 A2 1", String.Join(",", a.Rows("SELECT ""U_PackageNum"" || ' ' || ""U_ItemCode"" || ' ' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_PKG1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
+    End Sub
+
+    <Fact>
     Public Sub PackingWizardFinishesWithoutAnError()
         Dim a As New AddOn(licensed:=True)
         Plan(a)
