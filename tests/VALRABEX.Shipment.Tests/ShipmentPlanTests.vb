@@ -135,6 +135,20 @@ Public Class ShipmentPlanTests
     End Sub
 
     <Fact>
+    Public Sub APlanWhoseLinesAreAllDeletedHasNoQuantityLeftToSave()
+        Dim a = Company()
+        SavedPlanFromPurchaseOrder(a)
+        FindPlan(a, "1")
+        For Each row In {1, 1}
+            a.Session.Select(Plan, "0_U_G", row)
+            a.Session.Menu("1293")
+        Next
+        a.Session.Press(Plan, "1")
+        Assert.Contains("StatusBar (Error): Shipment - Zero Quantity can't be processed", a.Shown)
+        Assert.Equal(2L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_CNTM_LINE"""))
+    End Sub
+
+    <Fact>
     Public Sub PurchaseOrderLinesReachAPlanFromThePickerAndFromThePurchaseOrder()
         Dim a = Company()
         SavedPlanFromPurchaseOrder(a)
