@@ -133,6 +133,32 @@ Public Class ContainerTests
         Assert.Equal("1:10,2:4,2:6", String.Join(",", a.Rows("SELECT ""U_CntnerNum"" || ':' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_CPK1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
     End Sub
 
+    <Fact>
+    Public Sub ContainerWizardFillsAContainerForEachWarehouse()
+        Dim a As New AddOn(licensed:=True)
+        Plan(a)
+        a.Execute("UPDATE ""@VALRABEX_CPKG"" SET ""U_Quantity"" = 12")
+        a.Execute("UPDATE ""RDR1"" SET ""WhsCode"" = '02' WHERE ""DocEntry"" = 1 AND ""LineNum"" = 0")
+        a.Session.Menu("VALRABEX_CNTM")
+        a.Session.Menu("1290")
+        a.Session.RightClick("VALRABEX_CNTM")
+        a.Session.Menu("ContainerWizard")
+        a.Session.Select("VALRABEX_CNTMWIZ", "grdBPlist", 0)
+        a.Session.Select("VALRABEX_CNTMWIZ", "grdBPlist", 1, True)
+        a.Session.Press("VALRABEX_CNTMWIZ", "btn_next")
+        a.Session.Select("VALRABEX_CNTMWIZ", "8", 0)
+        a.Session.Select("VALRABEX_CNTMWIZ", "8", 1, True)
+        a.Session.Press("VALRABEX_CNTMWIZ", "btn_next")
+        For r As Integer = 0 To 2
+            a.Session.Select("VALRABEX_CNTMWIZ", "9", r, r > 0)
+        Next
+        a.Session.Press("VALRABEX_CNTMWIZ", "btn_next")
+        a.Session.Press("VALRABEX_CNTMWIZ", "btnFinish")
+
+        ' The 4 and 6 from warehouse 01 share container 1; the 10 from warehouse 02 gets container 2.
+        Assert.Equal("1:4,1:6,2:10", String.Join(",", a.Rows("SELECT ""U_CntnerNum"" || ':' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_CPK1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
+    End Sub
+
     ''' <summary>Opens the packing list of container 1 from the container slip.</summary>
     Private Shared Sub OpenPacking(ByVal a As AddOn)
         Container(a)
