@@ -1429,9 +1429,9 @@ Public Class clsPackingAgainstContainer
                    And sCntnrNum = oDtMapping.GetValue("CntnrNum", M) Then
 
                         oDbDtMaster.InsertRecord(oDbDtMaster.Size)
-                        ' After InsertRecord, LineId is the new record's 1-based position.
-                        ' Example: Size becomes 3, the row index is 2 and LineId is 3.
-                        oDbDtMaster.SetValue("LineId", oDbDtMaster.Size - 1, oDbDtMaster.Size)
+                        ' After InsertRecord, LineId is one above the highest LineId of the
+                        ' records already there, as records were removed above.
+                        oDbDtMaster.SetValue("LineId", oDbDtMaster.Size - 1, clsWizardPackingSlip.GetNextLineId(oDbDtMaster))
                         oDbDtMaster.SetValue("U_PackageNum", oDbDtMaster.Size - 1, oDt.GetValue("PackageNum", N))
                         oDbDtMaster.SetValue("U_CntnerNum", oDbDtMaster.Size - 1, oDt.GetValue("CntnrNum", N))
                         oDbDtMaster.SetValue("U_PackageTyp", oDbDtMaster.Size - 1, oDt.GetValue("PackageTyp", N))
@@ -1452,7 +1452,7 @@ Public Class clsPackingAgainstContainer
                 If oKeepPkgNum = -1 Then Exit Sub
                 oDbDtPkg.InsertRecord(oDbDtPkg.Size)
 
-                oDbDtPkg.SetValue("LineId", oDbDtPkg.Size - 1, oDbDtPkg.Size)
+                oDbDtPkg.SetValue("LineId", oDbDtPkg.Size - 1, clsWizardPackingSlip.GetNextLineId(oDbDtPkg))
                 oDbDtPkg.SetValue("U_CntnerNum", oDbDtPkg.Size - 1, oDtMapping.GetValue("CntnrNum", N))
                 oDbDtPkg.SetValue("U_ItemCode", oDbDtPkg.Size - 1, oDtMapping.GetValue("ItemCode", N))
 

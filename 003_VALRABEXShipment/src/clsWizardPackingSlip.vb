@@ -778,7 +778,7 @@ Public Class clsWizardPackingSlip
     ''' <summary>
     ''' Returns one above the highest LineId in pDS, leaving out the record just appended at the end.
     ''' </summary>
-    Private Function GetNextLineId(ByVal pDS As SAPbouiCOM.DBDataSource) As Integer
+    Friend Shared Function GetNextLineId(ByVal pDS As SAPbouiCOM.DBDataSource) As Integer
         Dim maxId As Integer = 0
         Dim lineId As Integer
         For r As Integer = 0 To pDS.Size - 2
