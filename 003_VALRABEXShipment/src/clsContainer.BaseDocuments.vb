@@ -144,7 +144,7 @@ Partial Public Class clsContainer
                 Dim ld_qtyAfterSplit As Double = ad_qty
                 Dim ld_qty As Double = ad_qty - oDoc.Lines.Quantity
 
-                If UpdateBaseDocScenario3(oDoc, oDoc.Lines.LineNum, ld_qtyAfterSplit) Then
+                If UpdateBaseDocScenario3(oDoc, ai_line, ld_qtyAfterSplit) Then
                     If Not UpdateBaseDocScenario3SecondOrderLine(oDoc, oDoc.Lines.LineNum, ld_qty, as_itemcode, ai_lineToClose) Then
                         Return False
                     End If
@@ -172,7 +172,7 @@ Partial Public Class clsContainer
             If oDoc.Lines.RemainingOpenQuantity - ad_qty > 0 Then 'Must be Split
                 ' The arguments are read from line ai_line before UpdateOrders moves the current
                 ' line.
-                If Not UpdateOrders(oDoc, oDoc.Lines.ItemCode, oDoc.Lines.ItemDescription, oDoc.Lines.Price, oDoc.Lines.Currency, oDoc.Lines.Rate, oDoc.Lines.LineNum, _
+                If Not UpdateOrders(oDoc, oDoc.Lines.ItemCode, oDoc.Lines.ItemDescription, oDoc.Lines.Price, oDoc.Lines.Currency, oDoc.Lines.Rate, ai_line, _
                     oDoc.Lines.RemainingOpenQuantity - ad_qty, oDoc.Lines.ShippingMethod, oDoc.Lines.ShipToCode, oDoc.Lines.ShipToDescription, oDoc.Lines.WarehouseCode, oDoc.Lines.UoMEntry) Then
                     Return False
                 End If
@@ -219,10 +219,10 @@ Partial Public Class clsContainer
                     ' Only the first open line of the item with enough quantity is used. If none
                     ' qualifies, nothing is reduced and li_lineToClose keeps its value.
                     If oDoc.Lines.Quantity >= Qty And oDoc.Lines.ItemCode = as_item And oDoc.Lines.LineStatus = SAPbobsCOM.BoStatus.bost_Open Then
-                        ' A line holding exactly the excess is not zeroed; its LineNum goes back
+                        ' A line holding exactly the excess is not zeroed; its position goes back
                         ' to the caller to close.
                         If oDoc.Lines.Quantity = Qty Then
-                            li_lineToClose = oDoc.Lines.LineNum
+                            li_lineToClose = li_i
                         Else
                             oDoc.Lines.Quantity = oDoc.Lines.Quantity - Qty
                         End If
@@ -317,7 +317,10 @@ Partial Public Class clsContainer
             End If
 
             If lo_doc.GetByKey(CInt(as_docentry)) Then
-                lo_doc.Lines.SetCurrentLine(CInt(as_line))
+                For li_i As Integer = 0 To lo_doc.Lines.Count - 1
+                    lo_doc.Lines.SetCurrentLine(li_i)
+                    If lo_doc.Lines.LineNum = CInt(as_line) Then Exit For
+                Next
                 lo_doc.Lines.UserFields.Fields.Item("U_VALRABEX_CNTNO").Value = ""
                 lRetCode = lo_doc.Update()
 
@@ -376,8 +379,8 @@ Partial Public Class clsContainer
             ' The shipment plan form must be open, or Forms.Item throws and False is returned.
             ls_docentry = SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item("VALRABEX_CNTM").DataSources.DBDataSources.Item("@VALRABEX_CNTM").GetValue("DocEntry", 0).ToString().Trim
 
-            ' After Add, Lines.LineNum refers to the new line.
-            If Not InsertSplitedToShipmentPlan(ls_docentry, oDoc, oDoc.Lines.LineNum) Then
+            ' After Add, the new line is the last one.
+            If Not InsertSplitedToShipmentPlan(ls_docentry, oDoc, oDoc.Lines.Count - 1) Then
                 Return False
             End If
 

@@ -284,12 +284,12 @@ Partial Public Class clsContainer
                         'check if reduce qty here:
                         If GetScalar(String.Format(DbRes.GetString("Container27"))) = "Y" Then
                             'Validate if quantity can be brake into 2 Rows before adding container number
-                            If Not CheckNsplitBaseDocument(oOrder, dtBlock.GetValue("LineNum", rowM), dtBlock.GetValue("Quantity", rowM)) Then
+                            If Not CheckNsplitBaseDocument(oOrder, j, dtBlock.GetValue("Quantity", rowM)) Then
                                 ProcessGlobal = False
                                 Exit Function
                             End If
                             'Validate if Base Order has enough Stock for partial delivery
-                            If Not CheckReduceQBaseDocument(oOrder, dtBlock.GetValue("LineNum", rowM), dtBlock.GetValue("Quantity", rowM), dtBlock.GetValue("ItemCode", rowM), rowTemp) Then
+                            If Not CheckReduceQBaseDocument(oOrder, j, dtBlock.GetValue("Quantity", rowM), dtBlock.GetValue("ItemCode", rowM), rowTemp) Then
                                 ProcessGlobal = False
                                 Exit Function
                             End If
