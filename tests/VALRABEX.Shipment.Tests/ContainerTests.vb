@@ -299,4 +299,23 @@ Public Class ContainerTests
         Assert.Equal("0 4 SH1-1,2 6 ", String.Join(",", a.Rows("SELECT ""LineNum"" || ' ' || CAST(""Quantity"" AS INTEGER) || ' ' || COALESCE(""U_VALRABEX_CNTNO"", '') FROM ""RDR1"" WHERE ""DocEntry"" = 1 AND ""ItemCode"" = 'A1' ORDER BY ""LineNum""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
         Assert.Equal(1L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_CNTM_LINE"" WHERE ""DocEntry"" = 1 AND ""U_BaseEntry"" = '1' AND ""U_BaseLine"" = '2'"))
     End Sub
+
+    <Fact>
+    Public Sub WithSplitOrdersALineWhoseNumberIsNotItsPositionIsSplit()
+        Dim a As New AddOn(licensed:=True)
+        Plan(a)
+        a.Execute("UPDATE ""@VALRABEX_CNTM_SETUP"" SET ""U_SplitPO"" = 'Y'")
+        ' Order 1's second line is line 2, as after its line 1 was deleted.
+        a.Execute("UPDATE ""RDR1"" SET ""LineNum"" = 2 WHERE ""DocEntry"" = 1 AND ""LineNum"" = 1")
+        a.Execute("UPDATE ""@VALRABEX_CNTM_LINE"" SET ""U_BaseLine"" = '2' WHERE ""LineId"" = 2")
+        OpenSlip(a)
+        a.Session.ChooseFromList("VALRABEX_CNTSLP", "4", "CntnerTyp", 1, "20FT")
+        a.Session.Cell("VALRABEX_CNTSLP", "9", "Selected", 2, "3")
+        a.Session.Select("VALRABEX_CNTSLP", "9", 2)
+        a.Session.Press("VALRABEX_CNTSLP", "10")
+        a.Session.Press("VALRABEX_CNTSLP", "1")
+
+        Assert.Equal("2 3 SH1-1,3 1 ", String.Join(",", a.Rows("SELECT ""LineNum"" || ' ' || CAST(""Quantity"" AS INTEGER) || ' ' || COALESCE(""U_VALRABEX_CNTNO"", '') FROM ""RDR1"" WHERE ""DocEntry"" = 1 AND ""ItemCode"" = 'A2' ORDER BY ""LineNum""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
+        Assert.Equal(1L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_CNTM_LINE"" WHERE ""DocEntry"" = 1 AND ""U_BaseEntry"" = '1' AND ""U_BaseLine"" = '3'"))
+    End Sub
 End Class
