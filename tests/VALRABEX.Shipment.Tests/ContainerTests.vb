@@ -69,6 +69,22 @@ Public Class ContainerTests
     End Sub
 
     <Fact>
+    Public Sub ContainerSlipStampsAnOrderLineWhoseNumberIsNotItsPosition()
+        Dim a As New AddOn(licensed:=True)
+        Plan(a)
+        ' Order 1's second line is line 2, as after its line 1 was deleted.
+        a.Execute("UPDATE ""RDR1"" SET ""LineNum"" = 2 WHERE ""DocEntry"" = 1 AND ""LineNum"" = 1")
+        a.Execute("UPDATE ""@VALRABEX_CNTM_LINE"" SET ""U_BaseLine"" = '2' WHERE ""LineId"" = 2")
+        OpenSlip(a)
+        a.Session.ChooseFromList("VALRABEX_CNTSLP", "4", "CntnerTyp", 1, "20FT")
+        a.Session.Select("VALRABEX_CNTSLP", "9", 2)
+        a.Session.Press("VALRABEX_CNTSLP", "10")
+        a.Session.Press("VALRABEX_CNTSLP", "1")
+
+        Assert.Equal(",SH1-1,", String.Join(",", a.Rows("SELECT COALESCE(""U_VALRABEX_CNTNO"", '') FROM ""RDR1"" ORDER BY ""DocEntry"", ""LineNum""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
+    End Sub
+
+    <Fact>
     Public Sub ContainerSlipRefusesMoreThanTheLineHoldsAndAClosedPlan()
         Dim a As New AddOn(licensed:=True)
         Plan(a)
@@ -115,6 +131,32 @@ Public Class ContainerTests
         ' overflow it open container 2, which takes the 6 as well.
         Assert.Equal(2L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_CNTM_OCPK"" WHERE ""DocEntry"" = 1 AND ""U_CntnerTyp"" = '20FT'"))
         Assert.Equal("1:10,2:4,2:6", String.Join(",", a.Rows("SELECT ""U_CntnerNum"" || ':' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_CPK1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
+    End Sub
+
+    <Fact>
+    Public Sub ContainerWizardFillsAContainerForEachWarehouse()
+        Dim a As New AddOn(licensed:=True)
+        Plan(a)
+        a.Execute("UPDATE ""@VALRABEX_CPKG"" SET ""U_Quantity"" = 12")
+        a.Execute("UPDATE ""RDR1"" SET ""WhsCode"" = '02' WHERE ""DocEntry"" = 1 AND ""LineNum"" = 0")
+        a.Session.Menu("VALRABEX_CNTM")
+        a.Session.Menu("1290")
+        a.Session.RightClick("VALRABEX_CNTM")
+        a.Session.Menu("ContainerWizard")
+        a.Session.Select("VALRABEX_CNTMWIZ", "grdBPlist", 0)
+        a.Session.Select("VALRABEX_CNTMWIZ", "grdBPlist", 1, True)
+        a.Session.Press("VALRABEX_CNTMWIZ", "btn_next")
+        a.Session.Select("VALRABEX_CNTMWIZ", "8", 0)
+        a.Session.Select("VALRABEX_CNTMWIZ", "8", 1, True)
+        a.Session.Press("VALRABEX_CNTMWIZ", "btn_next")
+        For r As Integer = 0 To 2
+            a.Session.Select("VALRABEX_CNTMWIZ", "9", r, r > 0)
+        Next
+        a.Session.Press("VALRABEX_CNTMWIZ", "btn_next")
+        a.Session.Press("VALRABEX_CNTMWIZ", "btnFinish")
+
+        ' The 4 and 6 from warehouse 01 share container 1; the 10 from warehouse 02 gets container 2.
+        Assert.Equal("1:4,1:6,2:10", String.Join(",", a.Rows("SELECT ""U_CntnerNum"" || ':' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_CPK1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
     End Sub
 
     ''' <summary>Opens the packing list of container 1 from the container slip.</summary>
@@ -204,6 +246,28 @@ Public Class ContainerTests
     End Sub
 
     <Fact>
+    Public Sub PackingWizardFillsAnOpenPackageOnlyUpToItsUnits()
+        Dim a As New AddOn(licensed:=True)
+        Plan(a)
+        Container(a)
+        a.Execute("UPDATE ""@VALRABEX_CNTM_CPK1"" SET ""U_Quantity"" = 7 WHERE ""LineId"" = 1")
+        a.Session.Menu("VALRABEX_CNTM")
+        a.Session.Menu("1290")
+        a.Session.RightClick("VALRABEX_CNTM", "grdCntnr", 0)
+        a.Session.Menu("PackingWizard")
+        a.Session.Cell("VALRABEX_PACKCWIZ", "grid1", "Select", 4, "Y")
+        a.Session.Cell("VALRABEX_PACKCWIZ", "grid1", "Select", 9, "Y")
+        a.Session.Press("VALRABEX_PACKCWIZ", "btn_next")
+        a.Session.ChooseFromList("VALRABEX_PACKCWIZ", "8", "PackageType", 4, "1")
+        a.Session.ChooseFromList("VALRABEX_PACKCWIZ", "8", "PackageType", 6, "1")
+        a.Session.Press("VALRABEX_PACKCWIZ", "btnFinish")
+
+        ' Boxes of 5 units: the 7 of A1 leave box 2 holding 2, which takes 3 of A2; the last 1 of
+        ' A2 goes into box 3.
+        Assert.Equal("1 A1 5,2 A1 2,2 A2 3,3 A2 1", String.Join(",", a.Rows("SELECT ""U_PackageNum"" || ' ' || ""U_ItemCode"" || ' ' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_PKG1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
+    End Sub
+
+    <Fact>
     Public Sub PackingWizardFinishesWithoutAnError()
         Dim a As New AddOn(licensed:=True)
         Plan(a)
@@ -234,5 +298,24 @@ Public Class ContainerTests
 
         Assert.Equal("0 4 SH1-1,2 6 ", String.Join(",", a.Rows("SELECT ""LineNum"" || ' ' || CAST(""Quantity"" AS INTEGER) || ' ' || COALESCE(""U_VALRABEX_CNTNO"", '') FROM ""RDR1"" WHERE ""DocEntry"" = 1 AND ""ItemCode"" = 'A1' ORDER BY ""LineNum""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
         Assert.Equal(1L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_CNTM_LINE"" WHERE ""DocEntry"" = 1 AND ""U_BaseEntry"" = '1' AND ""U_BaseLine"" = '2'"))
+    End Sub
+
+    <Fact>
+    Public Sub WithSplitOrdersALineWhoseNumberIsNotItsPositionIsSplit()
+        Dim a As New AddOn(licensed:=True)
+        Plan(a)
+        a.Execute("UPDATE ""@VALRABEX_CNTM_SETUP"" SET ""U_SplitPO"" = 'Y'")
+        ' Order 1's second line is line 2, as after its line 1 was deleted.
+        a.Execute("UPDATE ""RDR1"" SET ""LineNum"" = 2 WHERE ""DocEntry"" = 1 AND ""LineNum"" = 1")
+        a.Execute("UPDATE ""@VALRABEX_CNTM_LINE"" SET ""U_BaseLine"" = '2' WHERE ""LineId"" = 2")
+        OpenSlip(a)
+        a.Session.ChooseFromList("VALRABEX_CNTSLP", "4", "CntnerTyp", 1, "20FT")
+        a.Session.Cell("VALRABEX_CNTSLP", "9", "Selected", 2, "3")
+        a.Session.Select("VALRABEX_CNTSLP", "9", 2)
+        a.Session.Press("VALRABEX_CNTSLP", "10")
+        a.Session.Press("VALRABEX_CNTSLP", "1")
+
+        Assert.Equal("2 3 SH1-1,3 1 ", String.Join(",", a.Rows("SELECT ""LineNum"" || ' ' || CAST(""Quantity"" AS INTEGER) || ' ' || COALESCE(""U_VALRABEX_CNTNO"", '') FROM ""RDR1"" WHERE ""DocEntry"" = 1 AND ""ItemCode"" = 'A2' ORDER BY ""LineNum""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
+        Assert.Equal(1L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_CNTM_LINE"" WHERE ""DocEntry"" = 1 AND ""U_BaseEntry"" = '1' AND ""U_BaseLine"" = '3'"))
     End Sub
 End Class

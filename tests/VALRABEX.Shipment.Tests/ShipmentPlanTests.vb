@@ -135,6 +135,20 @@ Public Class ShipmentPlanTests
     End Sub
 
     <Fact>
+    Public Sub APlanWhoseLinesAreAllDeletedHasNoQuantityLeftToSave()
+        Dim a = Company()
+        SavedPlanFromPurchaseOrder(a)
+        FindPlan(a, "1")
+        For Each row In {1, 1}
+            a.Session.Select(Plan, "0_U_G", row)
+            a.Session.Menu("1293")
+        Next
+        a.Session.Press(Plan, "1")
+        Assert.Contains("StatusBar (Error): Shipment - Zero Quantity can't be processed", a.Shown)
+        Assert.Equal(2L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_CNTM_LINE"""))
+    End Sub
+
+    <Fact>
     Public Sub PurchaseOrderLinesReachAPlanFromThePickerAndFromThePurchaseOrder()
         Dim a = Company()
         SavedPlanFromPurchaseOrder(a)
@@ -156,6 +170,11 @@ Public Class ShipmentPlanTests
         Dim a = Company()
         SavedPlanFromPurchaseOrder(a)
         a.Execute("INSERT INTO ""OCLG"" (""ClgCode"", ""Action"", ""Details"", ""U_VALRABEX_PRDCODE"") VALUES (1, 'C', 'Container No : 1 : booked', NULL), (2, 'M', 'Customs', '1'), (3, 'T', 'Other plan', '2')")
+        a.Execute("INSERT INTO ""@VALRABEX_CNTM"" (""DocEntry"", ""DocNum"", ""U_Shipment"", ""U_Status"") VALUES (2, 2, 'SHP-2', 'P')")
+        FindPlan(a, "2")
+        a.Session.Set(Plan, "btncombEA", "2")
+        Assert.Equal("Other plan", a.Value("VALRABEX_ACTLIST", "mtxAct", "col4", 1))
+        a.Session.Activate(Plan)
         FindPlan(a, "1")
         a.Session.Set(Plan, "btncombEA", "2")
         Assert.Equal("2", a.Value("VALRABEX_ACTLIST", "mtxAct"))
