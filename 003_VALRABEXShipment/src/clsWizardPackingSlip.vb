@@ -897,8 +897,8 @@ Public Class clsWizardPackingSlip
         Try
             oForm = Application.SBO_Application.Forms.Item(gForm)
 
-            Dim oMatrix As SAPbouiCOM.Grid
-            oMatrix = oForm.Items.Item("8").Specific
+            Dim oGrid As SAPbouiCOM.Grid
+            oGrid = oForm.Items.Item("8").Specific
 
 
             Dim dt08 As SAPbouiCOM.DataTable
@@ -911,22 +911,22 @@ Public Class clsWizardPackingSlip
             End If
 
             'clear DT 09 AND 10'
-            Dim oMatrixPkgMain As SAPbouiCOM.Grid
-            oMatrixPkgMain = oForm.Items.Item("9").Specific
+            Dim oGridPkgMain As SAPbouiCOM.Grid
+            oGridPkgMain = oForm.Items.Item("9").Specific
 
             Dim dt09 As SAPbouiCOM.DataTable
             dt09 = oForm.DataSources.DataTables.Item("9")
             dt09.Rows.Clear()
-            oMatrixPkgMain.DataTable = dt09
+            oGridPkgMain.DataTable = dt09
 
 
-            Dim oMatrixPkgCont As SAPbouiCOM.Grid
-            oMatrixPkgCont = oForm.Items.Item("10").Specific
+            Dim oGridPkgCont As SAPbouiCOM.Grid
+            oGridPkgCont = oForm.Items.Item("10").Specific
 
             Dim dt10 As SAPbouiCOM.DataTable
             dt10 = oForm.DataSources.DataTables.Item("10")
             dt10.Rows.Clear()
-            oMatrixPkgCont.DataTable = dt10
+            oGridPkgCont.DataTable = dt10
 
             ' Compares PackQty with Quantity for each row and borrows from or lends to later rows
             ' of table 8, writing Quantity back as it goes. Finish calls PackStandard, not this
@@ -934,8 +934,8 @@ Public Class clsWizardPackingSlip
             For i As Integer = 0 To dt08.Rows.Count - 1
 
 
-                tQty = System.Convert.ToDouble(oMatrix.DataTable.GetValue("Quantity", i), System.Globalization.CultureInfo.InvariantCulture)
-                PackQty = System.Convert.ToDouble(oMatrix.DataTable.GetValue("PackQty", i), System.Globalization.CultureInfo.InvariantCulture)
+                tQty = System.Convert.ToDouble(oGrid.DataTable.GetValue("Quantity", i), System.Globalization.CultureInfo.InvariantCulture)
+                PackQty = System.Convert.ToDouble(oGrid.DataTable.GetValue("PackQty", i), System.Globalization.CultureInfo.InvariantCulture)
 
                 If PackQty > tQty Then
 
@@ -944,25 +944,25 @@ Public Class clsWizardPackingSlip
                     dt09.Rows.Add(1)
 
                     dt09.SetValue("U_PackageNum", dt09.Rows.Count - 1, dt09.Rows.Count)
-                    dt09.SetValue("U_PackageTyp", dt09.Rows.Count - 1, oMatrix.DataTable.GetValue("PackageType", i))
-                    dt09.SetValue("U_Weight", dt09.Rows.Count - 1, oMatrix.DataTable.GetValue("Weight", i))
-                    dt09.SetValue("U_WeightUnit", dt09.Rows.Count - 1, oMatrix.DataTable.GetValue("UnitName", i))
-                    dt09.SetValue("U_CntnerNum", dt09.Rows.Count - 1, oMatrix.DataTable.GetValue("ContainerNo.", i))
+                    dt09.SetValue("U_PackageTyp", dt09.Rows.Count - 1, oGrid.DataTable.GetValue("PackageType", i))
+                    dt09.SetValue("U_Weight", dt09.Rows.Count - 1, oGrid.DataTable.GetValue("Weight", i))
+                    dt09.SetValue("U_WeightUnit", dt09.Rows.Count - 1, oGrid.DataTable.GetValue("UnitName", i))
+                    dt09.SetValue("U_CntnerNum", dt09.Rows.Count - 1, oGrid.DataTable.GetValue("ContainerNo.", i))
 
                     dt10.Rows.Add(1)
                     dt10.SetValue("U_PackageNum", dt10.Rows.Count - 1, dt09.GetValue("U_PackageNum", dt09.Rows.Count - 1))
                     dt10.SetValue("U_Quantity", dt10.Rows.Count - 1, tQty)
-                    dt10.SetValue("U_ItemCode", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ItemCode", i))
-                    dt10.SetValue("U_UomEntry", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("UgpEntry", i))
-                    dt10.SetValue("U_NumPerMsr", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ItemPerUnit", i))
-                    dt10.SetValue("U_BaseEntry", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("Order No", i))
-                    dt10.SetValue("U_BaseRef", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("DocNum", i))
-                    dt10.SetValue("U_BaseLine", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("BaseLine", i))
-                    dt10.SetValue("U_CntnerNum", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ContainerNo.", i))
+                    dt10.SetValue("U_ItemCode", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ItemCode", i))
+                    dt10.SetValue("U_UomEntry", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("UgpEntry", i))
+                    dt10.SetValue("U_NumPerMsr", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ItemPerUnit", i))
+                    dt10.SetValue("U_BaseEntry", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("Order No", i))
+                    dt10.SetValue("U_BaseRef", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("DocNum", i))
+                    dt10.SetValue("U_BaseLine", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("BaseLine", i))
+                    dt10.SetValue("U_CntnerNum", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ContainerNo.", i))
 
                     CoveredQty += tQty
 
-                    oMatrix.DataTable.SetValue("Quantity", i, tQty - CoveredQty)
+                    oGrid.DataTable.SetValue("Quantity", i, tQty - CoveredQty)
 
                     'Case .Remining Qty is more than -1
                     If Qty > 0 Then
@@ -970,22 +970,22 @@ Public Class clsWizardPackingSlip
                         For l As Integer = 0 To dt08.Rows.Count - 1
 
 
-                            tQty = System.Convert.ToDouble(oMatrix.DataTable.GetValue("Quantity", l), System.Globalization.CultureInfo.InvariantCulture)
+                            tQty = System.Convert.ToDouble(oGrid.DataTable.GetValue("Quantity", l), System.Globalization.CultureInfo.InvariantCulture)
 
                             If tQty - Qty >= 0 AndAlso tQty > 0 Then
 
                                 dt10.Rows.Add(1)
                                 dt10.SetValue("U_PackageNum", dt10.Rows.Count - 1, dt09.GetValue("U_PackageNum", dt09.Rows.Count - 1))
                                 dt10.SetValue("U_Quantity", dt10.Rows.Count - 1, Qty)
-                                dt10.SetValue("U_ItemCode", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ItemCode", l))
-                                dt10.SetValue("U_UomEntry", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("UgpEntry", l))
-                                dt10.SetValue("U_NumPerMsr", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ItemPerUnit", l))
-                                dt10.SetValue("U_BaseEntry", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("Order No", l))
-                                dt10.SetValue("U_BaseRef", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("DocNum", l))
-                                dt10.SetValue("U_BaseLine", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("BaseLine", l))
-                                dt10.SetValue("U_CntnerNum", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ContainerNo.", l))
+                                dt10.SetValue("U_ItemCode", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ItemCode", l))
+                                dt10.SetValue("U_UomEntry", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("UgpEntry", l))
+                                dt10.SetValue("U_NumPerMsr", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ItemPerUnit", l))
+                                dt10.SetValue("U_BaseEntry", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("Order No", l))
+                                dt10.SetValue("U_BaseRef", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("DocNum", l))
+                                dt10.SetValue("U_BaseLine", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("BaseLine", l))
+                                dt10.SetValue("U_CntnerNum", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ContainerNo.", l))
 
-                                oMatrix.DataTable.SetValue("Quantity", l, tQty - Qty)
+                                oGrid.DataTable.SetValue("Quantity", l, tQty - Qty)
 
                                 If tQty - Qty = 0 Then
                                     CoveredQty = 0
@@ -997,14 +997,14 @@ Public Class clsWizardPackingSlip
                                 dt10.Rows.Add(1)
                                 dt10.SetValue("U_PackageNum", dt10.Rows.Count - 1, dt09.GetValue("U_PackageNum", dt09.Rows.Count - 1))
                                 dt10.SetValue("U_Quantity", dt10.Rows.Count - 1, tQty)
-                                dt10.SetValue("U_ItemCode", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ItemCode", l))
-                                dt10.SetValue("U_UomEntry", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("UgpEntry", l))
-                                dt10.SetValue("U_NumPerMsr", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ItemPerUnit", l))
-                                dt10.SetValue("U_BaseEntry", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("Order No", l))
-                                dt10.SetValue("U_BaseRef", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("DocNum", l))
-                                dt10.SetValue("U_BaseLine", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("BaseLine", l))
-                                dt10.SetValue("U_CntnerNum", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ContainerNo.", l))
-                                oMatrix.DataTable.SetValue("Quantity", l, tQty - tQty)
+                                dt10.SetValue("U_ItemCode", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ItemCode", l))
+                                dt10.SetValue("U_UomEntry", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("UgpEntry", l))
+                                dt10.SetValue("U_NumPerMsr", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ItemPerUnit", l))
+                                dt10.SetValue("U_BaseEntry", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("Order No", l))
+                                dt10.SetValue("U_BaseRef", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("DocNum", l))
+                                dt10.SetValue("U_BaseLine", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("BaseLine", l))
+                                dt10.SetValue("U_CntnerNum", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ContainerNo.", l))
+                                oGrid.DataTable.SetValue("Quantity", l, tQty - tQty)
 
                                 Qty = Qty - tQty
 
@@ -1024,25 +1024,25 @@ Public Class clsWizardPackingSlip
                     dt09.Rows.Add(1)
 
                     dt09.SetValue("U_PackageNum", dt09.Rows.Count - 1, dt09.Rows.Count)
-                    dt09.SetValue("U_PackageTyp", dt09.Rows.Count - 1, oMatrix.DataTable.GetValue("PackageType", i))
-                    dt09.SetValue("U_Weight", dt09.Rows.Count - 1, oMatrix.DataTable.GetValue("Weight", i))
-                    dt09.SetValue("U_WeightUnit", dt09.Rows.Count - 1, oMatrix.DataTable.GetValue("UnitName", i))
-                    dt09.SetValue("U_CntnerNum", dt09.Rows.Count - 1, oMatrix.DataTable.GetValue("ContainerNo.", i))
+                    dt09.SetValue("U_PackageTyp", dt09.Rows.Count - 1, oGrid.DataTable.GetValue("PackageType", i))
+                    dt09.SetValue("U_Weight", dt09.Rows.Count - 1, oGrid.DataTable.GetValue("Weight", i))
+                    dt09.SetValue("U_WeightUnit", dt09.Rows.Count - 1, oGrid.DataTable.GetValue("UnitName", i))
+                    dt09.SetValue("U_CntnerNum", dt09.Rows.Count - 1, oGrid.DataTable.GetValue("ContainerNo.", i))
 
                     dt10.Rows.Add(1)
                     dt10.SetValue("U_PackageNum", dt10.Rows.Count - 1, dt09.GetValue("U_PackageNum", dt09.Rows.Count - 1))
                     dt10.SetValue("U_Quantity", dt10.Rows.Count - 1, PackQty)
-                    dt10.SetValue("U_ItemCode", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ItemCode", i))
-                    dt10.SetValue("U_UomEntry", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("UgpEntry", i))
-                    dt10.SetValue("U_NumPerMsr", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ItemPerUnit", i))
-                    dt10.SetValue("U_BaseEntry", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("Order No", i))
-                    dt10.SetValue("U_BaseRef", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("DocNum", i))
-                    dt10.SetValue("U_BaseLine", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("BaseLine", i))
-                    dt10.SetValue("U_CntnerNum", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ContainerNo.", i))
+                    dt10.SetValue("U_ItemCode", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ItemCode", i))
+                    dt10.SetValue("U_UomEntry", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("UgpEntry", i))
+                    dt10.SetValue("U_NumPerMsr", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ItemPerUnit", i))
+                    dt10.SetValue("U_BaseEntry", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("Order No", i))
+                    dt10.SetValue("U_BaseRef", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("DocNum", i))
+                    dt10.SetValue("U_BaseLine", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("BaseLine", i))
+                    dt10.SetValue("U_CntnerNum", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ContainerNo.", i))
 
                     CoveredQty += PackQty
 
-                    oMatrix.DataTable.SetValue("Quantity", i, tQty - CoveredQty)
+                    oGrid.DataTable.SetValue("Quantity", i, tQty - CoveredQty)
 
                     'Case .Remining Qty is more than -1
                     If Qty > 0 Then
@@ -1050,22 +1050,22 @@ Public Class clsWizardPackingSlip
                         For l As Integer = 0 To dt08.Rows.Count - 1
 
 
-                            tQty = System.Convert.ToDouble(oMatrix.DataTable.GetValue("Quantity", l), System.Globalization.CultureInfo.InvariantCulture)
+                            tQty = System.Convert.ToDouble(oGrid.DataTable.GetValue("Quantity", l), System.Globalization.CultureInfo.InvariantCulture)
 
                             If tQty - Qty >= 0 AndAlso tQty > 0 Then
 
                                 dt10.Rows.Add(1)
                                 dt10.SetValue("U_PackageNum", dt10.Rows.Count - 1, dt09.GetValue("U_PackageNum", dt09.Rows.Count - 1))
                                 dt10.SetValue("U_Quantity", dt10.Rows.Count - 1, Qty)
-                                dt10.SetValue("U_ItemCode", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ItemCode", l))
-                                dt10.SetValue("U_UomEntry", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("UgpEntry", l))
-                                dt10.SetValue("U_NumPerMsr", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ItemPerUnit", l))
-                                dt10.SetValue("U_BaseEntry", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("Order No", l))
-                                dt10.SetValue("U_BaseRef", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("DocNum", l))
-                                dt10.SetValue("U_BaseLine", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("BaseLine", l))
-                                dt10.SetValue("U_CntnerNum", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ContainerNo.", l))
+                                dt10.SetValue("U_ItemCode", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ItemCode", l))
+                                dt10.SetValue("U_UomEntry", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("UgpEntry", l))
+                                dt10.SetValue("U_NumPerMsr", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ItemPerUnit", l))
+                                dt10.SetValue("U_BaseEntry", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("Order No", l))
+                                dt10.SetValue("U_BaseRef", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("DocNum", l))
+                                dt10.SetValue("U_BaseLine", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("BaseLine", l))
+                                dt10.SetValue("U_CntnerNum", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ContainerNo.", l))
 
-                                oMatrix.DataTable.SetValue("Quantity", l, tQty - Qty)
+                                oGrid.DataTable.SetValue("Quantity", l, tQty - Qty)
 
                                 If tQty - Qty = 0 Then
                                     CoveredQty = 0
@@ -1077,14 +1077,14 @@ Public Class clsWizardPackingSlip
                                 dt10.Rows.Add(1)
                                 dt10.SetValue("U_PackageNum", dt10.Rows.Count - 1, dt09.GetValue("U_PackageNum", dt09.Rows.Count - 1))
                                 dt10.SetValue("U_Quantity", dt10.Rows.Count - 1, tQty)
-                                dt10.SetValue("U_ItemCode", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ItemCode", l))
-                                dt10.SetValue("U_UomEntry", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("UgpEntry", l))
-                                dt10.SetValue("U_NumPerMsr", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ItemPerUnit", l))
-                                dt10.SetValue("U_BaseEntry", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("Order No", l))
-                                dt10.SetValue("U_BaseRef", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("DocNum", l))
-                                dt10.SetValue("U_BaseLine", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("BaseLine", l))
-                                dt10.SetValue("U_CntnerNum", dt10.Rows.Count - 1, oMatrix.DataTable.GetValue("ContainerNo.", l))
-                                oMatrix.DataTable.SetValue("Quantity", l, tQty - tQty)
+                                dt10.SetValue("U_ItemCode", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ItemCode", l))
+                                dt10.SetValue("U_UomEntry", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("UgpEntry", l))
+                                dt10.SetValue("U_NumPerMsr", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ItemPerUnit", l))
+                                dt10.SetValue("U_BaseEntry", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("Order No", l))
+                                dt10.SetValue("U_BaseRef", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("DocNum", l))
+                                dt10.SetValue("U_BaseLine", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("BaseLine", l))
+                                dt10.SetValue("U_CntnerNum", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ContainerNo.", l))
+                                oGrid.DataTable.SetValue("Quantity", l, tQty - tQty)
 
                                 Qty = Qty - tQty
                             End If
@@ -1121,13 +1121,13 @@ Public Class clsWizardPackingSlip
         Dim arrayDistinct As String()
         Dim dtTempContainerOnly As DataTable
         Dim oDataTableF09, dt10, oDTF08, dt09 As SAPbouiCOM.DataTable
-        Dim oMatrix, oMatrixPkgCont, oMatrixPkgMain As SAPbouiCOM.Grid
+        Dim oGrid, oGridPkgCont, oGridPkgMain As SAPbouiCOM.Grid
 
         Try
             oForm = Application.SBO_Application.Forms.Item(gForm)
             oForm.Freeze(True)
 
-            oMatrix = oForm.Items.Item("8").Specific
+            oGrid = oForm.Items.Item("8").Specific
             oDTF08 = oForm.DataSources.DataTables.Item("8")
             Dim retValue As Integer = CheckSelectedPackTypeQty(oDTF08, "PackageType", "PackQty", "Select")
             If retValue <> -1 Then
@@ -1136,18 +1136,18 @@ Public Class clsWizardPackingSlip
             End If
 
             'clear DT 09 AND 10'
-            oMatrixPkgMain = oForm.Items.Item("9").Specific
+            oGridPkgMain = oForm.Items.Item("9").Specific
 
             dt09 = oForm.DataSources.DataTables.Item("9")
             dt09.Rows.Clear()
-            oMatrixPkgMain.DataTable = dt09
+            oGridPkgMain.DataTable = dt09
 
 
-            oMatrixPkgCont = oForm.Items.Item("10").Specific
+            oGridPkgCont = oForm.Items.Item("10").Specific
 
             dt10 = oForm.DataSources.DataTables.Item("10")
             dt10.Rows.Clear()
-            oMatrixPkgCont.DataTable = dt10
+            oGridPkgCont.DataTable = dt10
 
 
             DT_08 = New clsDataTables
@@ -1171,11 +1171,11 @@ Public Class clsWizardPackingSlip
                 ' grouping does not depend on row order.
                 For l As Integer = 0 To oDTF08.Rows.Count - 1
 
-                    If oMatrix.DataTable.GetValue("Color", l) = arrayDistinct(i) AndAlso oMatrix.DataTable.GetValue("Select", l) = "Y" Then
+                    If oGrid.DataTable.GetValue("Color", l) = arrayDistinct(i) AndAlso oGrid.DataTable.GetValue("Select", l) = "Y" Then
 
 
-                        RemainingQty = System.Convert.ToDouble(oMatrix.DataTable.GetValue("Quantity", l), System.Globalization.CultureInfo.InvariantCulture)
-                        PackQty = System.Convert.ToDouble(oMatrix.DataTable.GetValue("PackQty", l), System.Globalization.CultureInfo.InvariantCulture)
+                        RemainingQty = System.Convert.ToDouble(oGrid.DataTable.GetValue("Quantity", l), System.Globalization.CultureInfo.InvariantCulture)
+                        PackQty = System.Convert.ToDouble(oGrid.DataTable.GetValue("PackQty", l), System.Globalization.CultureInfo.InvariantCulture)
 
                         CoveredQty = 0
 
@@ -1275,9 +1275,9 @@ Public Class clsWizardPackingSlip
             Util_GenErrorLog("PackByColor", ex, Nothing, Nothing, True)
         Finally
             oForm.Freeze(False)
-            oMatrix = Nothing
-            oMatrixPkgMain = Nothing
-            oMatrixPkgCont = Nothing
+            oGrid = Nothing
+            oGridPkgMain = Nothing
+            oGridPkgCont = Nothing
             oDataTableF09 = Nothing
             oDTF08 = Nothing
             dt09 = Nothing
@@ -1309,7 +1309,7 @@ Public Class clsWizardPackingSlip
         Dim PackQty, CoveredQty, RemainingQty, Qty As Double
         Dim dtTempContainerOnly As DataTable
         Dim oDataTableF09, dt10, oDTF08, dt09 As SAPbouiCOM.DataTable
-        Dim oMatrix, oMatrixPkgCont, oMatrixPkgMain As SAPbouiCOM.Grid
+        Dim oGrid, oGridPkgCont, oGridPkgMain As SAPbouiCOM.Grid
         Dim arrayDistinct As String()
 
         Try
@@ -1317,7 +1317,7 @@ Public Class clsWizardPackingSlip
             oForm = Application.SBO_Application.Forms.Item(gForm)
             oForm.Freeze(True)
 
-            oMatrix = oForm.Items.Item("8").Specific
+            oGrid = oForm.Items.Item("8").Specific
             oDTF08 = oForm.DataSources.DataTables.Item("8")
             Dim retValue As Integer = CheckSelectedPackTypeQty(oDTF08, "PackageType", "PackQty", "Select")
             If retValue <> -1 Then
@@ -1326,18 +1326,18 @@ Public Class clsWizardPackingSlip
             End If
 
             'clear DT 09 AND 10'
-            oMatrixPkgMain = oForm.Items.Item("9").Specific
+            oGridPkgMain = oForm.Items.Item("9").Specific
 
             dt09 = oForm.DataSources.DataTables.Item("9")
             dt09.Rows.Clear()
-            oMatrixPkgMain.DataTable = dt09
+            oGridPkgMain.DataTable = dt09
 
 
-            oMatrixPkgCont = oForm.Items.Item("10").Specific
+            oGridPkgCont = oForm.Items.Item("10").Specific
 
             dt10 = oForm.DataSources.DataTables.Item("10")
             dt10.Rows.Clear()
-            oMatrixPkgCont.DataTable = dt10
+            oGridPkgCont.DataTable = dt10
 
 
             DT_08 = New clsDataTables
@@ -1358,11 +1358,11 @@ Public Class clsWizardPackingSlip
 
                 For l As Integer = 0 To oDTF08.Rows.Count - 1
 
-                    If oMatrix.DataTable.GetValue("Size", l) = arrayDistinct(i) AndAlso oMatrix.DataTable.GetValue("Select", l) = "Y" Then
+                    If oGrid.DataTable.GetValue("Size", l) = arrayDistinct(i) AndAlso oGrid.DataTable.GetValue("Select", l) = "Y" Then
 
 
-                        RemainingQty = System.Convert.ToDouble(oMatrix.DataTable.GetValue("Quantity", l), System.Globalization.CultureInfo.InvariantCulture)
-                        PackQty = System.Convert.ToDouble(oMatrix.DataTable.GetValue("PackQty", l), System.Globalization.CultureInfo.InvariantCulture)
+                        RemainingQty = System.Convert.ToDouble(oGrid.DataTable.GetValue("Quantity", l), System.Globalization.CultureInfo.InvariantCulture)
+                        PackQty = System.Convert.ToDouble(oGrid.DataTable.GetValue("PackQty", l), System.Globalization.CultureInfo.InvariantCulture)
 
                         CoveredQty = 0
 
@@ -1459,9 +1459,9 @@ Public Class clsWizardPackingSlip
 
         Finally
             oForm.Freeze(False)
-            oMatrix = Nothing
-            oMatrixPkgMain = Nothing
-            oMatrixPkgCont = Nothing
+            oGrid = Nothing
+            oGridPkgMain = Nothing
+            oGridPkgCont = Nothing
             oDataTableF09 = Nothing
             oDTF08 = Nothing
             dt09 = Nothing
@@ -1497,7 +1497,7 @@ Public Class clsWizardPackingSlip
         Dim PackQty, CoveredQty, RemainingQty, Qty As Double
         Dim dtTempContainerOnly As DataTable
         Dim oDataTableF09, dt10, oDTF08, dt09 As SAPbouiCOM.DataTable
-        Dim oMatrix, oMatrixPkgCont, oMatrixPkgMain As SAPbouiCOM.Grid
+        Dim oGrid, oGridPkgCont, oGridPkgMain As SAPbouiCOM.Grid
         Dim arrayDistinct As String()
 
         Try
@@ -1505,7 +1505,7 @@ Public Class clsWizardPackingSlip
             oForm = Application.SBO_Application.Forms.Item(gForm)
             oForm.Freeze(True)
 
-            oMatrix = oForm.Items.Item("8").Specific
+            oGrid = oForm.Items.Item("8").Specific
             oDTF08 = oForm.DataSources.DataTables.Item("8")
             Dim retValue As Integer = CheckSelectedPackTypeQty(oDTF08, "PackageType", "PackQty", "Select")
             If retValue <> -1 Then
@@ -1514,29 +1514,29 @@ Public Class clsWizardPackingSlip
             End If
 
             'clear DT 09 AND 10'
-            oMatrixPkgMain = oForm.Items.Item("9").Specific
+            oGridPkgMain = oForm.Items.Item("9").Specific
 
             dt09 = oForm.DataSources.DataTables.Item("9")
             dt09.Rows.Clear()
-            oMatrixPkgMain.DataTable = dt09
+            oGridPkgMain.DataTable = dt09
 
 
-            oMatrixPkgCont = oForm.Items.Item("10").Specific
+            oGridPkgCont = oForm.Items.Item("10").Specific
 
             dt10 = oForm.DataSources.DataTables.Item("10")
             dt10.Rows.Clear()
-            oMatrixPkgCont.DataTable = dt10
+            oGridPkgCont.DataTable = dt10
 
             ' Only rows of table 8 whose Select box is checked are packed here. Rows are taken in
             ' table order, so a package left open by one row can receive items from the next.
             ' That package keeps the type and weight of the row that opened it.
             For l As Integer = 0 To oDTF08.Rows.Count - 1
 
-                If oMatrix.DataTable.GetValue("Select", l) <> "Y" Then Continue For
+                If oGrid.DataTable.GetValue("Select", l) <> "Y" Then Continue For
 
 
-                RemainingQty = System.Convert.ToDouble(oMatrix.DataTable.GetValue("Quantity", l), System.Globalization.CultureInfo.InvariantCulture)
-                PackQty = System.Convert.ToDouble(oMatrix.DataTable.GetValue("PackQty", l), System.Globalization.CultureInfo.InvariantCulture)
+                RemainingQty = System.Convert.ToDouble(oGrid.DataTable.GetValue("Quantity", l), System.Globalization.CultureInfo.InvariantCulture)
+                PackQty = System.Convert.ToDouble(oGrid.DataTable.GetValue("PackQty", l), System.Globalization.CultureInfo.InvariantCulture)
 
                 CoveredQty = 0
 
@@ -1647,9 +1647,9 @@ Public Class clsWizardPackingSlip
 
         Finally
             oForm.Freeze(False)
-            oMatrix = Nothing
-            oMatrixPkgMain = Nothing
-            oMatrixPkgCont = Nothing
+            oGrid = Nothing
+            oGridPkgMain = Nothing
+            oGridPkgCont = Nothing
             oDataTableF09 = Nothing
             oDTF08 = Nothing
             dt09 = Nothing
