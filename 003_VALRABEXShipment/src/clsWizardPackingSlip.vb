@@ -384,7 +384,7 @@ Public Class clsWizardPackingSlip
     End Sub
 
     Public Sub AddColumn_DT_09()
-        Dim ox0 As SAPbouiCOM.DataTable
+        Dim dt09 As SAPbouiCOM.DataTable
 
         Try
             '----------------------------------------------------------------------------------------------------------
@@ -392,29 +392,29 @@ Public Class clsWizardPackingSlip
             'Need not filled all the fields while going to add DB
             '-----------------------------------------------------------------------------------------------------------
 
-            ox0 = oForm.DataSources.DataTables.Item("9")
+            dt09 = oForm.DataSources.DataTables.Item("9")
             ' Clear drops columns as well as rows, so the columns can be added again on each load.
-            ox0.Clear()
+            dt09.Clear()
 
-            ox0.Columns.Add("U_PackageNum", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
-            ox0.Columns.Add("U_PackageTyp", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
-            ox0.Columns.Add("U_Weight", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
-            ox0.Columns.Add("U_WeightUnit", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
-            ox0.Columns.Add("U_CntnerNum", SAPbouiCOM.BoFieldsType.ft_Measure, 254)
-            ox0.Columns.Add("U_VALRABEX_UCC128", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
+            dt09.Columns.Add("U_PackageNum", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
+            dt09.Columns.Add("U_PackageTyp", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
+            dt09.Columns.Add("U_Weight", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
+            dt09.Columns.Add("U_WeightUnit", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
+            dt09.Columns.Add("U_CntnerNum", SAPbouiCOM.BoFieldsType.ft_Measure, 254)
+            dt09.Columns.Add("U_VALRABEX_UCC128", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
 
 
         Catch ex As Exception
             Util_GenErrorLog("AddColumn_DT_09", ex, Nothing, Nothing, True)
         Finally
-            ox0 = Nothing
+            dt09 = Nothing
         End Try
 
 
     End Sub
 
     Public Sub AddColumn_DT_10()
-        Dim ox0 As SAPbouiCOM.DataTable
+        Dim dt10 As SAPbouiCOM.DataTable
 
         Try
             '----------------------------------------------------------------------------------------------------------
@@ -422,23 +422,23 @@ Public Class clsWizardPackingSlip
             'Need not filled all the fields while going to add DB
             '-----------------------------------------------------------------------------------------------------------
 
-            ox0 = oForm.DataSources.DataTables.Item("10")
-            ox0.Clear()
+            dt10 = oForm.DataSources.DataTables.Item("10")
+            dt10.Clear()
 
-            ox0.Columns.Add("U_PackageNum", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
-            ox0.Columns.Add("U_ItemCode", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
-            ox0.Columns.Add("U_Quantity", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
-            ox0.Columns.Add("U_UomEntry", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
-            ox0.Columns.Add("U_NumPerMsr", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
-            ox0.Columns.Add("U_BaseEntry", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
-            ox0.Columns.Add("U_BaseRef", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
-            ox0.Columns.Add("U_BaseLine", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
-            ox0.Columns.Add("U_CntnerNum", SAPbouiCOM.BoFieldsType.ft_Measure, 254)
+            dt10.Columns.Add("U_PackageNum", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
+            dt10.Columns.Add("U_ItemCode", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
+            dt10.Columns.Add("U_Quantity", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
+            dt10.Columns.Add("U_UomEntry", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
+            dt10.Columns.Add("U_NumPerMsr", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
+            dt10.Columns.Add("U_BaseEntry", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
+            dt10.Columns.Add("U_BaseRef", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
+            dt10.Columns.Add("U_BaseLine", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric, 254)
+            dt10.Columns.Add("U_CntnerNum", SAPbouiCOM.BoFieldsType.ft_Measure, 254)
 
         Catch ex As Exception
             Util_GenErrorLog("AddColumn_DT_10", ex, Nothing, Nothing, True)
         Finally
-            ox0 = Nothing
+            dt10 = Nothing
         End Try
 
 
@@ -1730,22 +1730,22 @@ Public Class clsWizardPackingSlip
             oCheck = oForm.Items.Item("UCC").Specific
 
             Dim oGrid As SAPbouiCOM.Grid
-            Dim ox1 As SAPbouiCOM.DataTable
+            Dim dt09 As SAPbouiCOM.DataTable
             oGrid = oForm.Items.Item("8").Specific
-            ox1 = oForm.DataSources.DataTables.Item("9")
-            ox1.Rows.Add(1)
+            dt09 = oForm.DataSources.DataTables.Item("9")
+            dt09.Rows.Add(1)
 
             '---Package Information
-            ox1.SetValue("U_PackageNum", ox1.Rows.Count - 1, ox1.Rows.Count)
-            ox1.SetValue("U_PackageTyp", ox1.Rows.Count - 1, oGrid.DataTable.GetValue("PackageType", rowNo))
-            ox1.SetValue("U_Weight", ox1.Rows.Count - 1, oGrid.DataTable.GetValue("Weight", rowNo))
-            ox1.SetValue("U_WeightUnit", ox1.Rows.Count - 1, oGrid.DataTable.GetValue("UnitName", rowNo))
-            ox1.SetValue("U_CntnerNum", ox1.Rows.Count - 1, oGrid.DataTable.GetValue("ContainerNo.", rowNo))
+            dt09.SetValue("U_PackageNum", dt09.Rows.Count - 1, dt09.Rows.Count)
+            dt09.SetValue("U_PackageTyp", dt09.Rows.Count - 1, oGrid.DataTable.GetValue("PackageType", rowNo))
+            dt09.SetValue("U_Weight", dt09.Rows.Count - 1, oGrid.DataTable.GetValue("Weight", rowNo))
+            dt09.SetValue("U_WeightUnit", dt09.Rows.Count - 1, oGrid.DataTable.GetValue("UnitName", rowNo))
+            dt09.SetValue("U_CntnerNum", dt09.Rows.Count - 1, oGrid.DataTable.GetValue("ContainerNo.", rowNo))
             ' A shipping-label code is drawn only when the UCC box is checked. Otherwise
             ' U_VALRABEX_UCC128 stays empty, and that empty value is what reaches the container.
             If oCheck.Checked Then
                 uCode = oUCC128.UCC128_GetNewCode()
-                ox1.SetValue("U_VALRABEX_UCC128", ox1.Rows.Count - 1, uCode)
+                dt09.SetValue("U_VALRABEX_UCC128", dt09.Rows.Count - 1, uCode)
             End If
         Catch ex As Exception
             Util_GenErrorLog("AddHeaderPackage", ex, Nothing, Nothing, True)
@@ -1764,22 +1764,22 @@ Public Class clsWizardPackingSlip
             oForm = Application.SBO_Application.Forms.Item(gForm)
 
             Dim oGrid As SAPbouiCOM.Grid
-            Dim ox0, ox1 As SAPbouiCOM.DataTable
+            Dim dt09, dt10 As SAPbouiCOM.DataTable
 
 
             oGrid = oForm.Items.Item("8").Specific
-            ox0 = oForm.DataSources.DataTables.Item("9")
-            ox1 = oForm.DataSources.DataTables.Item("10")
-            ox1.Rows.Add(1)
-            ox1.SetValue("U_PackageNum", ox1.Rows.Count - 1, ox0.GetValue("U_PackageNum", ox0.Rows.Count - 1))
-            ox1.SetValue("U_Quantity", ox1.Rows.Count - 1, PackQty)
-            ox1.SetValue("U_ItemCode", ox1.Rows.Count - 1, oGrid.DataTable.GetValue("ItemCode", rowNo))
-            ox1.SetValue("U_UomEntry", ox1.Rows.Count - 1, oGrid.DataTable.GetValue("UgpEntry", rowNo))
-            ox1.SetValue("U_NumPerMsr", ox1.Rows.Count - 1, oGrid.DataTable.GetValue("ItemPerUnit", rowNo))
-            ox1.SetValue("U_BaseEntry", ox1.Rows.Count - 1, oGrid.DataTable.GetValue("Order No", rowNo))
-            ox1.SetValue("U_BaseRef", ox1.Rows.Count - 1, oGrid.DataTable.GetValue("DocNum", rowNo))
-            ox1.SetValue("U_BaseLine", ox1.Rows.Count - 1, oGrid.DataTable.GetValue("BaseLine", rowNo))
-            ox1.SetValue("U_CntnerNum", ox1.Rows.Count - 1, oGrid.DataTable.GetValue("ContainerNo.", rowNo))
+            dt09 = oForm.DataSources.DataTables.Item("9")
+            dt10 = oForm.DataSources.DataTables.Item("10")
+            dt10.Rows.Add(1)
+            dt10.SetValue("U_PackageNum", dt10.Rows.Count - 1, dt09.GetValue("U_PackageNum", dt09.Rows.Count - 1))
+            dt10.SetValue("U_Quantity", dt10.Rows.Count - 1, PackQty)
+            dt10.SetValue("U_ItemCode", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ItemCode", rowNo))
+            dt10.SetValue("U_UomEntry", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("UgpEntry", rowNo))
+            dt10.SetValue("U_NumPerMsr", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ItemPerUnit", rowNo))
+            dt10.SetValue("U_BaseEntry", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("Order No", rowNo))
+            dt10.SetValue("U_BaseRef", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("DocNum", rowNo))
+            dt10.SetValue("U_BaseLine", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("BaseLine", rowNo))
+            dt10.SetValue("U_CntnerNum", dt10.Rows.Count - 1, oGrid.DataTable.GetValue("ContainerNo.", rowNo))
             '------------Reduce the qty----
             Dim RemainingQty As Double = System.Convert.ToDouble(oGrid.DataTable.GetValue("Quantity", rowNo), System.Globalization.CultureInfo.InvariantCulture)
             oGrid.DataTable.SetValue("Quantity", rowNo, RemainingQty - PackQty)
