@@ -552,7 +552,7 @@ Public Class clsWizardPackingSlip
     Private Sub Event_ChooseFromList(ByVal FormUID As String, ByRef pVal As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean)
 
         Dim oCFLEvento As SAPbouiCOM.IChooseFromListEvent
-        Dim otable, ox1 As SAPbouiCOM.DataTable
+        Dim otable, dt08 As SAPbouiCOM.DataTable
         ' This local form shadows the oForm field, so the Finally below leaves the field as it is.
         Dim oForm As SAPbouiCOM.Form
         Dim sQuery As String
@@ -578,16 +578,16 @@ Public Class clsWizardPackingSlip
                         Dim uPackageTypeCode As String
 
                         oGrid = oForm.Items.Item("8").Specific
-                        ox1 = oForm.DataSources.DataTables.Item("8")
+                        dt08 = oForm.DataSources.DataTables.Item("8")
                         sQuery = String.Format(DbRes.GetString("Q1177"), CStr(otable.GetValue("PkgCode", 0)).Replace("'", "''"), GlobalCompany.oCompany.CompanyDB)
                         uPackageTypeCode = GetScalar(sQuery, Nothing)
                         ' pVal.Row is the grid row. GetDataTableRowIndex maps it to the data table
                         ' row, which differs from it once the grid is collapsed into groups.
-                        ox1.SetValue("PackageCode", oGrid.GetDataTableRowIndex(pVal.Row), otable.GetValue("PkgCode", 0))
-                        ox1.SetValue("PackageType", oGrid.GetDataTableRowIndex(pVal.Row), otable.GetValue("PkgType", 0))
+                        dt08.SetValue("PackageCode", oGrid.GetDataTableRowIndex(pVal.Row), otable.GetValue("PkgCode", 0))
+                        dt08.SetValue("PackageType", oGrid.GetDataTableRowIndex(pVal.Row), otable.GetValue("PkgType", 0))
                         ' The chosen package's U_VALRABEX_UNITS becomes PackQty. Only the first
                         ' selected record is used, even though the list allows multiple selection.
-                        ox1.SetValue("PackQty", oGrid.GetDataTableRowIndex(pVal.Row), otable.GetValue("U_VALRABEX_UNITS", 0))
+                        dt08.SetValue("PackQty", oGrid.GetDataTableRowIndex(pVal.Row), otable.GetValue("U_VALRABEX_UNITS", 0))
 
                 End Select
 
