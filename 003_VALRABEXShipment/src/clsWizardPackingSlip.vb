@@ -218,7 +218,7 @@ Public Class clsWizardPackingSlip
 
         Dim oGrid As SAPbouiCOM.Grid
         Dim ox0, ox1, ox2 As SAPbouiCOM.DataTable
-        Dim rowNo As Integer
+        Dim colNo As Integer
 
         Try
             oForm = Application.SBO_Application.Forms.Item(gForm)
@@ -251,11 +251,11 @@ Public Class clsWizardPackingSlip
                             oGrid.DataTable = ox1
                             oGrid.CollapseLevel = 4
                             oGrid.Columns.Item("Select").Type = SAPbouiCOM.BoGridColumnType.gct_CheckBox
-                            ' rowNo indexes columns here. All columns are locked, then Select and
+                            ' colNo indexes columns here. All columns are locked, then Select and
                             ' PackageType are opened again, so PackQty can only come from the
                             ' package chosen in the list.
-                            For rowNo = 0 To oGrid.Columns.Count - 1
-                                oGrid.Columns.Item(rowNo).Editable = False
+                            For colNo = 0 To oGrid.Columns.Count - 1
+                                oGrid.Columns.Item(colNo).Editable = False
                             Next
 
                             oGrid.Columns.Item("Select").Editable = True
