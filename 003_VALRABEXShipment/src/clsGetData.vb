@@ -110,18 +110,18 @@ Public Class clsGetData
 
     Public Function GetBPDeptName(ByVal pBP As String, ByVal pDeptCode As String) As String
         Dim sql As String
-        Dim reader As Object
+        Dim result As Object
 
         Try
             GetBPDeptName = ""
             sql = String.Format(DbRes.GetString("Q1134"), Replace(pBP, "'", "''"), Replace(pDeptCode, "'", "''"), GlobalCompany.oCompany.CompanyDB)
-            reader = GetScalar(sql, Nothing)
-            If reader Is Nothing Then
+            result = GetScalar(sql, Nothing)
+            If result Is Nothing Then
                 GetBPDeptName = ""
             Else
                 ' A null column jumps past the assignment, so the "" set above is returned.
-                If IsDBNull(reader) Then GoTo Exit_Function
-                GetBPDeptName = reader
+                If IsDBNull(result) Then GoTo Exit_Function
+                GetBPDeptName = result
             End If
 Exit_Function:
         Catch ex As Exception
@@ -132,17 +132,17 @@ Exit_Function:
 
     Public Function GetEDIVendorCode(ByVal pBP As String) As String
         Dim sql As String
-        Dim reader As Object
+        Dim result As Object
 
         Try
             GetEDIVendorCode = ""
             sql = String.Format(DbRes.GetString("Q1135"), Replace(pBP, "'", "''"), GlobalCompany.oCompany.CompanyDB)
-            reader = GetScalar(sql, Nothing)
-            If Not reader Is Nothing Then
-                If IsDBNull(reader) Then
+            result = GetScalar(sql, Nothing)
+            If Not result Is Nothing Then
+                If IsDBNull(result) Then
                     GetEDIVendorCode = ""
                 Else
-                    GetEDIVendorCode = reader
+                    GetEDIVendorCode = result
                 End If
             Else
                 GetEDIVendorCode = ""
@@ -155,19 +155,19 @@ Exit_Function:
 
     Public Function GetEDIPODate(ByVal pCustRefNo As String, ByVal pBP As String) As Date
         Dim sql As String
-        Dim reader As Object
+        Dim result As Object
 
         Try
             ' Nothing assigned to a Date is its default value, 1/1/0001 00:00. That is what
             ' callers get when no row is found, the column is null, or the query fails.
             GetEDIPODate = Nothing
             sql = String.Format(DbRes.GetString("Q1136"), Replace(pCustRefNo, "'", "''"), Replace(pBP, "'", "''"), GlobalCompany.oCompany.CompanyDB)
-            reader = GetScalar(sql, Nothing)
-            If Not reader Is Nothing Then
-                If IsDBNull(reader) Then
+            result = GetScalar(sql, Nothing)
+            If Not result Is Nothing Then
+                If IsDBNull(result) Then
                     GetEDIPODate = Nothing
                 Else
-                    GetEDIPODate = reader
+                    GetEDIPODate = result
                 End If
             Else
                 GetEDIPODate = Nothing
@@ -211,16 +211,16 @@ Exit_Function:
 
     Public Function GetBPName(ByVal pCardCode As String) As String
         Dim sql As String
-        Dim reader As Object
+        Dim result As Object
 
         Try
             GetBPName = ""
             sql = String.Format(DbRes.GetString("Q1139"), Replace(pCardCode, "'", "''"), GlobalCompany.oCompany.CompanyDB)
-            reader = GetScalar(sql, Nothing)
-            If Not reader Is Nothing Then
+            result = GetScalar(sql, Nothing)
+            If Not result Is Nothing Then
                 ' DBNull is not tested here. A null column fails the conversion to String, the
                 ' error is logged, and the "" set above is returned.
-                GetBPName = reader
+                GetBPName = result
             Else
                 GetBPName = ""
             End If
@@ -272,14 +272,14 @@ Exit_Function:
 
     Public Function GetAccountCode(ByVal pFormatCode As String) As String
         Dim sql As String
-        Dim reader As Object
+        Dim result As Object
 
         Try
             GetAccountCode = ""
             sql = String.Format(DbRes.GetString("Q1141"), Replace(pFormatCode, "'", "''"), GlobalCompany.oCompany.CompanyDB)
-            reader = GetScalar(sql, Nothing)
-            If Not reader Is Nothing Then
-                GetAccountCode = reader
+            result = GetScalar(sql, Nothing)
+            If Not result Is Nothing Then
+                GetAccountCode = result
             Else
                 GetAccountCode = ""
             End If
@@ -294,14 +294,14 @@ Exit_Function:
     ''' </summary>
     Public Function GetTermsDescription(ByVal pCode As Integer) As String
         Dim sql As String
-        Dim reader As Object
+        Dim result As Object
 
         Try
             GetTermsDescription = ""
             sql = String.Format(DbRes.GetString("Q1142"), pCode, GlobalCompany.oCompany.CompanyDB)
-            reader = GetScalar(sql, Nothing)
-            If Not reader Is Nothing Then
-                GetTermsDescription = reader
+            result = GetScalar(sql, Nothing)
+            If Not result Is Nothing Then
+                GetTermsDescription = result
             Else
                 GetTermsDescription = ""
             End If
@@ -312,14 +312,14 @@ Exit_Function:
 
     Public Function GetTermsExtraDays(ByVal pCode As Integer) As String
         Dim sql As String
-        Dim reader As Object
+        Dim result As Object
 
         Try
             GetTermsExtraDays = ""
             sql = String.Format(DbRes.GetString("Q1143"), pCode, GlobalCompany.oCompany.CompanyDB)
-            reader = GetScalar(sql, Nothing)
-            If Not reader Is Nothing Then
-                GetTermsExtraDays = reader
+            result = GetScalar(sql, Nothing)
+            If Not result Is Nothing Then
+                GetTermsExtraDays = result
             Else
                 GetTermsExtraDays = ""
             End If
@@ -330,14 +330,14 @@ Exit_Function:
 
     Public Function GetTermsDiscount(ByVal pCode As Integer) As String
         Dim sql As String
-        Dim reader As Object
+        Dim result As Object
 
         Try
             GetTermsDiscount = ""
             sql = String.Format(DbRes.GetString("Q1144"), pCode, GlobalCompany.oCompany.CompanyDB)
-            reader = GetScalar(sql, Nothing)
-            If Not reader Is Nothing Then
-                GetTermsDiscount = reader
+            result = GetScalar(sql, Nothing)
+            If Not result Is Nothing Then
+                GetTermsDiscount = result
             Else
                 GetTermsDiscount = ""
             End If
@@ -348,14 +348,14 @@ Exit_Function:
 
     Public Function GetNetDays(ByVal pCode As Integer) As String
         Dim sql As String
-        Dim reader As Object
+        Dim result As Object
 
         Try
             GetNetDays = ""
             sql = String.Format(DbRes.GetString("Q1145"), pCode, GlobalCompany.oCompany.CompanyDB)
-            reader = GetScalar(sql, Nothing)
-            If Not reader Is Nothing Then
-                GetNetDays = reader
+            result = GetScalar(sql, Nothing)
+            If Not result Is Nothing Then
+                GetNetDays = result
             Else
                 GetNetDays = ""
             End If
@@ -366,13 +366,13 @@ Exit_Function:
 
     Public Function GetUCCqdfFile(ByVal pCode As String) As String
         Dim sql As String
-        Dim reader As Object
+        Dim result As Object
 
         Try
             sql = String.Format(DbRes.GetString("Q755"), Replace(pCode, "'", "''"), GlobalCompany.oCompany.CompanyDB)
-            reader = GetScalar(sql, Nothing)
-            If Not reader Is Nothing Then
-                GetUCCqdfFile = reader
+            result = GetScalar(sql, Nothing)
+            If Not result Is Nothing Then
+                GetUCCqdfFile = result
             Else
                 GetUCCqdfFile = ""
             End If
@@ -389,13 +389,13 @@ Exit_Function:
     ''' </summary>
     Public Function GetCommissionSalesEmployee(ByVal pSalesPersonCode As Integer) As Double
         Dim sql As String
-        Dim reader As Object
+        Dim result As Object
 
         Try
             sql = String.Format(DbRes.GetString("getdata03"), pSalesPersonCode, GlobalCompany.oCompany.CompanyDB)
-            reader = GetScalar(sql, Nothing)
-            If Not reader Is Nothing Then
-                GetCommissionSalesEmployee = reader
+            result = GetScalar(sql, Nothing)
+            If Not result Is Nothing Then
+                GetCommissionSalesEmployee = result
             Else
                 GetCommissionSalesEmployee = 0
             End If
@@ -450,14 +450,14 @@ Exit_Function:
 
     Public Function GetWhseTax(ByVal pWhse As String) As String
         Dim sql As String
-        Dim reader As Object
+        Dim result As Object
 
         Try
             GetWhseTax = ""
             sql = String.Format(DbRes.GetString("Q1148"), Replace(pWhse, "'", "''"), GlobalCompany.oCompany.CompanyDB)
-            reader = GetScalar(sql, Nothing)
-            If Not reader Is Nothing Then
-                GetWhseTax = reader
+            result = GetScalar(sql, Nothing)
+            If Not result Is Nothing Then
+                GetWhseTax = result
             Else
                 GetWhseTax = ""
             End If
@@ -688,14 +688,14 @@ Exit_Function:
 
     Public Function GetItemPrice(ByVal p_ItemCode As String, ByVal p_PriceListIndex As String) As Double
         Dim sql As String
-        Dim reader As Object
+        Dim result As Object
 
         Try
             ' The price list index is passed as text and escaped like the item code.
             sql = String.Format(DbRes.GetString("Q668"), Replace(p_ItemCode, "'", "''"), Replace(p_PriceListIndex, "'", "''"), GlobalCompany.oCompany.CompanyDB)
-            reader = GetScalar(sql, Nothing)
-            If Not reader Is Nothing Then
-                GetItemPrice = reader
+            result = GetScalar(sql, Nothing)
+            If Not result Is Nothing Then
+                GetItemPrice = result
             Else
                 GetItemPrice = 0
             End If
@@ -706,7 +706,7 @@ Exit_Function:
 
     Public Function GetItemPriceBP(ByVal pItemCode As String, ByVal pBPCode As String) As Double
         Dim sql As String
-        Dim reader As Object
+        Dim result As Object
 
         Try
             ' Nothing compares equal to "" in Visual Basic, so an empty or missing partner code
@@ -717,9 +717,9 @@ Exit_Function:
             End If
 
             sql = String.Format(DbRes.GetString("Q1150"), Replace(pItemCode, "'", "''"), Replace(pBPCode, "'", "''"), GlobalCompany.oCompany.CompanyDB)
-            reader = GetScalar(sql, Nothing)
-            If Not reader Is Nothing Then
-                GetItemPriceBP = reader
+            result = GetScalar(sql, Nothing)
+            If Not result Is Nothing Then
+                GetItemPriceBP = result
             Else
                 ' The string "0.00" is converted to the Double 0 on return.
                 GetItemPriceBP = "0.00"
@@ -736,18 +736,18 @@ Exit_Function:
     ''' </summary>
     Public Function GetSetupField(ByVal pField As String) As String
         Dim sql As String
-        Dim reader As Object
+        Dim result As Object
 
         Try
             sql = String.Format(DbRes.GetString("Q411"), Replace(pField, "'", "''"), GlobalCompany.oCompany.CompanyDB)
-            reader = GetScalar(sql, Nothing)
-            If reader Is Nothing Then
+            result = GetScalar(sql, Nothing)
+            If result Is Nothing Then
                 GetSetupField = ""
                 Exit Function
             End If
 
-            If Not IsDBNull(reader) Then
-                GetSetupField = reader
+            If Not IsDBNull(result) Then
+                GetSetupField = result
             Else
                 GetSetupField = ""
             End If
