@@ -484,8 +484,6 @@ Exit_Function:
 
             reader.Close()
 
-            GetModelAFSeg = GetModelAFSeg
-
         Catch ex As Exception
             Util_GenErrorLog("GetModelAFSeg", ex, Nothing, Nothing, True)
             If Not reader Is Nothing Then reader.Close()
@@ -509,8 +507,6 @@ Exit_Function:
 
             reader.Close()
 
-            GetModelIntCode = GetModelIntCode
-
         Catch ex As Exception
             Util_GenErrorLog("GetModelAFSeg", ex, Nothing, Nothing, True)
         End Try
@@ -532,8 +528,6 @@ Exit_Function:
             End If
 
             reader.Close()
-
-            GetModelAFSegCode = GetModelAFSegCode
 
         Catch ex As Exception
             Util_GenErrorLog("GetModelAFSeg", ex, Nothing, Nothing, True)
@@ -566,8 +560,6 @@ Exit_Function:
             End If
 
             reader.Close()
-
-            GetModelProdGroup = GetModelProdGroup
 
         Catch ex As Exception
             Util_GenErrorLog("GetModelProdGroup", ex, Nothing, Nothing, True)
@@ -612,8 +604,6 @@ Exit_Function:
             End If
 
             reader.Close()
-
-            GetModelScales = GetModelScales
 
         Catch ex As Exception
             Util_GenErrorLog("GetModelProdGroup", ex, Nothing, Nothing, True)
