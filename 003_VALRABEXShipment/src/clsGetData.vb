@@ -538,7 +538,7 @@ Exit_Function:
     Public Function GetModelProdGroup(ByVal strModel As String) As String
         Dim sql As String
         Dim reader As Object
-        Dim strQuery As String
+        Dim strProdGroup As String
 
         GetModelProdGroup = ""
         Try
@@ -550,12 +550,12 @@ Exit_Function:
                     ' A non-blank NFR code is appended after the product group, so "PG1" and "N12"
                     ' give "PG1 - N12". A blank code gives the product group alone.
                     If Trim(reader.Item("U_NFRCode")) <> "" Then
-                        strQuery = Trim(reader.Item("ProdGrp")) & " - " & Trim(reader.Item("U_NFRCode"))
+                        strProdGroup = Trim(reader.Item("ProdGrp")) & " - " & Trim(reader.Item("U_NFRCode"))
                     Else
-                        strQuery = Trim(reader.Item("ProdGrp"))
+                        strProdGroup = Trim(reader.Item("ProdGrp"))
                     End If
 
-                    GetModelProdGroup = strQuery
+                    GetModelProdGroup = strProdGroup
                 End While
             End If
 
