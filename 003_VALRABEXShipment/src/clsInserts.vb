@@ -130,16 +130,16 @@ Public Class clsInserts
         Dim contCodes3 As Integer
         Dim sQuery As String = ""
         Dim TotalRows3 As Integer
-        Dim oH2 As SAPbobsCOM.Recordset = Nothing
-        Dim oH3 As SAPbobsCOM.Recordset = Nothing
+        Dim oRs As SAPbobsCOM.Recordset = Nothing
+        Dim oRsRow As SAPbobsCOM.Recordset = Nothing
         Dim row As Integer
         Dim udoRecordLines2(,) As clsManageUDOdata.stRecordLine = Nothing
 
         Try
             sQuery = String.Format(DbRes.GetString("Q60"), GlobalCompany.oCompany.CompanyDB)
-            oH2 = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
-            oH2.DoQuery(sQuery)
-            TotalRows3 = oH2.RecordCount
+            oRs = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
+            oRs.DoQuery(sQuery)
+            TotalRows3 = oRs.RecordCount
 
             ' The array is sized from RecordCount, one row per query row with three cells
             ' each. With 4 rows this is ReDim (3, 2), a 4 by 3 array. With no rows the upper
@@ -147,22 +147,22 @@ Public Class clsInserts
             ' passed to AddUDORecordMasterDataLines.
             ReDim udoRecordLines2(TotalRows3 - 1, 2)
 
-            If Not oH2.EoF Then
-                oH2.MoveFirst()
-                While Not oH2.EoF
+            If Not oRs.EoF Then
+                oRs.MoveFirst()
+                While Not oRs.EoF
                     ' contCodes3 starts at 0, the Integer default, and only advances after
                     ' MoveNext. It therefore stays within the RecordCount rows the array was
                     ' sized for.
                     udoRecordLines2(contCodes3, 0).FiedName = "U_DBField"
                     ' The alias gets the "U_" prefix used by user field columns. For example,
                     ' AliasID "Brand" is stored as "U_Brand".
-                    udoRecordLines2(contCodes3, 0).FieldValue = CStr("U_" + oH2.Fields.Item("AliasID").Value)
+                    udoRecordLines2(contCodes3, 0).FieldValue = CStr("U_" + oRs.Fields.Item("AliasID").Value)
                     udoRecordLines2(contCodes3, 1).FiedName = "U_Desc"
-                    udoRecordLines2(contCodes3, 1).FieldValue = CStr(oH2.Fields.Item("Descr").Value)
+                    udoRecordLines2(contCodes3, 1).FieldValue = CStr(oRs.Fields.Item("Descr").Value)
                     udoRecordLines2(contCodes3, 2).FiedName = "U_Updtable"
                     ' Every line added here starts as not updatable.
                     udoRecordLines2(contCodes3, 2).FieldValue = "N"
-                    oH2.MoveNext()
+                    oRs.MoveNext()
                     contCodes3 = contCodes3 + 1
                 End While
             End If
@@ -174,28 +174,28 @@ Public Class clsInserts
             'Delete OColumns -------------------------------------------------------------------------------------------------
             sQuery = String.Format(DbRes.GetString("Q61"), GlobalCompany.oCompany.CompanyDB)
             ' The first recordset is reused for Q61. Its rows must carry a LineId column.
-            oH2.DoQuery(sQuery)
-            If oH2.RecordCount > 0 Then
-                oH2.MoveFirst()
+            oRs.DoQuery(sQuery)
+            If oRs.RecordCount > 0 Then
+                oRs.MoveFirst()
                 ' The second recordset is created only when there is something to delete.
                 ' Finally releases it whether or not it was created.
-                oH3 = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
-                While Not oH2.EoF
+                oRsRow = GlobalCompany.oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
+                While Not oRs.EoF
                     ' Q62 takes LineId as {0} and the company database as {1}. That is the
                     ' reverse of the other queries here, where the database is {0}.
-                    sQuery = String.Format(DbRes.GetString("Q62"), oH2.Fields.Item("LineId").Value, GlobalCompany.oCompany.CompanyDB)
-                    oH3.DoQuery(sQuery)
+                    sQuery = String.Format(DbRes.GetString("Q62"), oRs.Fields.Item("LineId").Value, GlobalCompany.oCompany.CompanyDB)
+                    oRsRow.DoQuery(sQuery)
                     ' A LineId with no matching row in Q62 is skipped without deleting
                     ' anything.
-                    If oH3.RecordCount > 0 Then
+                    If oRsRow.RecordCount > 0 Then
                         ' The row position is looked up again for each LineId just before its
                         ' delete. A list of positions built in advance would go stale after
                         ' the first delete, because removing a line can shift the positions of
                         ' the lines after it.
-                        row = CInt(oH3.Fields.Item("row").Value)
+                        row = CInt(oRsRow.Fields.Item("row").Value)
                         oMD.DeleteUDORecordLines("VALRABEX_APRTEX_SETUP", "1", "VALRABEX_APRTEX_SETUP3", row)
                     End If
-                    oH2.MoveNext()
+                    oRs.MoveNext()
                 End While
             End If
 
@@ -204,8 +204,8 @@ Public Class clsInserts
         Finally
             udoRecordLines2 = Nothing
             oMD = Nothing
-            Util_ReleaseObject(oH2)
-            Util_ReleaseObject(oH3)
+            Util_ReleaseObject(oRs)
+            Util_ReleaseObject(oRsRow)
         End Try
     End Sub
 
