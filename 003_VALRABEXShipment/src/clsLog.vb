@@ -42,7 +42,7 @@ Public Class clsLog
     Private Sub Translate()
 
         Dim oform As SAPbouiCOM.Form = Nothing
-        Dim oCells As SAPbouiCOM.Matrix
+        Dim oMatrix As SAPbouiCOM.Matrix
 
         Try
 
@@ -51,8 +51,8 @@ Public Class clsLog
 
             oform.Title = Ftrans("Shipmentlog")
 
-            oCells = CType(oform.Items.Item("matlog").Specific, SAPbouiCOM.Matrix)
-            With oCells.Columns
+            oMatrix = CType(oform.Items.Item("matlog").Specific, SAPbouiCOM.Matrix)
+            With oMatrix.Columns
                 .Item("icon").TitleObject.Caption = Ftrans("icon")
                 .Item("type").TitleObject.Caption = Ftrans("type")
                 .Item("date").TitleObject.Caption = Ftrans("date")
@@ -70,7 +70,7 @@ Public Class clsLog
             Util_GenErrorLog("Translate", ex)
         Finally
             oform.Freeze(False)
-            oCells = Nothing
+            oMatrix = Nothing
             oform = Nothing
         End Try
     End Sub
