@@ -215,14 +215,14 @@ Public Class clsDbMaintenance
     Private Sub ActiveXRegistration()
 
         Dim rs As New RegistrationServices
-        Dim file As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
+        Dim folder As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
 
         ' The pointer size is 4 bytes in a 32-bit process and 8 in a 64-bit one. The batch file is
         ' chosen to match the process bitness.
         If IntPtr.Size = 4 Then
-            System.Diagnostics.Process.Start(file & "\RegisterControls.bat")
+            System.Diagnostics.Process.Start(folder & "\RegisterControls.bat")
         ElseIf IntPtr.Size = 8 Then
-            System.Diagnostics.Process.Start(file & "\RegisterControls64.bat")
+            System.Diagnostics.Process.Start(folder & "\RegisterControls64.bat")
         End If
 
     End Sub
