@@ -111,7 +111,7 @@ Public Class clsCryRepPrinting
 
             ' Server types 4, 6, 7, 8 and 10 take the SQL Server branch. Every other type goes to
             ' the last call with True.
-            If GlobalCompany.oCompany.DbServerType = 4 Or GlobalCompany.oCompany.DbServerType = 6 Or GlobalCompany.oCompany.DbServerType = 7 Or GlobalCompany.oCompany.DbServerType = 8 Or GlobalCompany.oCompany.DbServerType = 10 Then 'SQL Server
+            If GlobalCompany.oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2005 Or GlobalCompany.oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2008 Or GlobalCompany.oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2012 Or GlobalCompany.oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2014 Or GlobalCompany.oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2016 Then 'SQL Server
                 If oSQL.GetIsTrustConnection = "Y" Then
                     ' A trusted connection passes the company server and database but no user or
                     ' password.
@@ -197,7 +197,7 @@ Public Class clsCryRepPrinting
 
             If sqlUSER = "" Then sqlUSER = GlobalCompany.oCompany.DbUserName
 
-            If GlobalCompany.oCompany.DbServerType = 4 Or GlobalCompany.oCompany.DbServerType = 6 Or GlobalCompany.oCompany.DbServerType = 7 Or GlobalCompany.oCompany.DbServerType = 8 Or GlobalCompany.oCompany.DbServerType = 10 Then 'SQL Server
+            If GlobalCompany.oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2005 Or GlobalCompany.oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2008 Or GlobalCompany.oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2012 Or GlobalCompany.oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2014 Or GlobalCompany.oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2016 Then 'SQL Server
                 If oSQL.GetIsTrustConnection = "Y" Then
                     oCR.CR_LoadReport(params, CrRepPath, GlobalCompany.oCompany.Server, GlobalCompany.oCompany.CompanyDB)
                 Else
@@ -270,7 +270,7 @@ Public Class clsCryRepPrinting
 
             If sqlUSER = "" Then sqlUSER = GlobalCompany.oCompany.DbUserName
 
-            If GlobalCompany.oCompany.DbServerType = 4 Or GlobalCompany.oCompany.DbServerType = 6 Or GlobalCompany.oCompany.DbServerType = 7 Or GlobalCompany.oCompany.DbServerType = 8 Or GlobalCompany.oCompany.DbServerType = 10 Then 'SQL Server
+            If GlobalCompany.oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2005 Or GlobalCompany.oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2008 Or GlobalCompany.oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2012 Or GlobalCompany.oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2014 Or GlobalCompany.oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2016 Then 'SQL Server
                 If oSQL.GetIsTrustConnection = "Y" Then
                     oCR.CR_LoadReport(params, CrRepPath, GlobalCompany.oCompany.Server, GlobalCompany.oCompany.CompanyDB)
                 Else
