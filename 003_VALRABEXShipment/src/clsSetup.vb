@@ -1309,8 +1309,6 @@ Public Class clsSetup
                         Dim objUserSplitCusSep As SAPbouiCOM.CheckBox
                         Dim lbl As SAPbouiCOM.StaticText
                         Dim ob As SAPbouiCOM.EditText
-                        Dim strb As String
-                        Dim oval As Boolean
                         objUserSER = objForm.Items.Item("chkuser").Specific
                         objUserSplitCusSep = objForm.Items.Item("chkusercs").Specific
                         ob = objForm.Items.Item("txbserd").Specific
@@ -1324,12 +1322,7 @@ Public Class clsSetup
                             objUserSplitCusSep.Checked = False
                             objForm.DataSources.DBDataSources.Item("@VALRABEX_APRTEX_SETUP").SetValue("U_SERDate", 0, "")
                         Else
-                            strb = objForm.ActiveItem
-                            strb = objForm.ActiveItem
-                            oval = ob.Active
-                            oval = ob.Active
                             ob.Active = False
-                            oval = ob.Active
                             ob.Item.Visible = False
                             lbl.Item.Visible = False
                             objForm.DataSources.DBDataSources.Item("@VALRABEX_APRTEX_SETUP").SetValue("U_SERDate", 0, "")
