@@ -1374,15 +1374,13 @@ Public Class clsSetup
     ''' value.
     ''' </summary>
     Public Function convertDate(ByVal strDate As String) As Date
-        Dim d As Date
         Try
             Dim strD As String = strDate.Substring(6, 2)
             Dim strM As String = strDate.Substring(4, 2)
             Dim strY As String = strDate.Substring(0, 4)
             ' The string parts are turned into integers when passed to the Date constructor, so
             ' leading zeros in month and day do not matter.
-            d = New Date(strY, strM, strD, 0, 0, 0)
-            convertDate = d
+            convertDate = New Date(strY, strM, strD, 0, 0, 0)
         Catch ex As Exception
             Util_GenErrorLog("convertDate_Setup", ex)
 
