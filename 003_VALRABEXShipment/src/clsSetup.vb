@@ -1309,8 +1309,6 @@ Public Class clsSetup
                         Dim objUserSplitCusSep As SAPbouiCOM.CheckBox
                         Dim lbl As SAPbouiCOM.StaticText
                         Dim ob As SAPbouiCOM.EditText
-                        Dim strb As String
-                        Dim oval As Boolean
                         objUserSER = objForm.Items.Item("chkuser").Specific
                         objUserSplitCusSep = objForm.Items.Item("chkusercs").Specific
                         ob = objForm.Items.Item("txbserd").Specific
@@ -1324,12 +1322,7 @@ Public Class clsSetup
                             objUserSplitCusSep.Checked = False
                             objForm.DataSources.DBDataSources.Item("@VALRABEX_APRTEX_SETUP").SetValue("U_SERDate", 0, "")
                         Else
-                            strb = objForm.ActiveItem
-                            strb = objForm.ActiveItem
-                            oval = ob.Active
-                            oval = ob.Active
                             ob.Active = False
-                            oval = ob.Active
                             ob.Item.Visible = False
                             lbl.Item.Visible = False
                             objForm.DataSources.DBDataSources.Item("@VALRABEX_APRTEX_SETUP").SetValue("U_SERDate", 0, "")
@@ -1381,15 +1374,13 @@ Public Class clsSetup
     ''' value.
     ''' </summary>
     Public Function convertDate(ByVal strDate As String) As Date
-        Dim d As Date
         Try
             Dim strD As String = strDate.Substring(6, 2)
             Dim strM As String = strDate.Substring(4, 2)
             Dim strY As String = strDate.Substring(0, 4)
             ' The string parts are turned into integers when passed to the Date constructor, so
             ' leading zeros in month and day do not matter.
-            d = New Date(strY, strM, strD, 0, 0, 0)
-            convertDate = d
+            convertDate = New Date(strY, strM, strD, 0, 0, 0)
         Catch ex As Exception
             Util_GenErrorLog("convertDate_Setup", ex)
 
