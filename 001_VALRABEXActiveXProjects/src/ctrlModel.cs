@@ -22,7 +22,7 @@ namespace VALRABEX.ActiveXProjects
         /// Holds the image count taken when Load runs; images added to imgList later are not
         /// reached by paging.
         /// </summary>
-        int imgIndex;
+        int imgCount;
         /// <summary>
         /// Zero-based position in imgList of the image shown in pcbImg.
         /// </summary>
@@ -220,7 +220,7 @@ namespace VALRABEX.ActiveXProjects
             // With no images nothing is shown and both buttons stay enabled. With exactly one
             // image, both are disabled.
             actualImg = 0;
-            imgIndex = imgList.Images.Count;
+            imgCount = imgList.Images.Count;
             if (imgList.Images.Count > 0)
             {
                 if (imgList.Images.Count == 1)
@@ -239,7 +239,7 @@ namespace VALRABEX.ActiveXProjects
         {
             // Does not wrap. With 3 images, clicks move from 0 to 1 to 2, and one more click
             // disables Next and enables Previous.
-            if (actualImg < imgIndex - 1)
+            if (actualImg < imgCount - 1)
             {
                 actualImg++;
                 pcbImg.Image = imgList.Images[actualImg];
