@@ -102,7 +102,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
             // reference, so no group is removed here.
             subgroups = subgroups.Distinct();
 
-            bool l_pCriticalPathOverview = false;
+            bool l_headerFilled = false;
             List<entCriticalPathOverview> l_listCriticalPathOverview = new List<entCriticalPathOverview>();
             List<entPhase> l_listPhase = null;
             utiLanguage l_language = new utiLanguage();
@@ -111,7 +111,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
             {
                 if (!string.IsNullOrEmpty(key.Key))
                 {
-                    l_pCriticalPathOverview = false;
+                    l_headerFilled = false;
                     l_criticalPathOverview = new entCriticalPathOverview();
                     l_listPhase = new List<entPhase>();
                     // Rows under the "NoProject" code are not merged. Each row becomes its own
@@ -190,7 +190,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
                             // The project header and its single order are taken from the first row
                             // of the group only. Header and order values on later rows are
                             // ignored, but every row still adds a phase.
-                            if (!l_pCriticalPathOverview)
+                            if (!l_headerFilled)
                             {
                                 l_criticalPathOverview.pId = Convert.ToInt32(row["id"].ToString());
                                 l_criticalPathOverview.pModel = row["model"].ToString();
@@ -238,7 +238,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
                                 }
 
                                 l_criticalPathOverview.pSalesOrder = l_entSalesOrder;
-                                l_pCriticalPathOverview = true;
+                                l_headerFilled = true;
                             }
                             l_entPhase = new entPhase();
                             // The phase id reuses the row id, the same column that gives the
