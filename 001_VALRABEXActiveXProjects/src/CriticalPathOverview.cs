@@ -210,15 +210,15 @@ namespace VALRABEX.ActiveXProjects
         /// </summary>
         private String DataSalesOrder(string pCadena)
         {
-            String pSalesOrderNum = string.Empty;
+            String salesOrderNum = string.Empty;
 
            if (pCadena.Contains("MODEL") == false && pCadena.Contains("System.Byte[]") == false)
            {
                 entSalesOrder objSalesOrder = new entSalesOrder();
-                pSalesOrderNum = objSalesOrder.SalesOrderNum(pCadena);
+                salesOrderNum = objSalesOrder.SalesOrderNum(pCadena);
             }
 
-            return pSalesOrderNum;
+            return salesOrderNum;
         }
 
         private void languageCtrol(int idLanguage)
