@@ -79,7 +79,7 @@ namespace VALRABEX.ActiveXProjects
         [System.ComponentModel.DataObjectMethod(System.ComponentModel.DataObjectMethodType.Select, false)]
         public void LoadData()
         {
-            int total = 0;
+            int modelIndex = 0;
             int i = 0;
             int j = 0;
             int colSize;
@@ -106,7 +106,7 @@ namespace VALRABEX.ActiveXProjects
                 string path = "";
                 // Each row of the Models table becomes one card, in table order. A null dataset or
                 // a missing table throws here and ends in the message box below.
-                for (total = 0; !(total > (a_ds_models.Tables["Models"].Rows.Count - 1)); total++)
+                for (modelIndex = 0; !(modelIndex > (a_ds_models.Tables["Models"].Rows.Count - 1)); modelIndex++)
                 {
 
                     if (j > colSize)
@@ -120,7 +120,7 @@ namespace VALRABEX.ActiveXProjects
                     PictureBox imgImage = new PictureBox();
                     tblp_styleslist.ColumnStyles.Add(new ColumnStyle(SizeType.Absolute, 180F));
 
-                    path = Convert.ToString(a_ds_models.Tables["Models"].Rows[total]["image_path"]);
+                    path = Convert.ToString(a_ds_models.Tables["Models"].Rows[modelIndex]["image_path"]);
                     if (path != null)
                     {
                         try
@@ -135,7 +135,7 @@ namespace VALRABEX.ActiveXProjects
                             }
                             // The click handler reads the model code back from this Tag, so every
                             // branch has to set it.
-                            imgImage.Image.Tag = a_ds_models.Tables["Models"].Rows[total]["model"];
+                            imgImage.Image.Tag = a_ds_models.Tables["Models"].Rows[modelIndex]["model"];
                             fs.Close();
                         }
                         catch
@@ -143,7 +143,7 @@ namespace VALRABEX.ActiveXProjects
                             path = Path.Combine(a_app_path, "no_image_available.jpg");
                             imgImage.ImageLocation = path;
                             imgImage.Load();
-                            imgImage.Image.Tag = a_ds_models.Tables["Models"].Rows[total]["model"];
+                            imgImage.Image.Tag = a_ds_models.Tables["Models"].Rows[modelIndex]["model"];
                         }
                     }
                     else
@@ -151,7 +151,7 @@ namespace VALRABEX.ActiveXProjects
                         path = Path.Combine(a_app_path, "no_image_available.jpg");
                         imgImage.ImageLocation = path;
                         imgImage.Load();
-                        imgImage.Image.Tag = a_ds_models.Tables["Models"].Rows[total]["model"];
+                        imgImage.Image.Tag = a_ds_models.Tables["Models"].Rows[modelIndex]["model"];
                     }
                     imgImage.SizeMode = PictureBoxSizeMode.StretchImage;
                     imgImage.Height = 110;
@@ -161,7 +161,7 @@ namespace VALRABEX.ActiveXProjects
                     imgImage.Click += new EventHandler(imgImage_Click);
 
                     Label lblmodel = new Label();
-                    lblmodel.Text = Convert.ToString(a_ds_models.Tables["Models"].Rows[total]["model"]) + " - " + Convert.ToString(a_ds_models.Tables["Models"].Rows[total]["model_desc"]);
+                    lblmodel.Text = Convert.ToString(a_ds_models.Tables["Models"].Rows[modelIndex]["model"]) + " - " + Convert.ToString(a_ds_models.Tables["Models"].Rows[modelIndex]["model_desc"]);
                     lblmodel.Width = 180;
                     lblmodel.ForeColor = System.Drawing.Color.DimGray;
                     lblmodel.Font = new System.Drawing.Font("Arial", 8F, FontStyle.Bold);
