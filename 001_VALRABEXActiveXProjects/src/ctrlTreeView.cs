@@ -326,50 +326,50 @@ namespace VALRABEX.ActiveXProjects
   
             // Convert.ToInt32 turns a null Tag into 0, which matches no case.
             if (Convert.ToInt32(prmNode.Tag) == (int)GlobalEnum.TreeSetupPropertiesRaw.RawType)
-                modelFilter = string.Format(ResourceDB.GetQuery("WhereQTRawType"), prmNode.Name.ToString());
+                modelFilter = string.Format(ResourceDB.GetQuery("WhereQTRawType"), prmNode.Name);
             else switch (Convert.ToInt32(prmNode.Tag))
                 {
                     case (int)GlobalEnum.TreeSetupProperties.year:
-                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTYear"), prmNode.Name.ToString());
+                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTYear"), prmNode.Name);
                         break;
                     case (int)GlobalEnum.TreeSetupProperties.season:
-                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTSeason"), prmNode.Name.ToString());
+                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTSeason"), prmNode.Name);
                         break;
                     case (int)GlobalEnum.TreeSetupProperties.collection:
-                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTCol"), prmNode.Name.ToString());
+                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTCol"), prmNode.Name);
                         break;
                     case (int)GlobalEnum.TreeSetupProperties.SubCollection:
-                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTSubCol"), prmNode.Name.ToString());
+                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTSubCol"), prmNode.Name);
                         break;
                     case (int)GlobalEnum.TreeSetupProperties.brand:
-                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTBrand"), prmNode.Name.ToString());
+                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTBrand"), prmNode.Name);
                         break;
                     case (int)GlobalEnum.TreeSetupProperties.division:
-                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTDiv"), prmNode.Name.ToString());
+                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTDiv"), prmNode.Name);
                         break;
                     case (int)GlobalEnum.TreeSetupProperties.customer:
-                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTCustomer"), prmNode.Name.ToString());
+                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTCustomer"), prmNode.Name);
                         break;
                     case (int)GlobalEnum.TreeSetupProperties.vendor:
-                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTVendor"), prmNode.Name.ToString());
+                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTVendor"), prmNode.Name);
                         break;
                     case (int)GlobalEnum.TreeSetupProperties.designer:
-                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTDesigner"), prmNode.Name.ToString());
+                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTDesigner"), prmNode.Name);
                         break;
                     case (int)GlobalEnum.TreeSetupProperties.Drop:
-                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTDrop"), prmNode.Name.ToString());
+                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTDrop"), prmNode.Name);
                         break;
                     case (int)GlobalEnum.TreeSetupProperties.owner:
-                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTOwner"), prmNode.Name.ToString());
+                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTOwner"), prmNode.Name);
                         break;
                     case (int)GlobalEnum.TreeSetupProperties.productline:
-                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTProdLine"), prmNode.Name.ToString());
+                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTProdLine"), prmNode.Name);
                         break;
                     case (int)GlobalEnum.TreeSetupProperties.stylegroup:
-                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTModGroup"), prmNode.Name.ToString());
+                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTModGroup"), prmNode.Name);
                         break;
                     case (int)GlobalEnum.TreeSetupProperties.stylestatus:
-                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTModStatus"), prmNode.Name.ToString());
+                        modelFilter = string.Format(ResourceDB.GetQuery("WhereQTModStatus"), prmNode.Name);
                         break;
                 }
 

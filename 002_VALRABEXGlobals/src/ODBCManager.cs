@@ -112,7 +112,7 @@ namespace VALRABEX.Globals
                 // The inner exception, when present, is reported in full, stack trace included,
                 // rather than only its message.
                 if (ex.InnerException != null) returnvalue = "DSN creation failed- " + ex.InnerException.ToString();
-                else returnvalue = "DSN creation failed- " + ex.Message.ToString();
+                else returnvalue = "DSN creation failed- " + ex.Message;
                 return returnvalue;
             }
         }

@@ -269,12 +269,12 @@ namespace VALRABEX.ActiveXProjects.Design
                     // The caption drops the "F_" prefix for display, so "F_10" with description
                     // "Cut" shows as "10 - Cut". FieldName and Name keep the full trimmed code,
                     // since that is the element name written by designXMLcpo.
-                    phase = oCPO.pListEntPhase[i].pPhase.ToString().Trim().Replace("F_", "");
+                    phase = oCPO.pListEntPhase[i].pPhase.Trim().Replace("F_", "");
                     colPhase.Caption = phase + " - " + oCPO.pListEntPhase[i].pPhaseDesc.ToString().Trim();
                     // Must equal the trimmed pPhase used as the element and schema name in
                     // designXMLcpo, or the column stays empty.
-                    colPhase.FieldName = oCPO.pListEntPhase[i].pPhase.ToString().Trim();
-                    colPhase.Name = oCPO.pListEntPhase[i].pPhase.ToString().Trim();
+                    colPhase.FieldName = oCPO.pListEntPhase[i].pPhase.Trim();
+                    colPhase.Name = oCPO.pListEntPhase[i].pPhase.Trim();
                     colPhase.Width = 260;
                     colPhase.ColumnEdit = repositoryItemMemoEdit1;
                     // Phase columns follow the fixed columns in list order, so the phase order in
@@ -619,7 +619,7 @@ namespace VALRABEX.ActiveXProjects.Design
                 XmlElement schemaElementPhase = doc.CreateElement("xs", "element", "http://www.w3.org/2001/XMLSchema");
                 // One optional string column per phase, named by the same trimmed code used for
                 // the data element.
-                schemaElementPhase.SetAttribute("name", oCPO.pListEntPhase[i].pPhase.ToString().Trim());
+                schemaElementPhase.SetAttribute("name", oCPO.pListEntPhase[i].pPhase.Trim());
                 schemaElementPhase.SetAttribute("type", "xs:string");
                 schemaElementPhase.SetAttribute("minOccurs", "0");
                 schemaElementSequence.AppendChild(schemaElementPhase);

@@ -326,25 +326,25 @@ namespace VALRABEX.ActiveXProjects.Entities
             // whole trimmed line is kept. A blank or whitespace-only line gives an empty cell. A
             // translated label that contains a colon of its own would shift the cut, and part of
             // the label would end up in the value.
-            arrObj[0] = string.IsNullOrEmpty(arr[0].ToString().Trim()) ? "" : arr[0].Substring(arr[0].IndexOf(":") + 1).Trim();
-            arrObj[1] = string.IsNullOrEmpty(arr[1].ToString().Trim()) ? "" : arr[1].Substring(arr[1].IndexOf(":") + 1).Trim();
-            arrObj[2] = string.IsNullOrEmpty(arr[2].ToString().Trim()) ? "" : arr[2].Substring(arr[2].IndexOf(":") + 1).Trim();
-            arrObj[3] = string.IsNullOrEmpty(arr[3].ToString().Trim()) ? "" : arr[3].Substring(arr[3].IndexOf(":") + 1).Trim();
-            arrObj[4] = string.IsNullOrEmpty(arr[4].ToString().Trim()) ? "" : arr[4].Substring(arr[4].IndexOf(":") + 1).Trim();
-            arrObj[5] = string.IsNullOrEmpty(arr[5].ToString().Trim()) ? "" : arr[5].Substring(arr[5].IndexOf(":") + 1).Trim();
-            arrObj[6] = string.IsNullOrEmpty(arr[6].ToString().Trim()) ? "" : arr[6].Substring(arr[6].IndexOf(":") + 1).Trim();
-            arrObj[7] = string.IsNullOrEmpty(arr[7].ToString().Trim()) ? "" : arr[7].Substring(arr[7].IndexOf(":") + 1).Trim();
-            arrObj[8] = string.IsNullOrEmpty(arr[8].ToString().Trim()) ? "" : arr[8].Substring(arr[8].IndexOf(":") + 1).Trim();
-            arrObj[9] = string.IsNullOrEmpty(arr[9].ToString().Trim()) ? "" : arr[9].Substring(arr[9].IndexOf(":") + 1).Trim();
-            arrObj[10] = string.IsNullOrEmpty(arr[10].ToString().Trim()) ? "" : arr[10].Substring(arr[10].IndexOf(":") + 1).Trim();
-            arrObj[11] = string.IsNullOrEmpty(arr[11].ToString().Trim()) ? "" : arr[11].Substring(arr[11].IndexOf(":") + 1).Trim();
-            arrObj[12] = string.IsNullOrEmpty(arr[12].ToString().Trim()) ? "" : arr[12].Substring(arr[12].IndexOf(":") + 1).Trim();
-            arrObj[13] = string.IsNullOrEmpty(arr[13].ToString().Trim()) ? "" : arr[13].Substring(arr[13].IndexOf(":") + 1).Trim();
+            arrObj[0] = string.IsNullOrEmpty(arr[0].Trim()) ? "" : arr[0].Substring(arr[0].IndexOf(":") + 1).Trim();
+            arrObj[1] = string.IsNullOrEmpty(arr[1].Trim()) ? "" : arr[1].Substring(arr[1].IndexOf(":") + 1).Trim();
+            arrObj[2] = string.IsNullOrEmpty(arr[2].Trim()) ? "" : arr[2].Substring(arr[2].IndexOf(":") + 1).Trim();
+            arrObj[3] = string.IsNullOrEmpty(arr[3].Trim()) ? "" : arr[3].Substring(arr[3].IndexOf(":") + 1).Trim();
+            arrObj[4] = string.IsNullOrEmpty(arr[4].Trim()) ? "" : arr[4].Substring(arr[4].IndexOf(":") + 1).Trim();
+            arrObj[5] = string.IsNullOrEmpty(arr[5].Trim()) ? "" : arr[5].Substring(arr[5].IndexOf(":") + 1).Trim();
+            arrObj[6] = string.IsNullOrEmpty(arr[6].Trim()) ? "" : arr[6].Substring(arr[6].IndexOf(":") + 1).Trim();
+            arrObj[7] = string.IsNullOrEmpty(arr[7].Trim()) ? "" : arr[7].Substring(arr[7].IndexOf(":") + 1).Trim();
+            arrObj[8] = string.IsNullOrEmpty(arr[8].Trim()) ? "" : arr[8].Substring(arr[8].IndexOf(":") + 1).Trim();
+            arrObj[9] = string.IsNullOrEmpty(arr[9].Trim()) ? "" : arr[9].Substring(arr[9].IndexOf(":") + 1).Trim();
+            arrObj[10] = string.IsNullOrEmpty(arr[10].Trim()) ? "" : arr[10].Substring(arr[10].IndexOf(":") + 1).Trim();
+            arrObj[11] = string.IsNullOrEmpty(arr[11].Trim()) ? "" : arr[11].Substring(arr[11].IndexOf(":") + 1).Trim();
+            arrObj[12] = string.IsNullOrEmpty(arr[12].Trim()) ? "" : arr[12].Substring(arr[12].IndexOf(":") + 1).Trim();
+            arrObj[13] = string.IsNullOrEmpty(arr[13].Trim()) ? "" : arr[13].Substring(arr[13].IndexOf(":") + 1).Trim();
 
             // Cells 14 and 15 hold the second end time and closed date, the last two lines of
             // strPhase.
-            arrObj[14] = string.IsNullOrEmpty(arr[14].ToString().Trim()) ? "" : arr[14].Substring(arr[14].IndexOf(":") + 1).Trim();
-            arrObj[15] = string.IsNullOrEmpty(arr[15].ToString().Trim()) ? "" : arr[15].Substring(arr[15].IndexOf(":") + 1).Trim();
+            arrObj[14] = string.IsNullOrEmpty(arr[14].Trim()) ? "" : arr[14].Substring(arr[14].IndexOf(":") + 1).Trim();
+            arrObj[15] = string.IsNullOrEmpty(arr[15].Trim()) ? "" : arr[15].Substring(arr[15].IndexOf(":") + 1).Trim();
 
             return arrObj;
         }

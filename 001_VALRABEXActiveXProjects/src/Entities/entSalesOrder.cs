@@ -183,7 +183,7 @@ namespace VALRABEX.ActiveXProjects.Entities
             String[] arraySO = cadena.Split('\n');
             // A blank first line gives an empty result; non-blank text with no second line throws
             // IndexOutOfRangeException.
-            if (String.IsNullOrEmpty(arraySO[0].ToString().Trim()))
+            if (String.IsNullOrEmpty(arraySO[0].Trim()))
                 Sonum = String.Empty;
             else
                 Sonum = arraySO[0].Substring(arraySO[0].IndexOf(":") + 1).Trim() + ',' + arraySO[1].Substring(arraySO[1].IndexOf(":") + 1).Trim();

@@ -316,7 +316,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
                 // whole text. For example "A-1" and "2x" both pass, while "123-" fails.
                 string strRegex = "[A-Za-z_]";
 
-                if (System.Text.RegularExpressions.Regex.IsMatch(strName.ToString(), strRegex))
+                if (System.Text.RegularExpressions.Regex.IsMatch(strName, strRegex))
                 {
                     // A name containing a space is rejected even when the pattern matches.
                     if (strName.Contains(" "))
