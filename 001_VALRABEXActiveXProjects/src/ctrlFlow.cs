@@ -307,7 +307,7 @@ namespace VALRABEX.ActiveXProjects
                 // or more than one label has that name, an exception is thrown, which LoadModel
                 // catches and logs, and that stops the remaining cards. Codes outside 1 to 14 are
                 // ignored.
-                switch (Convert.ToInt32(property.PropertyCode))
+                switch (property.PropertyCode)
                 {
                     case (int)GlobalEnum.TreeSetupProperties.year:
                         pModelControl.Controls.Find(property.PropertyCode.ToString(), true).SingleOrDefault().Text =
