@@ -314,7 +314,6 @@ namespace VALRABEX.ActiveXProjects
 
         public DataSet LoadControlTest()
         {
-            DataSet result = new DataSet();
             utiDataAccess utilitie = new utiDataAccess();
             
             // One row per model and critical-path activity. Models without a path get proyCode
@@ -324,9 +323,7 @@ namespace VALRABEX.ActiveXProjects
                           "LEFT JOIN [@VALRABEX_SEASON] sea ON sea.Code = model.U_Season LEFT JOIN [@VALRABEX_CRPATH] crPath ON model.U_ModCode = crPath.U_Model LEFT JOIN [@VALRABEX_CRPATHACT] crPathAct ON crPath.Code = crPathAct.Code LEFT JOIN [OCLG] act ON crPathAct.U_ActSAP = act.ClgCode LEFT JOIN [OCRD] ocrd ON act.CardCode = ocrd.CardCode LEFT JOIN [OUSR] usr ON act.AttendUser = usr.userid LEFT JOIN [ORDR] ON [ORDR].DocNum= CAST(crPath.U_SalesO AS INT) LEFT JOIN [OPOR] ON [OPOR].DocNum= CAST(crPath.U_SalesO AS INT) ORDER BY 'proyCode',1";
 
 
-            result = utilitie.conexionSQLParaTest(sql);
-
-            return result;
+            return utilitie.conexionSQLParaTest(sql);
         }       
 
         #endregion

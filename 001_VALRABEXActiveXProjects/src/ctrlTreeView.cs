@@ -255,12 +255,10 @@ namespace VALRABEX.ActiveXProjects
         {
             myLevel++;
 
-            TreeNode myNode;
             TreeNode[] myChildJointNodeCol = GetNodeCollection(myLevel, pPropertiesList);
             foreach (TreeNode pChild in myChildJointNodeCol)
             {
-                myNode = pChild;
-                AddNodes(myNode, pPropertiesList);
+                AddNodes(pChild, pPropertiesList);
                 pfather.Nodes.Add(pChild);
             }
 

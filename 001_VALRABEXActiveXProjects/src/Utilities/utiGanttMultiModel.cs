@@ -247,8 +247,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
                 case "start":
                     if (a_dTimeDesde.Equals(DateTime.MinValue))
                     {
-                        dTimeResult = dTimeValue;
-                        return dTimeResult;
+                        return dTimeValue;
                     }
                     if (DateTime.Compare(a_dTimeDesde, dTimeValue) > 0) dTimeResult = dTimeValue;
                     if (DateTime.Compare(a_dTimeDesde, dTimeValue) == 0) dTimeResult = dTimeValue;
@@ -258,8 +257,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
                 case "end":
                     if (a_dTimeHasta.Equals(DateTime.MinValue))
                     {
-                        dTimeResult = dTimeValue;
-                        return dTimeResult;
+                        return dTimeValue;
                     }
                     if (DateTime.Compare(a_dTimeHasta, dTimeValue) > 0) dTimeResult = a_dTimeHasta;
                     if (DateTime.Compare(a_dTimeHasta, dTimeValue) == 0) dTimeResult = dTimeValue;

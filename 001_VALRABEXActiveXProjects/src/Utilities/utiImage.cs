@@ -189,8 +189,7 @@ namespace VALRABEX.ActiveXProjects.Utilities
             intNewHeight = Convert.ToInt32(dblScale * intHeight);
             Size ThumbnailSize = new Size(intNewWidth, intNewHeight);
             bit = new Bitmap(returnImage, ThumbnailSize);
-            returnImage = bit;
-            return returnImage;
+            return bit;
 
         }
 
