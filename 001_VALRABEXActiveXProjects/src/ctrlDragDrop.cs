@@ -182,14 +182,14 @@ namespace VALRABEX.ActiveXProjects
                 
             foreach (string file in fileNames)
             {
-                ctrlMoodBoard aux = new ctrlMoodBoard();
-                aux.pcb1.ImageLocation = file;
-                aux.SetPicture(file);
+                ctrlMoodBoard moodTile = new ctrlMoodBoard();
+                moodTile.pcb1.ImageLocation = file;
+                moodTile.SetPicture(file);
                 // The handler is hooked on both the picture and the tile, so grabbing either one
                 // starts the same drag.
-                aux.pcb1.MouseDown += new MouseEventHandler(pcb1_MouseDown);
-                aux.MouseDown += new MouseEventHandler(mood1_MouseDown);
-                controls.Add(aux);
+                moodTile.pcb1.MouseDown += new MouseEventHandler(pcb1_MouseDown);
+                moodTile.MouseDown += new MouseEventHandler(mood1_MouseDown);
+                controls.Add(moodTile);
                 
             }
             if (controls.Count > 0)
@@ -263,17 +263,17 @@ namespace VALRABEX.ActiveXProjects
         /// </summary>
         public void SetMoodImages(List<dtoMoodBoard> moodObjects)
         {
-            ctrlMoodBoard aux;            
+            ctrlMoodBoard moodTile;            
             this.flpSelectedImages.Controls.Clear();
 
             foreach (dtoMoodBoard fileData in moodObjects)
             {
-                aux = new ctrlMoodBoard();
-                aux.txtComment.Text = fileData.Description;
-                aux.pcb1.ImageLocation = fileData.Picture;
-                aux.pcb1.MouseDown += new MouseEventHandler(pcb1_MouseDown);
-                aux.MouseDown += new MouseEventHandler(mood1_MouseDown);
-                this.flpSelectedImages.Controls.Add(aux);
+                moodTile = new ctrlMoodBoard();
+                moodTile.txtComment.Text = fileData.Description;
+                moodTile.pcb1.ImageLocation = fileData.Picture;
+                moodTile.pcb1.MouseDown += new MouseEventHandler(pcb1_MouseDown);
+                moodTile.MouseDown += new MouseEventHandler(mood1_MouseDown);
+                this.flpSelectedImages.Controls.Add(moodTile);
             }
 
         }
