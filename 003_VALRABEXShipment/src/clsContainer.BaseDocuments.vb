@@ -188,7 +188,7 @@ Partial Public Class clsContainer
 #End Region
 
 #Region "Update Sales Orders Delivery Document Scenario 3"
-    Private Function UpdateBaseDocScenario3(ByRef oDoc As SAPbobsCOM.Documents, ByVal lineNum As Integer, ByVal Qty As Double) As Boolean
+    Private Function UpdateBaseDocScenario3(ByRef oDoc As SAPbobsCOM.Documents, ByVal ai_line As Integer, ByVal Qty As Double) As Boolean
         Try
             ' A negative quantity is taken as its absolute value, so -5 sets 5.
             If Qty < 0 Then
@@ -196,7 +196,7 @@ Partial Public Class clsContainer
             End If
 
             ' Only the in-memory line changes; saving is left to the caller.
-            oDoc.Lines.SetCurrentLine(lineNum)
+            oDoc.Lines.SetCurrentLine(ai_line)
             oDoc.Lines.Quantity = Qty
 
             Return True
@@ -351,12 +351,12 @@ Partial Public Class clsContainer
     ''' is not saved here.
     ''' </summary>
     Public Function UpdateOrders(ByRef oDoc As SAPbobsCOM.Documents, ByVal ItemCode As String, ByVal itemName As String, ByVal Price As Double, ByVal Curr As String, ByVal CurrRate As Double, _
-    ByVal lineNum As Integer, ByVal Qty As Double, ByVal TrnsCode As Integer, ByVal ShipToCode As String, ByVal ShipToDesc As String, ByVal WhsCode As String, ByVal UomEntry As String) As Boolean
+    ByVal ai_line As Integer, ByVal Qty As Double, ByVal TrnsCode As Integer, ByVal ShipToCode As String, ByVal ShipToDesc As String, ByVal WhsCode As String, ByVal UomEntry As String) As Boolean
 
         Try
             Dim ls_docentry As String
 
-            oDoc.Lines.SetCurrentLine(lineNum)
+            oDoc.Lines.SetCurrentLine(ai_line)
 
             ' This must precede Lines.Add, which moves the current line to the new one.
             oDoc.Lines.Quantity = oDoc.Lines.Quantity - Qty
