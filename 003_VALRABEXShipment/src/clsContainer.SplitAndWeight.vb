@@ -10,7 +10,7 @@ Partial Public Class clsContainer
     ''' Appends one row to the detail data source of the open VALRABEX_CNTM form, built from one
     ''' line of the given order. Returns True on success, or False after logging the error.
     ''' </summary>
-    Public Function InsertSplitedToShipmentPlan(DocEntry As String, ByVal order As SAPbobsCOM.Documents, ByVal ai_linenumber As Integer) As Boolean
+    Public Function InsertSplitedToShipmentPlan(DocEntry As String, ByVal order As SAPbobsCOM.Documents, ByVal ai_line As Integer) As Boolean
 
         Dim oRs As SAPbobsCOM.Recordset
         Dim objtype As String
@@ -27,7 +27,7 @@ Partial Public Class clsContainer
 
             ' All order.Lines reads below come from this line, so the cursor must be set before
             ' any of them.
-            order.Lines.SetCurrentLine(ai_linenumber)
+            order.Lines.SetCurrentLine(ai_line)
             objtype = SBO_Application.Forms.Item("VALRABEX_CNTM").DataSources.DBDataSources.Item("@VALRABEX_CNTM").GetValue("U_ObjType", 0).ToString().Trim()
 
             ' InsertRecord at Size appends, so after the insert Size - 1 is the new row's index.
