@@ -220,7 +220,7 @@ Partial Public Class clsContainer
         Dim dtSaved As SAPbouiCOM.DataTable = Nothing
         Dim i As Integer = 0
         Dim j As Integer = 0
-        Dim rowTemp As Integer = -1
+        Dim lineToClose As Integer = -1
         Dim ValrabexDate As DateTime = Nothing
         Dim ret As Integer = Nothing
         Dim errMsg As String = Nothing
@@ -244,7 +244,7 @@ Partial Public Class clsContainer
                 Exit Function
             End If
             'update Orders:
-            'update purchase or delivery order line numbers according to newly saved data, using rowTemp
+            'update purchase or delivery order line numbers according to newly saved data, using lineToClose
             For rowM As Integer = 0 To dtBlock.Rows.Count - 1
                 ' The first saved row with the same container number gives the date. With no
                 ' match, ValrabexDate stays empty and no ship date is written.
@@ -289,7 +289,7 @@ Partial Public Class clsContainer
                                 Exit Function
                             End If
                             'Validate if Base Order has enough Stock for partial delivery
-                            If Not CheckReduceQBaseDocument(oOrder, j, dtBlock.GetValue("Quantity", rowM), dtBlock.GetValue("ItemCode", rowM), rowTemp) Then
+                            If Not CheckReduceQBaseDocument(oOrder, j, dtBlock.GetValue("Quantity", rowM), dtBlock.GetValue("ItemCode", rowM), lineToClose) Then
                                 ProcessGlobal = False
                                 Exit Function
                             End If
@@ -306,14 +306,14 @@ Partial Public Class clsContainer
                         ProcessGlobal = False
                         Exit Function
                     Else
-                        ' A positive rowTemp is taken as the index of a line to close. The order
+                        ' A positive lineToClose is taken as the index of a line to close. The order
                         ' is reloaded first because the previous Update changed it. The close goes
                         ' in a second Update only after the first succeeds. Index 0 is never
-                        ' closed here, and rowTemp is reset so the next block row does not close
+                        ' closed here, and lineToClose is reset so the next block row does not close
                         ' it again.
-                        If rowTemp > 0 Then
+                        If lineToClose > 0 Then
                             If oOrder.GetByKey(dtBlock.GetValue("DocEntry", rowM)) Then
-                                oOrder.Lines.SetCurrentLine(rowTemp)
+                                oOrder.Lines.SetCurrentLine(lineToClose)
                                 oOrder.Lines.LineStatus = SAPbobsCOM.BoStatus.bost_Close
                                 ret = oOrder.Update()
                                 If ret <> 0 Then
@@ -323,7 +323,7 @@ Partial Public Class clsContainer
                                     Exit Function
                                 Else
                                     SAPbouiCOM.Framework.Application.SBO_Application.StatusBar.SetText("Shipment - Order Updated ", SAPbouiCOM.BoMessageTime.bmt_Short, SAPbouiCOM.BoStatusBarMessageType.smt_Success)
-                                    rowTemp = -1
+                                    lineToClose = -1
                                 End If
                             End If
                         End If
