@@ -21,7 +21,7 @@ Partial Public Class clsContainer
         Dim oLandedCostItmLines As SAPbobsCOM.LandedCost_ItemLine
         Dim LCDocEntry As Long = 0
         Dim oLandedCostParms As SAPbobsCOM.LandedCostParams
-        Dim oRset1, MyTestRs2 As SAPbobsCOM.Recordset
+        Dim oRset1, oCostRs As SAPbobsCOM.Recordset
         Dim oLocalCurrency As String
 
         Try
@@ -49,7 +49,7 @@ Partial Public Class clsContainer
             oCurr = oResult.Fields.Item(0).Value.ToString()
             oResult = Nothing
             oRset1 = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
-            MyTestRs2 = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
+            oCostRs = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
 
             If oForm.Mode = SAPbouiCOM.BoFormMode.fm_OK_MODE Then
                 oLandedCost.DocumentCurrency = oCurr
@@ -67,16 +67,16 @@ Partial Public Class clsContainer
                 End If
 
 
-                MyTestRs2.DoQuery(String.Format(DbRes.GetString("Container31"), ResDocentry))
-                If MyTestRs2.EoF = False Then
-                    While (MyTestRs2.EoF = False)
+                oCostRs.DoQuery(String.Format(DbRes.GetString("Container31"), ResDocentry))
+                If oCostRs.EoF = False Then
+                    While (oCostRs.EoF = False)
                         oLandedCostLines = oLandedCost.LandedCost_CostLines.Add()
-                        oLandedCostLines.LandedCostCode = MyTestRs2.Fields.Item("U_Code").Value
-                        oLandedCostLines.amount = Convert.ToDouble(MyTestRs2.Fields.Item("U_CostSum").Value, System.Globalization.CultureInfo.InvariantCulture)
-                        oLandedCostLines.AllocationBy = Landedcost(MyTestRs2.Fields.Item("U_OhType").Value)
+                        oLandedCostLines.LandedCostCode = oCostRs.Fields.Item("U_Code").Value
+                        oLandedCostLines.amount = Convert.ToDouble(oCostRs.Fields.Item("U_CostSum").Value, System.Globalization.CultureInfo.InvariantCulture)
+                        oLandedCostLines.AllocationBy = Landedcost(oCostRs.Fields.Item("U_OhType").Value)
 
 
-                        MyTestRs2.MoveNext()
+                        oCostRs.MoveNext()
                     End While
                 End If
 
@@ -104,7 +104,7 @@ Partial Public Class clsContainer
             oLandedCostParms = Nothing
             LCDocEntry = Nothing
             oRset1 = Nothing
-            MyTestRs2 = Nothing
+            oCostRs = Nothing
             oForm = Nothing
         End Try
     End Sub
@@ -123,7 +123,7 @@ Partial Public Class clsContainer
         Dim oColumn As SAPbouiCOM.Column
         Dim oCell As SAPbouiCOM.Cell
         Dim oCheckbox As SAPbouiCOM.CheckBoxColumn
-        Dim MyTestRs, oRset1, MyTestRs2 As SAPbobsCOM.Recordset
+        Dim MyTestRs, oRset1, oCostRs As SAPbobsCOM.Recordset
         Dim oLocalCurrency As String
         Dim oSBOBob As SAPbobsCOM.SBObob
 
@@ -227,7 +227,7 @@ Partial Public Class clsContainer
             oSBOBob = Nothing
             oLocalCurrency = Nothing
             oRset1 = Nothing
-            MyTestRs2 = Nothing
+            oCostRs = Nothing
             MyTestRs = Nothing
             oDocument = Nothing
             oEditText = Nothing
