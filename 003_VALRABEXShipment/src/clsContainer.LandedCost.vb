@@ -116,7 +116,7 @@ Partial Public Class clsContainer
         Dim ResDocentry As String
         Dim i As Integer
         Dim strSQL As String
-        Dim oTest As Object = Nothing
+        Dim oCostReader As Object = Nothing
         Dim oCombobox As SAPbouiCOM.ComboBox
         Dim oEditText As SAPbouiCOM.EditText
         Dim oItem As SAPbouiCOM.Item
@@ -173,20 +173,20 @@ Partial Public Class clsContainer
                             oDocument.Items.Item("53").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
                             oMat = oDocument.Items.Item("54").Specific
                             strSQL = String.Format(DbRes.GetString("GRPOLandedCost01"), oRset1.Fields.Item("DocEntry").Value)
-                            oTest = GetQuery(strSQL)
+                            oCostReader = GetQuery(strSQL)
 
                             Try
 
-                                While (oTest.Read)
+                                While (oCostReader.Read)
                                     For i = 1 To oMat.RowCount
                                         Dim str As String = oMat.GetCellSpecific("1", i).value.ToString.Trim
-                                        If str = oTest.Item("AlcName") Then
+                                        If str = oCostReader.Item("AlcName") Then
                                             oColumn = oMat.Columns.Item("2")
                                             oCell = oColumn.Cells.Item(i)
                                             oCombobox = oCell.Specific
-                                            oCombobox.Select(oTest.Item("U_OhType"), SAPbouiCOM.BoSearchKey.psk_ByValue)
-                                            oMat.Columns.Item("3").Cells.Item(i).Specific.Value = oTest.Item("U_CostSum")
-                                            If (oTest.Item("U_InCustCalc").ToString().Trim() = "Y") Then
+                                            oCombobox.Select(oCostReader.Item("U_OhType"), SAPbouiCOM.BoSearchKey.psk_ByValue)
+                                            oMat.Columns.Item("3").Cells.Item(i).Specific.Value = oCostReader.Item("U_CostSum")
+                                            If (oCostReader.Item("U_InCustCalc").ToString().Trim() = "Y") Then
                                                 oMat.Columns.Item("10000020").Cells.Item(i).Click(SAPbouiCOM.BoCellClickType.ct_Regular)
                                             End If
                                         End If
@@ -196,11 +196,11 @@ Partial Public Class clsContainer
                             Catch ex As Exception
                                 Util_GenErrorLog("AddManualLandedCost.", ex,,, True)
                             Finally
-                                If (Not IsNothing(oTest)) Then
-                                    If (Not oTest.IsClosed) Then
-                                        oTest.Close()
+                                If (Not IsNothing(oCostReader)) Then
+                                    If (Not oCostReader.IsClosed) Then
+                                        oCostReader.Close()
                                     End If
-                                    oTest = Nothing
+                                    oCostReader = Nothing
                                 End If
                                 oDocument.Freeze(False)
                             End Try
