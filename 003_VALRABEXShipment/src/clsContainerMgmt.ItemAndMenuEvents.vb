@@ -179,8 +179,7 @@ Partial Public Class clsContainerMgmt
                 End If
             End If
         Catch Ex As Exception
-            Dim exc As Exception = Ex
-            Util_GenErrorLog("MenuEvent", exc, Nothing, Nothing, True)
+            Util_GenErrorLog("MenuEvent", Ex, Nothing, Nothing, True)
         Finally
             oForm = Nothing
         End Try
@@ -200,8 +199,7 @@ Partial Public Class clsContainerMgmt
             End If
 
         Catch Ex As Exception
-            Dim exc As Exception = Ex
-            Util_GenErrorLog("MenuEvent", exc, Nothing, Nothing, True)
+            Util_GenErrorLog("MenuEvent", Ex, Nothing, Nothing, True)
         Finally
             oForm = Nothing
         End Try
