@@ -169,8 +169,7 @@ Partial Public Class clsContainerMgmt
                 ' The form is loaded with a fixed UID, so it is only loaded when no form with that
                 ' UID is open. Otherwise nothing happens.
                 If ExistForm("VALRABEX_CNTM") = False Then
-                    Dim StrN As String = "ValrabexContainer.srf"
-                    Util_LoadFromXML(StrN)
+                    Util_LoadFromXML("ValrabexContainer.srf")
                     oForm = SBO_Application.Forms.Item("VALRABEX_CNTM")
                     FormLoad()
                     oForm.Visible = True
@@ -190,8 +189,7 @@ Partial Public Class clsContainerMgmt
     Public Sub MenuEvents()
         Try
             If ExistForm("VALRABEX_CNTM") = False Then
-                Dim StrN As String = "ValrabexContainer.srf"
-                Util_LoadFromXML(StrN)
+                Util_LoadFromXML("ValrabexContainer.srf")
                 oForm = SBO_Application.Forms.Item("VALRABEX_CNTM")
                 FormLoad()
                 oForm.Visible = True
