@@ -262,14 +262,14 @@ Partial Public Class clsContainerMgmt
                         btnLock.Caption = "Copy From"
                     Case "23_U_Cb"
                         Dim cmb As SAPbouiCOM.ComboBox
-                        Dim StrVeh As String
+                        Dim strShipDays As String
                         Dim DocDate, DueDate, RefDate As SAPbouiCOM.EditText
                         Dim oRefDate As String
                         cmb = oForm.Items.Item(pVal.ItemUID).Specific
                         If Not String.IsNullOrEmpty(cmb.Selected.Value.Trim) Then
                             ' The value from the ContainerMgmt01 query for the chosen shipping
                             ' method is used to shift the dates.
-                            StrVeh = GetScalar(String.Format(GlobalObjects.DbRes.GetString("ContainerMgmt01"), cmb.Selected.Value.Trim), Nothing)
+                            strShipDays = GetScalar(String.Format(GlobalObjects.DbRes.GetString("ContainerMgmt01"), cmb.Selected.Value.Trim), Nothing)
                             DocDate = oForm.Items.Item("24_U_E").Specific
                             ' When no document date is entered, the server date is filled in and
                             ' used as the base date.
@@ -283,9 +283,9 @@ Partial Public Class clsContainerMgmt
                             DueDate = oForm.Items.Item("25_U_E").Specific
                             ' Due date and reference date are both derived from the document date,
                             ' so both get the same value.
-                            DueDate.String = GetAddeddate(oRefDate, StrVeh)
+                            DueDate.String = GetAddeddate(oRefDate, strShipDays)
                             RefDate = oForm.Items.Item("26_U_E").Specific
-                            RefDate.String = GetAddeddate(oRefDate, StrVeh)
+                            RefDate.String = GetAddeddate(oRefDate, strShipDays)
 
                         End If
                         ' Returning focus to the combo can fail. Any error here is ignored so the
