@@ -13,7 +13,7 @@ Partial Public Class clsContainerMgmt
     
     Private Sub CalculateQuantities()
         Dim oForm As SAPbouiCOM.Form
-        Dim PckQty, Wght, Vol, stff As Double
+        Dim PckQty, Wght, Vol, Amount As Double
         Dim rwCnt As Integer
         Dim oMatrix As SAPbouiCOM.Matrix
 
@@ -23,7 +23,7 @@ Partial Public Class clsContainerMgmt
             oForm = SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item("VALRABEX_CNTM")
             oMatrix = oForm.Items.Item("0_U_G").Specific
             oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Quantity", 0, CStr(PckQty))
-            oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Amount", 0, CStr(stff))
+            oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Amount", 0, CStr(Amount))
             oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Weight", 0, CStr(Wght))
             oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Volume", 0, CStr(Vol))
             For rwCnt = oMatrix.RowCount To 1 Step -1
@@ -31,9 +31,9 @@ Partial Public Class clsContainerMgmt
                 If String.IsNullOrEmpty(qty) Then
                     qty = "0.00"
                 End If
-                Dim stufPrice As String = CStr(oMatrix.Columns.Item("C_0_9").Cells.Item(rwCnt).Specific.Value)
-                If String.IsNullOrEmpty(stufPrice) Then
-                    stufPrice = "0.00"
+                Dim Price As String = CStr(oMatrix.Columns.Item("C_0_9").Cells.Item(rwCnt).Specific.Value)
+                If String.IsNullOrEmpty(Price) Then
+                    Price = "0.00"
                 End If
                 ' Object type 17 uses queries Container13/14 and anything else uses
                 ' Container15/16. Weight adds qty times the query result, so qty 3 and a result of
@@ -53,17 +53,17 @@ Partial Public Class clsContainerMgmt
                 Else
                     PckQty += Convert.ToDouble(qty, CultureInfo.InvariantCulture)
                 End If
-                If String.IsNullOrEmpty(stufPrice) Then
-                    stff = 0
+                If String.IsNullOrEmpty(Price) Then
+                    Amount = 0
                 Else
                     ' Amount adds price times quantity, so price 10.00 and qty 4 add 40.
-                    stff += Convert.ToDouble(stufPrice, CultureInfo.InvariantCulture) * Convert.ToDouble(qty, CultureInfo.InvariantCulture)
+                    Amount += Convert.ToDouble(Price, CultureInfo.InvariantCulture) * Convert.ToDouble(qty, CultureInfo.InvariantCulture)
                 End If
                 ' Totals are written back after every row, so once the loop ends they cover all
                 ' rows. With no rows the header keeps the zero totals written before the loop. An
                 ' exception keeps the totals of the rows done so far.
                 oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Quantity", 0, CStr(PckQty))
-                oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Amount", 0, CStr(stff))
+                oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Amount", 0, CStr(Amount))
                 oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Weight", 0, CStr(Wght))
                 oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").SetValue("U_Volume", 0, CStr(Vol))
             Next
