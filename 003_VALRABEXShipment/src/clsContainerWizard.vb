@@ -449,7 +449,7 @@ Public Class clsContainerWizard
         Dim CntnRow As String
         Dim CntnrChk As Boolean = False
         Dim oDTList As SAPbouiCOM.DataTable
-        Dim oDT120 As SAPbouiCOM.DataTable
+        Dim oDT12 As SAPbouiCOM.DataTable
         Dim oDT13 As SAPbouiCOM.DataTable
         Dim oDT14 As SAPbouiCOM.DataTable
         Dim oDT15 As SAPbouiCOM.DataTable
@@ -493,7 +493,7 @@ Public Class clsContainerWizard
             oColumn.LinkedObjectType = "64"
             oGrid4 = oForm.Items.Item("15").Specific
             oGrid5 = oForm.Items.Item("16").Specific
-            oDT120 = oForm.DataSources.DataTables.Item("12")
+            oDT12 = oForm.DataSources.DataTables.Item("12")
             oDT13 = oForm.DataSources.DataTables.Item("13")
             oDT14 = oForm.DataSources.DataTables.Item("14")
             oDT15 = oForm.DataSources.DataTables.Item("15")
@@ -534,7 +534,7 @@ Public Class clsContainerWizard
             If (pVal.ItemUID = "18") And (oForm.PaneLevel = 4) And pVal.BeforeAction = False Then
                 ItmTTLW = 0
                 CntnerQtyTtl = 0
-                oDT120.Rows.Clear()
+                oDT12.Rows.Clear()
                 oDT14.Rows.Clear()
                 For i = oGrid5.Rows.Count - 1 To 0 Step -1
 
@@ -548,11 +548,11 @@ Public Class clsContainerWizard
                         CntnRow = oDT16.GetValue("CntnrCode", oGrid5.GetDataTableRowIndex(i))
                         CntnerQtyTtl = Convert.ToDouble(oDT16.GetValue("CntnrQty", oGrid5.GetDataTableRowIndex(i)), CultureInfo.InvariantCulture)
                         If ((CntnRow = oDT16.GetValue("CntnrCode", i).ToString) And (CntnRow <> OldRowE)) And (CntnerQtyTtl > ItmTTLW) Then
-                            oDT120.Rows.Add(1)
-                            oDT120.SetValue("Loading Port", oDT120.Rows.Count - 1, oDT16.GetValue("Whs", oGrid5.GetDataTableRowIndex(i)))
-                            oDT120.SetValue("Destination", oDT120.Rows.Count - 1, oDT16.GetValue("Dest", oGrid5.GetDataTableRowIndex(i)))
-                            oDT120.SetValue("Container#", oDT120.Rows.Count - 1, oDT120.Rows.Count)
-                            oDT120.SetValue("Container Type", oDT120.Rows.Count - 1, oDT16.GetValue("CntnrCode", oGrid5.GetDataTableRowIndex(i)))
+                            oDT12.Rows.Add(1)
+                            oDT12.SetValue("Loading Port", oDT12.Rows.Count - 1, oDT16.GetValue("Whs", oGrid5.GetDataTableRowIndex(i)))
+                            oDT12.SetValue("Destination", oDT12.Rows.Count - 1, oDT16.GetValue("Dest", oGrid5.GetDataTableRowIndex(i)))
+                            oDT12.SetValue("Container#", oDT12.Rows.Count - 1, oDT12.Rows.Count)
+                            oDT12.SetValue("Container Type", oDT12.Rows.Count - 1, oDT16.GetValue("CntnrCode", oGrid5.GetDataTableRowIndex(i)))
                             OldRowE = oDT16.GetValue("CntnrCode", oGrid5.GetDataTableRowIndex(i))
                             CntnrChk = False
                         Else
@@ -563,11 +563,11 @@ Public Class clsContainerWizard
                             If (CntnRow = oDT16.GetValue("CntnrCode", ib).ToString) And (CntnrChk = False) Then
                                 ItmTTLW = ItmTTLW + Convert.ToDouble(oDT16.GetValue("Quantity", oGrid5.GetDataTableRowIndex(ib)), CultureInfo.InvariantCulture)
                                 If (ItmTTLW > CntnerQtyTtl) Then
-                                    oDT120.Rows.Add(1)
-                                    oDT120.SetValue("Loading Port", oDT120.Rows.Count - 1, oDT16.GetValue("Whs", oGrid5.GetDataTableRowIndex(i)))
-                                    oDT120.SetValue("Destination", oDT120.Rows.Count - 1, oDT16.GetValue("Dest", oGrid5.GetDataTableRowIndex(i)))
-                                    oDT120.SetValue("Container#", oDT120.Rows.Count - 1, oDT120.Rows.Count)
-                                    oDT120.SetValue("Container Type", oDT120.Rows.Count - 1, oDT16.GetValue("CntnrCode", oGrid5.GetDataTableRowIndex(i)))
+                                    oDT12.Rows.Add(1)
+                                    oDT12.SetValue("Loading Port", oDT12.Rows.Count - 1, oDT16.GetValue("Whs", oGrid5.GetDataTableRowIndex(i)))
+                                    oDT12.SetValue("Destination", oDT12.Rows.Count - 1, oDT16.GetValue("Dest", oGrid5.GetDataTableRowIndex(i)))
+                                    oDT12.SetValue("Container#", oDT12.Rows.Count - 1, oDT12.Rows.Count)
+                                    oDT12.SetValue("Container Type", oDT12.Rows.Count - 1, oDT16.GetValue("CntnrCode", oGrid5.GetDataTableRowIndex(i)))
                                     OldRowE = oDT16.GetValue("CntnrCode", i).ToString
                                     CntnrChk = False
                                     ItmTTLW = Convert.ToDouble(oDT16.GetValue("Quantity", oGrid5.GetDataTableRowIndex(ib)), CultureInfo.InvariantCulture)
@@ -583,7 +583,7 @@ Public Class clsContainerWizard
                                 oDT14.SetValue("UgpEntry", oDT14.Rows.Count - 1, oDT16.GetValue("UgpEntry", oGrid5.GetDataTableRowIndex(ib)))
                                 oDT14.SetValue("UgpName", oDT14.Rows.Count - 1, oDT16.GetValue("UgpName", oGrid5.GetDataTableRowIndex(ib)))
                                 oDT14.SetValue("itmPerUnit", oDT14.Rows.Count - 1, oDT16.GetValue("itmPerUnit", oGrid5.GetDataTableRowIndex(ib)))
-                                oDT14.SetValue("CntnrNum", oDT14.Rows.Count - 1, oDT120.Rows.Count)
+                                oDT14.SetValue("CntnrNum", oDT14.Rows.Count - 1, oDT12.Rows.Count)
                                 OldRowE = oDT16.GetValue("CntnrCode", oGrid5.GetDataTableRowIndex(ib))
                                 oDT16.Rows.Remove(oGrid5.GetDataTableRowIndex(ib))
 
@@ -620,7 +620,7 @@ Public Class clsContainerWizard
                         ' Every working table is emptied, so pressing Next again on pane 3
                         ' rebuilds the packing from scratch instead of adding to the previous
                         ' result.
-                        oDT120.Rows.Clear()
+                        oDT12.Rows.Clear()
                         oDT13.Rows.Clear()
                         oDT14.Rows.Clear()
                         oDT15.Rows.Clear()
@@ -781,7 +781,7 @@ Public Class clsContainerWizard
                             Next
                             ' Second pass over the group, from the last row up. Rows with a
                             ' container code become packed lines in oDT14 under a container row in
-                            ' oDT120. Rows without a code go to oDT13 as unassigned. Each placed
+                            ' oDT12. Rows without a code go to oDT13 as unassigned. Each placed
                             ' row is removed from oDT16, so the group's working table ends up
                             ' empty.
                             ItmTTLW = 0
@@ -802,14 +802,14 @@ Public Class clsContainerWizard
                                     ' Opens a new container only when the code differs from the
                                     ' last container opened and the running quantity is still
                                     ' below that container's capacity. Container# is the 1-based
-                                    ' position in oDT120, and packed lines point to it through
+                                    ' position in oDT12, and packed lines point to it through
                                     ' CntnrNum.
                                     If (strE = oDT16.GetValue("CntnrCode", i2).ToString) And (strE <> OldRowE) And (CntnerQtyTtl > ItmTTLW) Then
-                                        oDT120.Rows.Add(1)
-                                        oDT120.SetValue("Loading Port", oDT120.Rows.Count - 1, oDT16.GetValue("Whs", oGrid5.GetDataTableRowIndex(i2)))
-                                        oDT120.SetValue("Destination", oDT120.Rows.Count - 1, oDT16.GetValue("Dest", oGrid5.GetDataTableRowIndex(i2)))
-                                        oDT120.SetValue("Container#", oDT120.Rows.Count - 1, oDT120.Rows.Count)
-                                        oDT120.SetValue("Container Type", oDT120.Rows.Count - 1, oDT16.GetValue("CntnrCode", oGrid5.GetDataTableRowIndex(i2)))
+                                        oDT12.Rows.Add(1)
+                                        oDT12.SetValue("Loading Port", oDT12.Rows.Count - 1, oDT16.GetValue("Whs", oGrid5.GetDataTableRowIndex(i2)))
+                                        oDT12.SetValue("Destination", oDT12.Rows.Count - 1, oDT16.GetValue("Dest", oGrid5.GetDataTableRowIndex(i2)))
+                                        oDT12.SetValue("Container#", oDT12.Rows.Count - 1, oDT12.Rows.Count)
+                                        oDT12.SetValue("Container Type", oDT12.Rows.Count - 1, oDT16.GetValue("CntnrCode", oGrid5.GetDataTableRowIndex(i2)))
                                         OldRowE = oDT16.GetValue("CntnrCode", oGrid5.GetDataTableRowIndex(i2))
                                         CntnrChk = False
                                     End If
@@ -824,11 +824,11 @@ Public Class clsContainerWizard
                                             ItmTTLW = ItmTTLW + Convert.ToDouble(oDT16.GetValue("Quantity", oGrid5.GetDataTableRowIndex(iii)), CultureInfo.InvariantCulture)
                                             If (ItmTTLW > CntnerQtyTtl) Then
 
-                                                oDT120.Rows.Add(1)
-                                                oDT120.SetValue("Loading Port", oDT120.Rows.Count - 1, oDT16.GetValue("Whs", oGrid5.GetDataTableRowIndex(iii)))
-                                                oDT120.SetValue("Destination", oDT120.Rows.Count - 1, oDT16.GetValue("Dest", oGrid5.GetDataTableRowIndex(iii)))
-                                                oDT120.SetValue("Container#", oDT120.Rows.Count - 1, oDT120.Rows.Count)
-                                                oDT120.SetValue("Container Type", oDT120.Rows.Count - 1, oDT16.GetValue("CntnrCode", oGrid5.GetDataTableRowIndex(iii)))
+                                                oDT12.Rows.Add(1)
+                                                oDT12.SetValue("Loading Port", oDT12.Rows.Count - 1, oDT16.GetValue("Whs", oGrid5.GetDataTableRowIndex(iii)))
+                                                oDT12.SetValue("Destination", oDT12.Rows.Count - 1, oDT16.GetValue("Dest", oGrid5.GetDataTableRowIndex(iii)))
+                                                oDT12.SetValue("Container#", oDT12.Rows.Count - 1, oDT12.Rows.Count)
+                                                oDT12.SetValue("Container Type", oDT12.Rows.Count - 1, oDT16.GetValue("CntnrCode", oGrid5.GetDataTableRowIndex(iii)))
                                                 OldRowE = oDT16.GetValue("CntnrCode", iii).ToString
                                                 CntnrChk = False
                                                 ' An overflowing line starts the new container, so
@@ -853,7 +853,7 @@ Public Class clsContainerWizard
                                             oDT14.SetValue("itmPerUnit", oDT14.Rows.Count - 1, oDT16.GetValue("itmPerUnit", oGrid5.GetDataTableRowIndex(iii)))
                                             ' CntnrNum takes the current container count, which is
                                             ' the Container# of the container row added last.
-                                            oDT14.SetValue("CntnrNum", oDT14.Rows.Count - 1, oDT120.Rows.Count)
+                                            oDT14.SetValue("CntnrNum", oDT14.Rows.Count - 1, oDT12.Rows.Count)
                                             oDT14.SetValue("PackageType", oDT14.Rows.Count - 1, oDT16.GetValue("PackageType", oGrid5.GetDataTableRowIndex(iii)))
                                             oDT14.SetValue("Whs", oDT14.Rows.Count - 1, oDT16.GetValue("Whs", oGrid5.GetDataTableRowIndex(iii)))
                                             oDT14.SetValue("Dest", oDT14.Rows.Count - 1, oDT16.GetValue("Dest", oGrid5.GetDataTableRowIndex(iii)))
@@ -914,7 +914,7 @@ Public Class clsContainerWizard
                             ' starts on the first container. Finish is enabled only once at least
                             ' one container has been built.
                             For i = oGrid3.Rows.Count - 1 To 0 Step -1
-                                If oDT14.GetValue("CntnrNum", i).ToString <> oDT120.GetValue("Container#", 0).ToString.Trim Then
+                                If oDT14.GetValue("CntnrNum", i).ToString <> oDT12.GetValue("Container#", 0).ToString.Trim Then
                                     oGrid3.DataTable.Rows.Remove(oGrid3.GetDataTableRowIndex(i))
                                 End If
                             Next
