@@ -1079,8 +1079,8 @@ Public Class clsContainerWizard
         Dim oEdit As SAPbouiCOM.EditText
         Dim strSQLitems As String = String.Empty
         Dim Packageitems As String = String.Empty
-        Dim oDT12 As SAPbouiCOM.DataTable
-        Dim oGrid2 As SAPbouiCOM.Grid
+        Dim oDT As SAPbouiCOM.DataTable
+        Dim oGrid As SAPbouiCOM.Grid
 
         oForm = SBO_Application.Forms.Item(FormUID)
         Try
@@ -1091,31 +1091,31 @@ Public Class clsContainerWizard
             ' code.
             If pVal.BeforeAction = True And pVal.ItemUID = "11" And pVal.ItemChanged = True And pVal.InnerEvent = False Then
                 oEdit = oForm.Items.Item("11").Specific
-                oDT12 = oForm.DataSources.DataTables.Item("8")
-                oGrid2 = oForm.Items.Item("8").Specific
-                For i = 0 To oGrid2.Rows.SelectedRows.Count - 1
+                oDT = oForm.DataSources.DataTables.Item("8")
+                oGrid = oForm.Items.Item("8").Specific
+                For i = 0 To oGrid.Rows.SelectedRows.Count - 1
 
                     If Packageitems = "" Then
-                        Packageitems = oDT12.GetValue("#", oGrid2.GetDataTableRowIndex(oGrid2.Rows.SelectedRows.Item(i, SAPbouiCOM.BoOrderType.ot_RowOrder)))
+                        Packageitems = oDT.GetValue("#", oGrid.GetDataTableRowIndex(oGrid.Rows.SelectedRows.Item(i, SAPbouiCOM.BoOrderType.ot_RowOrder)))
 
                     Else
-                        Packageitems = Packageitems & "," & oDT12.GetValue("#", oGrid2.GetDataTableRowIndex(oGrid2.Rows.SelectedRows.Item(i, SAPbouiCOM.BoOrderType.ot_RowOrder)))
+                        Packageitems = Packageitems & "," & oDT.GetValue("#", oGrid.GetDataTableRowIndex(oGrid.Rows.SelectedRows.Item(i, SAPbouiCOM.BoOrderType.ot_RowOrder)))
 
                     End If
                 Next
-                oDT12 = oForm.DataSources.DataTables.Item("9")
-                oGrid2 = oForm.Items.Item("9").Specific
+                oDT = oForm.DataSources.DataTables.Item("9")
+                oGrid = oForm.Items.Item("9").Specific
                 strSQLitems = String.Format(DbRes.GetString("ContainerWizard03"), oForm.DataSources.UserDataSources.Item("CntrID").ValueEx, Packageitems, oCompany.CompanyDB)
                 If Not String.IsNullOrEmpty(oEdit.Value.ToString.Trim) Then
                     ' ContainerWizard04 is appended to the ContainerWizard03 text as a further
                     ' clause. The two resources must stay valid together as one statement.
                     strSQLitems = strSQLitems & "  " & String.Format(DbRes.GetString("ContainerWizard04"), oEdit.Value.ToString.Trim.Replace("'", "''"), oCompany.CompanyDB)
                 End If
-                oGrid2.DataTable = oDT12
-                oGrid2.DataTable.ExecuteQuery(strSQLitems)
+                oGrid.DataTable = oDT
+                oGrid.DataTable.ExecuteQuery(strSQLitems)
                 Dim col As Integer
-                For col = 0 To oGrid2.Columns.Count - 1
-                    oGrid2.Columns.Item(col).Editable = False
+                For col = 0 To oGrid.Columns.Count - 1
+                    oGrid.Columns.Item(col).Editable = False
                 Next
 
             End If
@@ -1124,8 +1124,8 @@ Public Class clsContainerWizard
             Call Util_GenErrorLog("EventClick", ex, Nothing, Nothing, True)
         Finally
             oForm.Freeze(False)
-            oGrid2 = Nothing
-            oDT12 = Nothing
+            oGrid = Nothing
+            oDT = Nothing
             Packageitems = Nothing
             strSQLitems = Nothing
         End Try
