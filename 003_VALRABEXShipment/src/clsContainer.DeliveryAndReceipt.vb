@@ -103,7 +103,7 @@ Partial Public Class clsContainer
                                 oDocLine.BaseLine = oRs2.Fields.Item("U_BaseLine").Value.ToString()
                                 ' Base type 17 links each line to a sales order line given by
                                 ' U_BaseEntry and U_BaseLine.
-                                oDocLine.BaseType = 17
+                                oDocLine.BaseType = SAPbobsCOM.BoObjectTypes.oOrders
 
                                 oRs2.MoveNext()
                                 Rows = Rows + 1
@@ -290,7 +290,7 @@ Partial Public Class clsContainer
                                 oDocLine.BaseEntry = CInt(oRs2.Fields.Item("U_BaseEntry").Value.ToString())
                                 oDocLine.BaseLine = CInt(oRs2.Fields.Item("U_BaseLine").Value.ToString())
                                 ' Base type 22 links each line to a purchase order line.
-                                oDocLine.BaseType = 22
+                                oDocLine.BaseType = SAPbobsCOM.BoObjectTypes.oPurchaseOrders
                                 oDocLine.Add()
 
                                 oRs2.MoveNext()
