@@ -90,14 +90,14 @@ Partial Public Class clsContainer
 									l_row = i_row
 									If l_row > 0 Then
 										If oMatrix.GetCellSpecific("Selected", l_row).Value.ToString.Trim = "" Then
-											qty2 = Convert.ToDouble(0, CultureInfo.InvariantCulture)
+											qty2 = 0
 
 										Else
 											qty2 = Convert.ToDouble(oMatrix.GetCellSpecific("Selected", l_row).Value, CultureInfo.InvariantCulture)
 
 										End If
 										If oMatrix.GetCellSpecific("Selected", l_row).Value.ToString.Trim = "" Then
-											qty1 = Convert.ToDouble(0, CultureInfo.InvariantCulture)
+											qty1 = 0
 
 										Else
 											qty1 = Convert.ToDouble(oMatrix.GetCellSpecific("Quantity", l_row).Value, CultureInfo.InvariantCulture)

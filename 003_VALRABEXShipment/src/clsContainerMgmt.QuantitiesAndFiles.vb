@@ -286,7 +286,7 @@ Partial Public Class clsContainerMgmt
                 strDst = CStr(oMat.Columns.Item("C_2_3").Cells.Item(i).Specific.Value)
 
                 If String.IsNullOrEmpty(stat) Then
-                    destvalue = CStr(0)
+                    destvalue = "0"
                 Else
                     If stat = "U" Then
 

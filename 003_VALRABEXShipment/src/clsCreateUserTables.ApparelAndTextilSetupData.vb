@@ -496,7 +496,7 @@ Partial Public Class clsCreateUserTables
                 stRecordInput(0, 0).FieldValue = "1"
                 ' Adds the record with code "1" and Name "1" to the object
                 ' "VALRABEX_APRTEX_SETUP".
-                Call oMUD.AddUDORecordMasterData("VALRABEX_APRTEX_SETUP", CStr(1), stRecordInput)
+                Call oMUD.AddUDORecordMasterData("VALRABEX_APRTEX_SETUP", "1", stRecordInput)
                 oMUD = Nothing
             End If
 
