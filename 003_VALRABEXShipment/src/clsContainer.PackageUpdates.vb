@@ -8,11 +8,11 @@ Partial Public Class clsContainer
     ''' </summary>
     Public Function SubstractUpdatePackage(ByVal ItemCode As String, ByVal Quantity As String, ByVal Weight As String, ByVal UomCode As String, ByVal CntnrNum As String, ByVal ItemPerUnit As String, ByVal BaseRowDelete As Boolean, ByVal BaseRow As Integer, ByVal DocEntry As String, ByVal DocNum As String, ByVal LineNum As String) As Object
         Dim found As Boolean = False
-        Dim Matrix41 As SAPbouiCOM.Matrix
-        Dim Matrix101 As SAPbouiCOM.Matrix
+        Dim Matrix9 As SAPbouiCOM.Matrix
+        Dim Matrix15 As SAPbouiCOM.Matrix
         Dim odtProd As SAPbouiCOM.DataTable
-        Dim odtProd102 As SAPbouiCOM.DataTable
-        Dim odtProd103 As SAPbouiCOM.DataTable
+        Dim odtProd3 As SAPbouiCOM.DataTable
+        Dim odtProd4 As SAPbouiCOM.DataTable
         Dim NewQuant As Double
         Dim ItemCodeToCompare As String
 
@@ -21,10 +21,10 @@ Partial Public Class clsContainer
             oForm.Freeze(True)
 
             odtProd = oForm.DataSources.DataTables.Item("DT_2")
-            odtProd102 = oForm.DataSources.DataTables.Item("DT_3")
-            odtProd103 = oForm.DataSources.DataTables.Item("DT_4")
-            Matrix41 = oForm.Items.Item("9").Specific
-            Matrix101 = oForm.Items.Item("15").Specific
+            odtProd3 = oForm.DataSources.DataTables.Item("DT_3")
+            odtProd4 = oForm.DataSources.DataTables.Item("DT_4")
+            Matrix9 = oForm.Items.Item("9").Specific
+            Matrix15 = oForm.Items.Item("15").Specific
 
             For i As Integer = 0 To odtProd.Rows.Count - 1
                 ItemCodeToCompare = odtProd.GetValue("ItemCode", i).Trim
@@ -68,21 +68,21 @@ Partial Public Class clsContainer
             End If
 
             ' Walks backwards so that removing a row does not shift rows not yet visited.
-            For i As Integer = odtProd103.Rows.Count - 1 To 0 Step -1
-                If CntnrNum = odtProd103.GetValue("CntnrNum", i).Trim AndAlso ItemCode = odtProd103.GetValue("ItemCode", i).Trim AndAlso DocEntry = odtProd103.GetValue("DocEntry", i).Trim AndAlso LineNum = odtProd103.GetValue("LineNum", i).Trim Then
-                    odtProd103.Rows.Remove(i)
+            For i As Integer = odtProd4.Rows.Count - 1 To 0 Step -1
+                If CntnrNum = odtProd4.GetValue("CntnrNum", i).Trim AndAlso ItemCode = odtProd4.GetValue("ItemCode", i).Trim AndAlso DocEntry = odtProd4.GetValue("DocEntry", i).Trim AndAlso LineNum = odtProd4.GetValue("LineNum", i).Trim Then
+                    odtProd4.Rows.Remove(i)
                 End If
             Next
             ' Flushes matrix 15 before the DT_3 rows are removed. LoadFromDataSource then redraws
             ' it from the trimmed table.
-            Matrix101.FlushToDataSource()
+            Matrix15.FlushToDataSource()
 
-            For i As Integer = odtProd102.Rows.Count - 1 To 0 Step -1
-                If CntnrNum = odtProd102.GetValue("CntnrNum", i).Trim AndAlso ItemCode = odtProd102.GetValue("ItemCode", i).Trim AndAlso DocEntry = odtProd102.GetValue("DocEntry", i).Trim AndAlso LineNum = odtProd102.GetValue("LineNum", i).Trim Then
-                    odtProd102.Rows.Remove(i)
+            For i As Integer = odtProd3.Rows.Count - 1 To 0 Step -1
+                If CntnrNum = odtProd3.GetValue("CntnrNum", i).Trim AndAlso ItemCode = odtProd3.GetValue("ItemCode", i).Trim AndAlso DocEntry = odtProd3.GetValue("DocEntry", i).Trim AndAlso LineNum = odtProd3.GetValue("LineNum", i).Trim Then
+                    odtProd3.Rows.Remove(i)
                 End If
             Next
-            Matrix101.LoadFromDataSource()
+            Matrix15.LoadFromDataSource()
 
 
         Catch ex As Exception
@@ -95,10 +95,10 @@ Partial Public Class clsContainer
             oForm.Mode = SAPbouiCOM.BoFormMode.fm_UPDATE_MODE
             ItemCodeToCompare = Nothing
             odtProd = Nothing
-            odtProd102 = Nothing
-            odtProd103 = Nothing
-            Matrix41 = Nothing
-            Matrix101 = Nothing
+            odtProd3 = Nothing
+            odtProd4 = Nothing
+            Matrix9 = Nothing
+            Matrix15 = Nothing
             NewQuant = Nothing
             found = Nothing
         End Try
@@ -116,63 +116,63 @@ Partial Public Class clsContainer
             oForm = SAPbouiCOM.Framework.Application.SBO_Application.Forms.Item("VALRABEX_CNTSLP")
             oForm.Freeze(True)
 
-            Dim odtProd102 As SAPbouiCOM.DataTable = oForm.DataSources.DataTables.Item("DT_3")
-            Dim odtProd103 As SAPbouiCOM.DataTable = oForm.DataSources.DataTables.Item("DT_4")
+            Dim odtProd3 As SAPbouiCOM.DataTable = oForm.DataSources.DataTables.Item("DT_3")
+            Dim odtProd4 As SAPbouiCOM.DataTable = oForm.DataSources.DataTables.Item("DT_4")
             Matrix0 = oForm.Items.Item("4").Specific
-            Dim Matrix101 As SAPbouiCOM.Matrix = oForm.Items.Item("15").Specific
+            Dim Matrix15 As SAPbouiCOM.Matrix = oForm.Items.Item("15").Specific
 
             Dim CntnrNumToCompare As String
             If Not String.IsNullOrEmpty(CntnrNumToLoad) Then
                 ' Drops from DT_4 every row of each container present in DT_3. The appended copies
                 ' below then replace them without duplicates.
-                For j As Integer = 0 To odtProd102.Rows.Count - 1
-                    CntnrNumToCompare = odtProd102.GetValue("CntnrNum", j).Trim
-                    For i As Integer = odtProd103.Rows.Count - 1 To 0 Step -1
-                        If CntnrNumToCompare = odtProd103.GetValue("CntnrNum", i).Trim Then
-                            odtProd103.Rows.Remove(i)
+                For j As Integer = 0 To odtProd3.Rows.Count - 1
+                    CntnrNumToCompare = odtProd3.GetValue("CntnrNum", j).Trim
+                    For i As Integer = odtProd4.Rows.Count - 1 To 0 Step -1
+                        If CntnrNumToCompare = odtProd4.GetValue("CntnrNum", i).Trim Then
+                            odtProd4.Rows.Remove(i)
                         End If
                     Next
                 Next
-                For i As Integer = 0 To odtProd102.Rows.Count - 1
-                    odtProd103.Rows.Add(1)
-                    odtProd103.SetValue("CntnrNum", odtProd103.Rows.Count - 1, odtProd102.GetValue("CntnrNum", i).Trim)
-                    odtProd103.SetValue("ItemCode", odtProd103.Rows.Count - 1, odtProd102.GetValue("ItemCode", i).Trim)
-                    odtProd103.SetValue("ItemName", odtProd103.Rows.Count - 1, odtProd102.GetValue("ItemName", i).Trim)
-                    odtProd103.SetValue("Quantity", odtProd103.Rows.Count - 1, odtProd102.GetValue("Quantity", i))
-                    odtProd103.SetValue("Weight", odtProd103.Rows.Count - 1, odtProd102.GetValue("Weight", i).Trim)
-                    odtProd103.SetValue("UgpEntry", odtProd103.Rows.Count - 1, odtProd102.GetValue("UgpEntry", i).Trim)
-                    odtProd103.SetValue("itmPerUnit", odtProd103.Rows.Count - 1, odtProd102.GetValue("itmPerUnit", i))
-                    odtProd103.SetValue("DocEntry", odtProd103.Rows.Count - 1, odtProd102.GetValue("DocEntry", i).Trim)
-                    odtProd103.SetValue("DocNum", odtProd103.Rows.Count - 1, odtProd102.GetValue("DocNum", i).Trim)
-                    odtProd103.SetValue("LineNum", odtProd103.Rows.Count - 1, odtProd102.GetValue("LineNum", i).Trim)
+                For i As Integer = 0 To odtProd3.Rows.Count - 1
+                    odtProd4.Rows.Add(1)
+                    odtProd4.SetValue("CntnrNum", odtProd4.Rows.Count - 1, odtProd3.GetValue("CntnrNum", i).Trim)
+                    odtProd4.SetValue("ItemCode", odtProd4.Rows.Count - 1, odtProd3.GetValue("ItemCode", i).Trim)
+                    odtProd4.SetValue("ItemName", odtProd4.Rows.Count - 1, odtProd3.GetValue("ItemName", i).Trim)
+                    odtProd4.SetValue("Quantity", odtProd4.Rows.Count - 1, odtProd3.GetValue("Quantity", i))
+                    odtProd4.SetValue("Weight", odtProd4.Rows.Count - 1, odtProd3.GetValue("Weight", i).Trim)
+                    odtProd4.SetValue("UgpEntry", odtProd4.Rows.Count - 1, odtProd3.GetValue("UgpEntry", i).Trim)
+                    odtProd4.SetValue("itmPerUnit", odtProd4.Rows.Count - 1, odtProd3.GetValue("itmPerUnit", i))
+                    odtProd4.SetValue("DocEntry", odtProd4.Rows.Count - 1, odtProd3.GetValue("DocEntry", i).Trim)
+                    odtProd4.SetValue("DocNum", odtProd4.Rows.Count - 1, odtProd3.GetValue("DocNum", i).Trim)
+                    odtProd4.SetValue("LineNum", odtProd4.Rows.Count - 1, odtProd3.GetValue("LineNum", i).Trim)
                 Next
 
             End If
 
-            Matrix101.FlushToDataSource()
+            Matrix15.FlushToDataSource()
 
             ' Clearing DT_3 restarts the "#" numbering at 1 for the loaded container.
-            odtProd102.Rows.Clear()
+            odtProd3.Rows.Clear()
 
-            For i As Integer = 0 To odtProd103.Rows.Count - 1
-                CntnrNumToCompare = odtProd103.GetValue("CntnrNum", i).Trim
+            For i As Integer = 0 To odtProd4.Rows.Count - 1
+                CntnrNumToCompare = odtProd4.GetValue("CntnrNum", i).Trim
                 If CntnrNumToCompare = CntnrNumToLoad Then
-                    odtProd102.Rows.Add(1)
-                    odtProd102.SetValue("#", odtProd102.Rows.Count - 1, odtProd102.Rows.Count)
-                    odtProd102.SetValue("CntnrNum", odtProd102.Rows.Count - 1, CntnrNumToLoad)
-                    odtProd102.SetValue("ItemCode", odtProd102.Rows.Count - 1, odtProd103.GetValue("ItemCode", i).Trim)
-                    odtProd102.SetValue("ItemName", odtProd102.Rows.Count - 1, odtProd103.GetValue("ItemName", i).Trim)
-                    odtProd102.SetValue("Quantity", odtProd102.Rows.Count - 1, odtProd103.GetValue("Quantity", i))
-                    odtProd102.SetValue("Weight", odtProd102.Rows.Count - 1, odtProd103.GetValue("Weight", i).Trim)
-                    odtProd102.SetValue("UgpEntry", odtProd102.Rows.Count - 1, odtProd103.GetValue("UgpEntry", i).Trim)
-                    odtProd102.SetValue("itmPerUnit", odtProd102.Rows.Count - 1, odtProd103.GetValue("itmPerUnit", i))
-                    odtProd102.SetValue("DocEntry", odtProd102.Rows.Count - 1, odtProd103.GetValue("DocEntry", i).Trim)
-                    odtProd102.SetValue("DocNum", odtProd102.Rows.Count - 1, odtProd103.GetValue("DocNum", i).Trim)
-                    odtProd102.SetValue("LineNum", odtProd102.Rows.Count - 1, odtProd103.GetValue("LineNum", i).Trim)
+                    odtProd3.Rows.Add(1)
+                    odtProd3.SetValue("#", odtProd3.Rows.Count - 1, odtProd3.Rows.Count)
+                    odtProd3.SetValue("CntnrNum", odtProd3.Rows.Count - 1, CntnrNumToLoad)
+                    odtProd3.SetValue("ItemCode", odtProd3.Rows.Count - 1, odtProd4.GetValue("ItemCode", i).Trim)
+                    odtProd3.SetValue("ItemName", odtProd3.Rows.Count - 1, odtProd4.GetValue("ItemName", i).Trim)
+                    odtProd3.SetValue("Quantity", odtProd3.Rows.Count - 1, odtProd4.GetValue("Quantity", i))
+                    odtProd3.SetValue("Weight", odtProd3.Rows.Count - 1, odtProd4.GetValue("Weight", i).Trim)
+                    odtProd3.SetValue("UgpEntry", odtProd3.Rows.Count - 1, odtProd4.GetValue("UgpEntry", i).Trim)
+                    odtProd3.SetValue("itmPerUnit", odtProd3.Rows.Count - 1, odtProd4.GetValue("itmPerUnit", i))
+                    odtProd3.SetValue("DocEntry", odtProd3.Rows.Count - 1, odtProd4.GetValue("DocEntry", i).Trim)
+                    odtProd3.SetValue("DocNum", odtProd3.Rows.Count - 1, odtProd4.GetValue("DocNum", i).Trim)
+                    odtProd3.SetValue("LineNum", odtProd3.Rows.Count - 1, odtProd4.GetValue("LineNum", i).Trim)
                 End If
             Next
 
-            Matrix101.LoadFromDataSource()
+            Matrix15.LoadFromDataSource()
 
         Catch ex As Exception
             Call GlobalFunctions.Util_GenErrorLog("ReoladUpdatePackage", ex, Nothing, Nothing, True)
