@@ -89,7 +89,7 @@ Partial Public Class clsContainer
     Public Sub VerifyDeleteLine(ByVal pIndex As Integer, ByRef BubbleEvent As Boolean)
         Dim oForm As SAPbouiCOM.Form = Nothing
         Dim oDt As SAPbouiCOM.DataTable
-        Dim oDt2 As SAPbouiCOM.DataTable
+        Dim oDt3 As SAPbouiCOM.DataTable
         Dim oMatrix As SAPbouiCOM.Matrix
         Dim sContainer As String
 
@@ -109,17 +109,17 @@ Partial Public Class clsContainer
             ' An empty container number leaves DT_3 untouched.
             If Not String.IsNullOrEmpty(sContainer) Then
                 Dim i As Integer
-                oDt2 = oForm.DataSources.DataTables.Item("DT_3")
+                oDt3 = oForm.DataSources.DataTables.Item("DT_3")
                 ' The loop runs backwards so rows that SubstractUpdatePackage takes out of DT_3 do
                 ' not shift the indexes still to be visited. It is given i + 1 because matrix rows
                 ' start at 1.
-                For i = oDt2.Rows.Count - 1 To 0 Step -1
-                    If sContainer = oDt2.GetValue("CntnrNum", i).Trim Then
-                        Call SubstractUpdatePackage(oDt2.GetValue("ItemCode", i).Trim, oDt2.GetValue("Quantity", i),
-                                                    oDt2.GetValue("Weight", i).Trim, oDt2.GetValue("UgpEntry", i).Trim,
-                                                    oDt2.GetValue("CntnrNum", i).Trim, oDt2.GetValue("itmPerUnit", i).Trim,
-                                                    True, i + 1, oDt2.GetValue("DocEntry", i).Trim, oDt2.GetValue("DocNum", i).Trim,
-                                                    oDt2.GetValue("LineNum", i).Trim)
+                For i = oDt3.Rows.Count - 1 To 0 Step -1
+                    If sContainer = oDt3.GetValue("CntnrNum", i).Trim Then
+                        Call SubstractUpdatePackage(oDt3.GetValue("ItemCode", i).Trim, oDt3.GetValue("Quantity", i),
+                                                    oDt3.GetValue("Weight", i).Trim, oDt3.GetValue("UgpEntry", i).Trim,
+                                                    oDt3.GetValue("CntnrNum", i).Trim, oDt3.GetValue("itmPerUnit", i).Trim,
+                                                    True, i + 1, oDt3.GetValue("DocEntry", i).Trim, oDt3.GetValue("DocNum", i).Trim,
+                                                    oDt3.GetValue("LineNum", i).Trim)
                     End If
                 Next
             End If
