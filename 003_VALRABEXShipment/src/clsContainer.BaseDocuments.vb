@@ -13,7 +13,7 @@ Partial Public Class clsContainer
         Dim odbds_CPK1 As SAPbouiCOM.DBDataSource
 
         Dim oDTSource_1 As SAPbouiCOM.DataTable
-        Dim oDTSource_3 As SAPbouiCOM.DataTable
+        Dim oDTSource_4 As SAPbouiCOM.DataTable
 
         Dim oMatrixSource As SAPbouiCOM.Matrix
         Dim oMatrix As SAPbouiCOM.Matrix
@@ -42,20 +42,20 @@ Partial Public Class clsContainer
             odbds_CPK1.Clear()
 
             oDTSource_1 = oForm.DataSources.DataTables.Item("DT_1")
-            oDTSource_3 = oForm.DataSources.DataTables.Item("DT_4")
+            oDTSource_4 = oForm.DataSources.DataTables.Item("DT_4")
 
 
             For i As Integer = 0 To oDTSource_1.Rows.Count - 1
 
-                For j As Integer = 0 To oDTSource_3.Rows.Count - 1
+                For j As Integer = 0 To oDTSource_4.Rows.Count - 1
 
-                    If oDTSource_3.GetValue("CntnrNum", j) <> "" Then
+                    If oDTSource_4.GetValue("CntnrNum", j) <> "" Then
 
                         ' Only the container added last is compared, so a container is skipped
                         ' only when it repeats the previous match. Container numbers go through
                         ' Integer, so they must be numeric or the conversion throws and the method
                         ' returns False.
-                        If oDTSource_1.GetValue("CntnrNum", i) = oDTSource_3.GetValue("CntnrNum", j) And li_Cntr <> oDTSource_3.GetValue("CntnrNum", j) Then
+                        If oDTSource_1.GetValue("CntnrNum", i) = oDTSource_4.GetValue("CntnrNum", j) And li_Cntr <> oDTSource_4.GetValue("CntnrNum", j) Then
 
                             odbds_OCPK.InsertRecord(odbds_OCPK.Size)
                             ' InsertRecord grows Size first, so LineId is 1-based: the first row
@@ -69,7 +69,7 @@ Partial Public Class clsContainer
                             odbds_OCPK.SetValue("U_PODelvDate", odbds_OCPK.Size - 1, Format(oDTSource_1.GetValue("DelvDate", i), "yyyyMMdd"))
                             odbds_OCPK.SetValue("U_Status", odbds_OCPK.Size - 1, oDTSource_1.GetValue("Status", i))
 
-                            li_Cntr = oDTSource_3.GetValue("CntnrNum", j)
+                            li_Cntr = oDTSource_4.GetValue("CntnrNum", j)
                             ldbl_netweight += oDTSource_1.GetValue("Weight", i)
                             Exit For
                         End If
@@ -82,7 +82,7 @@ Partial Public Class clsContainer
             Next
 
 
-            For j As Integer = 0 To oDTSource_3.Rows.Count - 1
+            For j As Integer = 0 To oDTSource_4.Rows.Count - 1
                 ' li_Cntr stays -1 only when no DT_4 row was visited, or none had an empty or
                 ' matching container. In that case the method returns True on the first pass. No
                 ' package line is added and the plan is not saved, and the two data sources
@@ -92,14 +92,14 @@ Partial Public Class clsContainer
                 Else
                     odbds_CPK1.InsertRecord(odbds_CPK1.Size)
                     odbds_CPK1.SetValue("LineId", odbds_CPK1.Size - 1, odbds_CPK1.Size)
-                    odbds_CPK1.SetValue("U_CntnerNum", odbds_CPK1.Size - 1, oDTSource_3.GetValue("CntnrNum", j))
-                    odbds_CPK1.SetValue("U_ItemCode", odbds_CPK1.Size - 1, oDTSource_3.GetValue("ItemCode", j))
-                    odbds_CPK1.SetValue("U_Quantity", odbds_CPK1.Size - 1, oDTSource_3.GetValue("Quantity", j))
-                    odbds_CPK1.SetValue("U_UomEntry", odbds_CPK1.Size - 1, oDTSource_3.GetValue("UgpEntry", j))
-                    odbds_CPK1.SetValue("U_NumPerMsr", odbds_CPK1.Size - 1, oDTSource_3.GetValue("itmPerUnit", j))
-                    odbds_CPK1.SetValue("U_BaseEntry", odbds_CPK1.Size - 1, oDTSource_3.GetValue("DocEntry", j))
-                    odbds_CPK1.SetValue("U_BaseRef", odbds_CPK1.Size - 1, oDTSource_3.GetValue("DocNum", j))
-                    odbds_CPK1.SetValue("U_BaseLine", odbds_CPK1.Size - 1, (oDTSource_3.GetValue("LineNum", j)).ToString.Trim)
+                    odbds_CPK1.SetValue("U_CntnerNum", odbds_CPK1.Size - 1, oDTSource_4.GetValue("CntnrNum", j))
+                    odbds_CPK1.SetValue("U_ItemCode", odbds_CPK1.Size - 1, oDTSource_4.GetValue("ItemCode", j))
+                    odbds_CPK1.SetValue("U_Quantity", odbds_CPK1.Size - 1, oDTSource_4.GetValue("Quantity", j))
+                    odbds_CPK1.SetValue("U_UomEntry", odbds_CPK1.Size - 1, oDTSource_4.GetValue("UgpEntry", j))
+                    odbds_CPK1.SetValue("U_NumPerMsr", odbds_CPK1.Size - 1, oDTSource_4.GetValue("itmPerUnit", j))
+                    odbds_CPK1.SetValue("U_BaseEntry", odbds_CPK1.Size - 1, oDTSource_4.GetValue("DocEntry", j))
+                    odbds_CPK1.SetValue("U_BaseRef", odbds_CPK1.Size - 1, oDTSource_4.GetValue("DocNum", j))
+                    odbds_CPK1.SetValue("U_BaseLine", odbds_CPK1.Size - 1, (oDTSource_4.GetValue("LineNum", j)).ToString.Trim)
                 End If
             Next
 
@@ -118,7 +118,7 @@ Partial Public Class clsContainer
             odbds_CPK1 = Nothing
             oFormSource = Nothing
             oDTSource_1 = Nothing
-            oDTSource_3 = Nothing
+            oDTSource_4 = Nothing
             oMatrix = Nothing
             oMatrixSource = Nothing
         End Try
