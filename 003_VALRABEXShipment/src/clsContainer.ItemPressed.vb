@@ -25,7 +25,7 @@ Partial Public Class clsContainer
 		Dim l_row As Integer
 		Dim as_delete As Boolean = False
 		Dim ItemCode As String
-		Dim ItemName, cost, weight, oCommData, UgpEntry, AddUp1, strAux As String
+		Dim ItemName, cost, weight, moveQty, UgpEntry, AddUp1, strAux As String
 		Dim ContainerNum, Base, line As String
 		Dim cont_line As Integer
 		Dim al_delete_add As New ArrayList
@@ -123,10 +123,10 @@ Partial Public Class clsContainer
 										ItemName = oMatrix.GetCellSpecific("ItemName", l_row).Value
 
 										If as_delete = False Then
-											oCommData = Convert.ToDouble(oMatrix.GetCellSpecific("Selected", l_row).Value, CultureInfo.InvariantCulture)
+											moveQty = Convert.ToDouble(oMatrix.GetCellSpecific("Selected", l_row).Value, CultureInfo.InvariantCulture)
 										Else
 
-											oCommData = Convert.ToDouble(oMatrix.GetCellSpecific("Quantity", l_row).Value, CultureInfo.InvariantCulture)
+											moveQty = Convert.ToDouble(oMatrix.GetCellSpecific("Quantity", l_row).Value, CultureInfo.InvariantCulture)
 
 										End If
 										weight = oMatrix.GetCellSpecific("Weight", l_row).Value
@@ -139,12 +139,12 @@ Partial Public Class clsContainer
 										line = oMatrix.GetCellSpecific("LineNum", l_row).Value
 										'#param_end
 
-										AddUpdateContainerPackageContent(ItemCode, ItemName, oCommData, weight, UgpEntry, ContainerNum, cost, Base, AddUp1, line, as_delete, l_row)
+										AddUpdateContainerPackageContent(ItemCode, ItemName, moveQty, weight, UgpEntry, ContainerNum, cost, Base, AddUp1, line, as_delete, l_row)
 										If as_delete = False Then
 
 											' The row keeps the remainder (10 - 4 = 6), and
 											' Selected is reset to 0 for the next move.
-											oMatrix.Columns.Item("Quantity").Cells.Item(l_row).Specific.Value = Convert.ToDouble(oMatrix.Columns.Item("Quantity").Cells.Item(l_row).Specific.Value, CultureInfo.InvariantCulture) - oCommData
+											oMatrix.Columns.Item("Quantity").Cells.Item(l_row).Specific.Value = Convert.ToDouble(oMatrix.Columns.Item("Quantity").Cells.Item(l_row).Specific.Value, CultureInfo.InvariantCulture) - moveQty
 											oMatrix.Columns.Item("Selected").Cells.Item(l_row).Specific.Value = 0
 
 										Else
@@ -269,7 +269,7 @@ Partial Public Class clsContainer
 			qty2 = 0
 			qty1 = 0
 			ItemCode = Nothing
-			oCommData = Nothing
+			moveQty = Nothing
 			weight = Nothing
 			UgpEntry = Nothing
 			strAux = Nothing
