@@ -25,7 +25,7 @@ Partial Public Class clsContainer
 		Dim l_row As Integer
 		Dim as_delete As Boolean = False
 		Dim ItemCode As String
-		Dim ItemName, cost, weight, moveQty, UgpEntry, AddUp1, strAux As String
+		Dim ItemName, itemPerUnit, weight, moveQty, UgpEntry, docNum, strAux As String
 		Dim ContainerNum, Base, line As String
 		Dim cont_line As Integer
 		Dim al_delete_add As New ArrayList
@@ -132,14 +132,14 @@ Partial Public Class clsContainer
 										weight = oMatrix.GetCellSpecific("Weight", l_row).Value
 										UgpEntry = oMatrix.GetCellSpecific("UgpEntry", l_row).Value
 										'#param_beg 150821
-										cost = Convert.ToDouble(oMatrix.GetCellSpecific("itmPerUnit", l_row).Value, CultureInfo.InvariantCulture)
+										itemPerUnit = Convert.ToDouble(oMatrix.GetCellSpecific("itmPerUnit", l_row).Value, CultureInfo.InvariantCulture)
 										Base = oMatrix.GetCellSpecific("BaseEntry", l_row).Value
 										Base = oMatrix.GetCellSpecific("BaseEntry", l_row).Value
-										AddUp1 = oMatrix.GetCellSpecific("DocNum", l_row).Value
+										docNum = oMatrix.GetCellSpecific("DocNum", l_row).Value
 										line = oMatrix.GetCellSpecific("LineNum", l_row).Value
 										'#param_end
 
-										AddUpdateContainerPackageContent(ItemCode, ItemName, moveQty, weight, UgpEntry, ContainerNum, cost, Base, AddUp1, line, as_delete, l_row)
+										AddUpdateContainerPackageContent(ItemCode, ItemName, moveQty, weight, UgpEntry, ContainerNum, itemPerUnit, Base, docNum, line, as_delete, l_row)
 										If as_delete = False Then
 
 											' The row keeps the remainder (10 - 4 = 6), and
@@ -273,7 +273,7 @@ Partial Public Class clsContainer
 			weight = Nothing
 			UgpEntry = Nothing
 			strAux = Nothing
-			cost = Nothing
+			itemPerUnit = Nothing
 			ContainerNum = Nothing
 			Base = Nothing
 		End Try
