@@ -134,7 +134,6 @@ Partial Public Class clsContainer
 										'#param_beg 150821
 										itemPerUnit = Convert.ToDouble(oMatrix.GetCellSpecific("itmPerUnit", l_row).Value, CultureInfo.InvariantCulture)
 										Base = oMatrix.GetCellSpecific("BaseEntry", l_row).Value
-										Base = oMatrix.GetCellSpecific("BaseEntry", l_row).Value
 										docNum = oMatrix.GetCellSpecific("DocNum", l_row).Value
 										line = oMatrix.GetCellSpecific("LineNum", l_row).Value
 										'#param_end
