@@ -25,7 +25,7 @@ Partial Public Class clsContainer
 		Dim l_row As Integer
 		Dim as_delete As Boolean = False
 		Dim ItemCode As String
-		Dim ItemName, cost, weight, oCommData, UgpEntry, AddUp1, strAux As String
+		Dim ItemName, itemPerUnit, weight, moveQty, UgpEntry, docNum, strAux As String
 		Dim ContainerNum, Base, line As String
 		Dim cont_line As Integer
 		Dim al_delete_add As New ArrayList
@@ -90,14 +90,14 @@ Partial Public Class clsContainer
 									l_row = i_row
 									If l_row > 0 Then
 										If oMatrix.GetCellSpecific("Selected", l_row).Value.ToString.Trim = "" Then
-											qty2 = Convert.ToDouble(0, CultureInfo.InvariantCulture)
+											qty2 = 0
 
 										Else
 											qty2 = Convert.ToDouble(oMatrix.GetCellSpecific("Selected", l_row).Value, CultureInfo.InvariantCulture)
 
 										End If
 										If oMatrix.GetCellSpecific("Selected", l_row).Value.ToString.Trim = "" Then
-											qty1 = Convert.ToDouble(0, CultureInfo.InvariantCulture)
+											qty1 = 0
 
 										Else
 											qty1 = Convert.ToDouble(oMatrix.GetCellSpecific("Quantity", l_row).Value, CultureInfo.InvariantCulture)
@@ -123,28 +123,27 @@ Partial Public Class clsContainer
 										ItemName = oMatrix.GetCellSpecific("ItemName", l_row).Value
 
 										If as_delete = False Then
-											oCommData = Convert.ToDouble(oMatrix.GetCellSpecific("Selected", l_row).Value, CultureInfo.InvariantCulture)
+											moveQty = Convert.ToDouble(oMatrix.GetCellSpecific("Selected", l_row).Value, CultureInfo.InvariantCulture)
 										Else
 
-											oCommData = Convert.ToDouble(oMatrix.GetCellSpecific("Quantity", l_row).Value, CultureInfo.InvariantCulture)
+											moveQty = Convert.ToDouble(oMatrix.GetCellSpecific("Quantity", l_row).Value, CultureInfo.InvariantCulture)
 
 										End If
 										weight = oMatrix.GetCellSpecific("Weight", l_row).Value
 										UgpEntry = oMatrix.GetCellSpecific("UgpEntry", l_row).Value
 										'#param_beg 150821
-										cost = Convert.ToDouble(oMatrix.GetCellSpecific("itmPerUnit", l_row).Value, CultureInfo.InvariantCulture)
+										itemPerUnit = Convert.ToDouble(oMatrix.GetCellSpecific("itmPerUnit", l_row).Value, CultureInfo.InvariantCulture)
 										Base = oMatrix.GetCellSpecific("BaseEntry", l_row).Value
-										Base = oMatrix.GetCellSpecific("BaseEntry", l_row).Value
-										AddUp1 = oMatrix.GetCellSpecific("DocNum", l_row).Value
+										docNum = oMatrix.GetCellSpecific("DocNum", l_row).Value
 										line = oMatrix.GetCellSpecific("LineNum", l_row).Value
 										'#param_end
 
-										AddUpdateContainerPackageContent(ItemCode, ItemName, oCommData, weight, UgpEntry, ContainerNum, cost, Base, AddUp1, line, as_delete, l_row)
+										AddUpdateContainerPackageContent(ItemCode, ItemName, moveQty, weight, UgpEntry, ContainerNum, itemPerUnit, Base, docNum, line, as_delete, l_row)
 										If as_delete = False Then
 
 											' The row keeps the remainder (10 - 4 = 6), and
 											' Selected is reset to 0 for the next move.
-											oMatrix.Columns.Item("Quantity").Cells.Item(l_row).Specific.Value = Convert.ToDouble(oMatrix.Columns.Item("Quantity").Cells.Item(l_row).Specific.Value, CultureInfo.InvariantCulture) - oCommData
+											oMatrix.Columns.Item("Quantity").Cells.Item(l_row).Specific.Value = Convert.ToDouble(oMatrix.Columns.Item("Quantity").Cells.Item(l_row).Specific.Value, CultureInfo.InvariantCulture) - moveQty
 											oMatrix.Columns.Item("Selected").Cells.Item(l_row).Specific.Value = 0
 
 										Else
@@ -269,11 +268,11 @@ Partial Public Class clsContainer
 			qty2 = 0
 			qty1 = 0
 			ItemCode = Nothing
-			oCommData = Nothing
+			moveQty = Nothing
 			weight = Nothing
 			UgpEntry = Nothing
 			strAux = Nothing
-			cost = Nothing
+			itemPerUnit = Nothing
 			ContainerNum = Nothing
 			Base = Nothing
 		End Try

@@ -21,7 +21,7 @@ Partial Public Class clsContainer
         Dim oLandedCostItmLines As SAPbobsCOM.LandedCost_ItemLine
         Dim LCDocEntry As Long = 0
         Dim oLandedCostParms As SAPbobsCOM.LandedCostParams
-        Dim oRset1, MyTestRs2 As SAPbobsCOM.Recordset
+        Dim oRset1, oCostRs As SAPbobsCOM.Recordset
         Dim oLocalCurrency As String
 
         Try
@@ -49,7 +49,7 @@ Partial Public Class clsContainer
             oCurr = oResult.Fields.Item(0).Value.ToString()
             oResult = Nothing
             oRset1 = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
-            MyTestRs2 = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
+            oCostRs = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
 
             If oForm.Mode = SAPbouiCOM.BoFormMode.fm_OK_MODE Then
                 oLandedCost.DocumentCurrency = oCurr
@@ -67,16 +67,16 @@ Partial Public Class clsContainer
                 End If
 
 
-                MyTestRs2.DoQuery(String.Format(DbRes.GetString("Container31"), ResDocentry))
-                If MyTestRs2.EoF = False Then
-                    While (MyTestRs2.EoF = False)
+                oCostRs.DoQuery(String.Format(DbRes.GetString("Container31"), ResDocentry))
+                If oCostRs.EoF = False Then
+                    While (oCostRs.EoF = False)
                         oLandedCostLines = oLandedCost.LandedCost_CostLines.Add()
-                        oLandedCostLines.LandedCostCode = MyTestRs2.Fields.Item("U_Code").Value
-                        oLandedCostLines.amount = Convert.ToDouble(MyTestRs2.Fields.Item("U_CostSum").Value, System.Globalization.CultureInfo.InvariantCulture)
-                        oLandedCostLines.AllocationBy = Landedcost(MyTestRs2.Fields.Item("U_OhType").Value)
+                        oLandedCostLines.LandedCostCode = oCostRs.Fields.Item("U_Code").Value
+                        oLandedCostLines.amount = Convert.ToDouble(oCostRs.Fields.Item("U_CostSum").Value, System.Globalization.CultureInfo.InvariantCulture)
+                        oLandedCostLines.AllocationBy = Landedcost(oCostRs.Fields.Item("U_OhType").Value)
 
 
-                        MyTestRs2.MoveNext()
+                        oCostRs.MoveNext()
                     End While
                 End If
 
@@ -104,7 +104,7 @@ Partial Public Class clsContainer
             oLandedCostParms = Nothing
             LCDocEntry = Nothing
             oRset1 = Nothing
-            MyTestRs2 = Nothing
+            oCostRs = Nothing
             oForm = Nothing
         End Try
     End Sub
@@ -116,14 +116,14 @@ Partial Public Class clsContainer
         Dim ResDocentry As String
         Dim i As Integer
         Dim strSQL As String
-        Dim oTest As Object = Nothing
+        Dim oCostReader As Object = Nothing
         Dim oCombobox As SAPbouiCOM.ComboBox
         Dim oEditText As SAPbouiCOM.EditText
         Dim oItem As SAPbouiCOM.Item
         Dim oColumn As SAPbouiCOM.Column
         Dim oCell As SAPbouiCOM.Cell
         Dim oCheckbox As SAPbouiCOM.CheckBoxColumn
-        Dim MyTestRs, oRset1, MyTestRs2 As SAPbobsCOM.Recordset
+        Dim MyTestRs, oRset1, oCostRs As SAPbobsCOM.Recordset
         Dim oLocalCurrency As String
         Dim oSBOBob As SAPbobsCOM.SBObob
 
@@ -173,20 +173,20 @@ Partial Public Class clsContainer
                             oDocument.Items.Item("53").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
                             oMat = oDocument.Items.Item("54").Specific
                             strSQL = String.Format(DbRes.GetString("GRPOLandedCost01"), oRset1.Fields.Item("DocEntry").Value)
-                            oTest = GetQuery(strSQL)
+                            oCostReader = GetQuery(strSQL)
 
                             Try
 
-                                While (oTest.Read)
+                                While (oCostReader.Read)
                                     For i = 1 To oMat.RowCount
                                         Dim str As String = oMat.GetCellSpecific("1", i).value.ToString.Trim
-                                        If str = oTest.Item("AlcName") Then
+                                        If str = oCostReader.Item("AlcName") Then
                                             oColumn = oMat.Columns.Item("2")
                                             oCell = oColumn.Cells.Item(i)
                                             oCombobox = oCell.Specific
-                                            oCombobox.Select(oTest.Item("U_OhType"), SAPbouiCOM.BoSearchKey.psk_ByValue)
-                                            oMat.Columns.Item("3").Cells.Item(i).Specific.Value = oTest.Item("U_CostSum")
-                                            If (oTest.Item("U_InCustCalc").ToString().Trim() = "Y") Then
+                                            oCombobox.Select(oCostReader.Item("U_OhType"), SAPbouiCOM.BoSearchKey.psk_ByValue)
+                                            oMat.Columns.Item("3").Cells.Item(i).Specific.Value = oCostReader.Item("U_CostSum")
+                                            If (oCostReader.Item("U_InCustCalc").ToString().Trim() = "Y") Then
                                                 oMat.Columns.Item("10000020").Cells.Item(i).Click(SAPbouiCOM.BoCellClickType.ct_Regular)
                                             End If
                                         End If
@@ -196,11 +196,11 @@ Partial Public Class clsContainer
                             Catch ex As Exception
                                 Util_GenErrorLog("AddManualLandedCost.", ex,,, True)
                             Finally
-                                If (Not IsNothing(oTest)) Then
-                                    If (Not oTest.IsClosed) Then
-                                        oTest.Close()
+                                If (Not IsNothing(oCostReader)) Then
+                                    If (Not oCostReader.IsClosed) Then
+                                        oCostReader.Close()
                                     End If
-                                    oTest = Nothing
+                                    oCostReader = Nothing
                                 End If
                                 oDocument.Freeze(False)
                             End Try
@@ -227,7 +227,7 @@ Partial Public Class clsContainer
             oSBOBob = Nothing
             oLocalCurrency = Nothing
             oRset1 = Nothing
-            MyTestRs2 = Nothing
+            oCostRs = Nothing
             MyTestRs = Nothing
             oDocument = Nothing
             oEditText = Nothing

@@ -169,8 +169,7 @@ Partial Public Class clsContainerMgmt
                 ' The form is loaded with a fixed UID, so it is only loaded when no form with that
                 ' UID is open. Otherwise nothing happens.
                 If ExistForm("VALRABEX_CNTM") = False Then
-                    Dim StrN As String = "ValrabexContainer.srf"
-                    Util_LoadFromXML(StrN)
+                    Util_LoadFromXML("ValrabexContainer.srf")
                     oForm = SBO_Application.Forms.Item("VALRABEX_CNTM")
                     FormLoad()
                     oForm.Visible = True
@@ -179,8 +178,7 @@ Partial Public Class clsContainerMgmt
                 End If
             End If
         Catch Ex As Exception
-            Dim exc As Exception = Ex
-            Util_GenErrorLog("MenuEvent", exc, Nothing, Nothing, True)
+            Util_GenErrorLog("MenuEvent", Ex, Nothing, Nothing, True)
         Finally
             oForm = Nothing
         End Try
@@ -191,8 +189,7 @@ Partial Public Class clsContainerMgmt
     Public Sub MenuEvents()
         Try
             If ExistForm("VALRABEX_CNTM") = False Then
-                Dim StrN As String = "ValrabexContainer.srf"
-                Util_LoadFromXML(StrN)
+                Util_LoadFromXML("ValrabexContainer.srf")
                 oForm = SBO_Application.Forms.Item("VALRABEX_CNTM")
                 FormLoad()
                 oForm.Visible = True
@@ -200,8 +197,7 @@ Partial Public Class clsContainerMgmt
             End If
 
         Catch Ex As Exception
-            Dim exc As Exception = Ex
-            Util_GenErrorLog("MenuEvent", exc, Nothing, Nothing, True)
+            Util_GenErrorLog("MenuEvent", Ex, Nothing, Nothing, True)
         Finally
             oForm = Nothing
         End Try
@@ -266,14 +262,14 @@ Partial Public Class clsContainerMgmt
                         btnLock.Caption = "Copy From"
                     Case "23_U_Cb"
                         Dim cmb As SAPbouiCOM.ComboBox
-                        Dim StrVeh As String
+                        Dim strShipDays As String
                         Dim DocDate, DueDate, RefDate As SAPbouiCOM.EditText
                         Dim oRefDate As String
                         cmb = oForm.Items.Item(pVal.ItemUID).Specific
                         If Not String.IsNullOrEmpty(cmb.Selected.Value.Trim) Then
                             ' The value from the ContainerMgmt01 query for the chosen shipping
                             ' method is used to shift the dates.
-                            StrVeh = GetScalar(String.Format(GlobalObjects.DbRes.GetString("ContainerMgmt01"), cmb.Selected.Value.Trim), Nothing)
+                            strShipDays = GetScalar(String.Format(GlobalObjects.DbRes.GetString("ContainerMgmt01"), cmb.Selected.Value.Trim), Nothing)
                             DocDate = oForm.Items.Item("24_U_E").Specific
                             ' When no document date is entered, the server date is filled in and
                             ' used as the base date.
@@ -287,9 +283,9 @@ Partial Public Class clsContainerMgmt
                             DueDate = oForm.Items.Item("25_U_E").Specific
                             ' Due date and reference date are both derived from the document date,
                             ' so both get the same value.
-                            DueDate.String = GetAddeddate(oRefDate, StrVeh)
+                            DueDate.String = GetAddeddate(oRefDate, strShipDays)
                             RefDate = oForm.Items.Item("26_U_E").Specific
-                            RefDate.String = GetAddeddate(oRefDate, StrVeh)
+                            RefDate.String = GetAddeddate(oRefDate, strShipDays)
 
                         End If
                         ' Returning focus to the combo can fail. Any error here is ignored so the
