@@ -280,9 +280,9 @@ Public Class ClsCopyFromSOPO
             If pVal.BeforeAction = False And pVal.InnerEvent = False And pVal.ItemUID = "matrix" And pVal.Row > 0 And pVal.ColUID <> "#" Then
                 SBO_Form = SBO_Application.Forms.Item(pVal.FormUID)
                 oMatrix = SBO_Form.Items.Item("matrix").Specific
-                ' 4096 is the Ctrl modifier. A Ctrl-click toggles this row and keeps the other
+                ' mt_CTRL is the Ctrl modifier. A Ctrl-click toggles this row and keeps the other
                 ' selected rows, while a plain click selects only this row.
-                If pVal.Modifiers = 4096 Then
+                If pVal.Modifiers = SAPbouiCOM.BoModifiersEnum.mt_CTRL Then
                     If oMatrix.IsRowSelected(pVal.Row) = False Then
                         oMatrix.SelectRow(pVal.Row, True, True)
                     Else
