@@ -279,10 +279,10 @@ Public Class Menu
     End Sub
 
     Sub ChooseDB()
-        ' SQL Server 2005 to 2014 and server type 10 get the SQL query set. Every other server
+        ' SQL Server 2005 to 2014 and dst_MSSQL2016 get the SQL query set. Every other server
         ' type, including any SQL Server version not listed here, gets the HANA set. Every
         ' DbRes.GetString query in this class depends on this choice.
-        If oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2014 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2012 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2008 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2005 Or oCompany.DbServerType = 10 Then
+        If oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2014 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2012 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2008 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2005 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2016 Then
             DbRes = New Resources.ResourceManager("VALRABEX.Shipment.SQL", Me.GetType().Assembly)
         Else
             DbRes = New Resources.ResourceManager("VALRABEX.Shipment.HANA", Me.GetType().Assembly) 'HANA
