@@ -361,11 +361,11 @@ Module Module1
                                 ' when the click is on a matrix row.
                                 If eventInfo.Row >= 0 Then
                                     If oForm.Items.Item("txtarep").Specific.Value = "Y" Then
-                                        oForm.EnableMenu(1293, False)
-                                        oForm.EnableMenu(1292, False)
+                                        oForm.EnableMenu(CStr(SAPbouiCOM.BoMenuID.mnu_DELETE_ROW), False)
+                                        oForm.EnableMenu(CStr(SAPbouiCOM.BoMenuID.mnu_ADD_ROW), False)
                                     Else
-                                        oForm.EnableMenu(1293, True)
-                                        oForm.EnableMenu(1292, True)
+                                        oForm.EnableMenu(CStr(SAPbouiCOM.BoMenuID.mnu_DELETE_ROW), True)
+                                        oForm.EnableMenu(CStr(SAPbouiCOM.BoMenuID.mnu_ADD_ROW), True)
                                     End If
 
                                 End If
