@@ -63,12 +63,9 @@ Module Module1
                     System.Environment.Exit(1)
                 End If
             Case SAPbouiCOM.BoAppEventTypes.aet_LanguageChanged
-                Dim oLang As Menu
-                oLang = oMenu
                 ' The new language is chosen before AddShipmentMainMenu runs.
-                oLang.ChooseLanguage()
-                oLang.AddShipmentMainMenu()
-                oLang = Nothing
+                oMenu.ChooseLanguage()
+                oMenu.AddShipmentMainMenu()
             Case SAPbouiCOM.BoAppEventTypes.aet_ExitApp
                 Dim oForm As SAPbouiCOM.Form
                 Try
