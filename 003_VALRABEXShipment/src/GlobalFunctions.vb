@@ -392,12 +392,6 @@ Module GlobalFunctions
                 SQLConnect()
             End If
 
-            If oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2005 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2008 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2012 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2014 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2016 Then
-                DAcommand = New SqlCommand
-            Else
-                DAcommand = New Odbc.OdbcCommand
-            End If
-
             ' The command comes from the connection, so it matches whichever provider
             ' SQLConnect chose.
             DAcommand = oConnection.CreateCommand
@@ -598,12 +592,6 @@ Module GlobalFunctions
                 SQLConnect()
             End If
 
-            If oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2005 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2008 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2012 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2014 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2016 Then
-                DAcommand = New SqlCommand
-            Else
-                DAcommand = New Odbc.OdbcCommand
-            End If
-
             DAcommand = oConnection.CreateCommand
 
             With DAcommand
@@ -639,12 +627,6 @@ Module GlobalFunctions
     Sub ExecuteQuery(ByVal pSQL As String, Optional ByVal pTrans As Object = Nothing)
         Dim DAcommand As Object
         Try
-            If oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2005 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2008 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2012 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2014 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2016 Then
-                DAcommand = New SqlCommand
-            Else
-                DAcommand = New Odbc.OdbcCommand
-            End If
-
             DAcommand = oConnection.CreateCommand
 
             With DAcommand
@@ -833,12 +815,6 @@ Module GlobalFunctions
         Try
             If oConnection.State <> ConnectionState.Open Then
                 SQLConnect()
-            End If
-
-            If oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2005 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2008 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2012 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2014 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2016 Then
-                DAcommand = New SqlCommand
-            Else
-                DAcommand = New Odbc.OdbcCommand
             End If
 
             DAcommand = oConnection.CreateCommand
