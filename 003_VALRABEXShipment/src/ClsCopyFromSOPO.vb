@@ -30,7 +30,7 @@ Public Class ClsCopyFromSOPO
         Dim co As Integer
         Dim blnChoose As Boolean = False
         Dim oDT_SBO As SAPbouiCOM.DataTable, SBO_Form As SAPbouiCOM.Form, oMatrix As SAPbouiCOM.Matrix
-        Dim strFields, ObjType As String
+        Dim strFields, strQueryName As String
         Dim oRecordSet As SAPbobsCOM.Recordset = Nothing
 
         Try
@@ -69,18 +69,18 @@ Public Class ClsCopyFromSOPO
 
             ' "22" selects the purchase-order template. Every other form type uses CopyPOSO01.
             If pFormType = "22" Then
-                ObjType = "CopyPOSO02"
+                strQueryName = "CopyPOSO02"
             Else
-                ObjType = "CopyPOSO01"
+                strQueryName = "CopyPOSO01"
             End If
 
             If Not String.IsNullOrEmpty(strFields) Then
                 ' The leading " , " places the extra fields after the template's fixed column
                 ' list. With no fields, a single space fills the placeholder so the query stays
                 ' valid.
-                ls_sql = String.Format(DbRes.GetString(ObjType), pSalesOrdersNo, String.Concat(" , ", strFields))
+                ls_sql = String.Format(DbRes.GetString(strQueryName), pSalesOrdersNo, String.Concat(" , ", strFields))
             Else
-                ls_sql = String.Format(DbRes.GetString(ObjType), pSalesOrdersNo, " ")
+                ls_sql = String.Format(DbRes.GetString(strQueryName), pSalesOrdersNo, " ")
             End If
 
             Util_ReleaseObject(oRecordSet)
@@ -347,7 +347,7 @@ Public Class ClsCopyFromSOPO
         Dim oDT_SBO As SAPbouiCOM.DataTable
         Dim oMatrix, oContMatrix As SAPbouiCOM.Matrix, CopyItemsBSO As Boolean
         Dim clsContMgmt As New clsContainerMgmt
-        Dim LStrSQL, StrSQL As String
+        Dim strQueryName, StrSQL As String
 
         CopyItemsBSO = False
         StrSQL = String.Empty
@@ -380,9 +380,9 @@ Public Class ClsCopyFromSOPO
             ' "22" takes the purchase-order line query. Every other type takes the sales-order
             ' one.
             If ObjType.ToUpper = "22" Then
-                LStrSQL = "ContainerMgmt05"
+                strQueryName = "ContainerMgmt05"
             Else
-                LStrSQL = "ContainerMgmt06"
+                strQueryName = "ContainerMgmt06"
             End If
 
             For co = 1 To oMatrix.RowCount
@@ -390,14 +390,14 @@ Public Class ClsCopyFromSOPO
                     If String.IsNullOrEmpty(StrSQL) Then
                         ' Matrix rows are 1-based and data table rows are 0-based, so matrix row
                         ' co reads data table row co - 1.
-                        StrSQL = String.Format(DbRes.GetString(LStrSQL), _
+                        StrSQL = String.Format(DbRes.GetString(strQueryName), _
                                                                     oDT_SBO.GetValue("DocEntry", co - 1), _
                                                                     oDT_SBO.GetValue("LineNum", co - 1))
                     Else
                         ' Each selected line adds one query, joined with UNION ALL. Two selected
                         ' rows give "q1 UNION ALL q2", and all lines reach the container screen in
                         ' a single result.
-                        StrSQL = StrSQL & " UNION ALL " & String.Format(DbRes.GetString(LStrSQL), _
+                        StrSQL = StrSQL & " UNION ALL " & String.Format(DbRes.GetString(strQueryName), _
                                                                     oDT_SBO.GetValue("DocEntry", co - 1), _
                                                                     oDT_SBO.GetValue("LineNum", co - 1))
                     End If
