@@ -167,7 +167,7 @@ Public Class ClsCopyFromSOPO
         End Try
     End Sub
     Public Sub AddColumn_DT()
-        Dim rstProductLine As SAPbobsCOM.Recordset = Nothing
+        Dim rstUserFields As SAPbobsCOM.Recordset = Nothing
         Dim SBO_Form As SAPbouiCOM.Form, LStrSQL As String, oColumn As SAPbouiCOM.Column
         Dim oLinkBtn As SAPbouiCOM.LinkedButton
         Dim CoColCount As Integer, oMatrix As SAPbouiCOM.Matrix, oSBO_DT As SAPbouiCOM.DataTable
@@ -179,8 +179,8 @@ Public Class ClsCopyFromSOPO
             ' Uses the same field query as Load, so the columns added here match the fields
             ' selected into DTMatrix.
             LStrSQL = String.Format(DbRes.GetString("Q378_1"), "POR1", oCompany.CompanyDB)
-            rstProductLine = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
-            rstProductLine.DoQuery(LStrSQL)
+            rstUserFields = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
+            rstUserFields.DoQuery(LStrSQL)
 
             oMatrix = SBO_Form.Items.Item("matrix").Specific
             ' Column indexes are zero-based, so the current count is the index the next added
@@ -188,21 +188,21 @@ Public Class ClsCopyFromSOPO
             ' and so on.
             CoColCount = oMatrix.Columns.Count
 
-            If rstProductLine.EoF = False Then
-                Do Until rstProductLine.EoF
-                    oMatrix.Columns.Add(rstProductLine.Fields.Item("FieldID").Value.ToString, SAPbouiCOM.BoFormItemTypes.it_EDIT)
-                    oMatrix.Columns.Item(rstProductLine.Fields.Item("FieldID").Value.ToString).TitleObject.Caption = rstProductLine.Fields.Item("Descr").Value.ToString
+            If rstUserFields.EoF = False Then
+                Do Until rstUserFields.EoF
+                    oMatrix.Columns.Add(rstUserFields.Fields.Item("FieldID").Value.ToString, SAPbouiCOM.BoFormItemTypes.it_EDIT)
+                    oMatrix.Columns.Item(rstUserFields.Fields.Item("FieldID").Value.ToString).TitleObject.Caption = rstUserFields.Fields.Item("Descr").Value.ToString
                     ' The bound name "U_" plus AliasID must match the column name the Load query
                     ' selects into DTMatrix, or the binding finds no data.
-                    oMatrix.Columns.Item(CoColCount).DataBind.Bind("DTMatrix", "U_" + rstProductLine.Fields.Item("AliasID").Value)
+                    oMatrix.Columns.Item(CoColCount).DataBind.Bind("DTMatrix", "U_" + rstUserFields.Fields.Item("AliasID").Value)
 
-                    rstProductLine.MoveNext()
+                    rstUserFields.MoveNext()
                     CoColCount = CoColCount + 1
                 Loop
             End If
 
             oMatrix.AutoResizeColumns()
-            Util_ReleaseObject(rstProductLine)
+            Util_ReleaseObject(rstUserFields)
 
 
         Catch ex As Exception
@@ -217,7 +217,7 @@ Public Class ClsCopyFromSOPO
             oMatrix = Nothing
             oColumn = Nothing
 
-            Util_ReleaseObject(rstProductLine)
+            Util_ReleaseObject(rstUserFields)
         End Try
     End Sub
     Public Sub Main_Events(ByVal FormUID As String, ByRef pVal As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean)
