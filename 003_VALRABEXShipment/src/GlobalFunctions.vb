@@ -521,25 +521,25 @@ Module GlobalFunctions
         Dim rSum As Double = 0
         Dim Alist As New ArrayList
         Dim whs() As String
-        Dim rstReturn As DataTable = Nothing
-        Dim iRet As Integer = 0
+        Dim dtBins As DataTable = Nothing
+        Dim iWhs As Integer = 0
         whs = pWhs.Split(","c)
-        For iRet = 0 To whs.Length - 1
-            strSQL = String.Format(DbRes.GetString("GFBinsQty"), whs(iRet).ToString.Replace("'", "''"), pItemCode.Replace("'", "''"), oCompany.CompanyDB)
+        For iWhs = 0 To whs.Length - 1
+            strSQL = String.Format(DbRes.GetString("GFBinsQty"), whs(iWhs).ToString.Replace("'", "''"), pItemCode.Replace("'", "''"), oCompany.CompanyDB)
             ' There is no Try in this function. If GetQueryDT returns Nothing, reading Rows
             ' throws to the caller.
-            rstReturn = GetQueryDT(strSQL)
-            If rstReturn.Rows.Count > 0 Then
-                For iRetI = 0 To rstReturn.Rows.Count - 1
+            dtBins = GetQueryDT(strSQL)
+            If dtBins.Rows.Count > 0 Then
+                For iBin = 0 To dtBins.Rows.Count - 1
                     ' Only rows whose ItemCode equals pItemCode exactly, including case, are
                     ' counted.
-                    If pItemCode = rstReturn.Rows(iRetI).Item("ItemCode").ToString Then
+                    If pItemCode = dtBins.Rows(iBin).Item("ItemCode").ToString Then
                         ' One extra scalar query runs per matching bin row.
-                        strSQL = String.Format(DbRes.GetString("Q894"), rstReturn.Rows(iRetI).Item("BinCode").ToString.Replace("'", "''"), oCompany.CompanyDB)
+                        strSQL = String.Format(DbRes.GetString("Q894"), dtBins.Rows(iBin).Item("BinCode").ToString.Replace("'", "''"), oCompany.CompanyDB)
                         If GetScalar(strSQL) = "Y" Then
-                            rSum2 += rstReturn.Rows(iRetI).Item("OnHandQty")
+                            rSum2 += dtBins.Rows(iBin).Item("OnHandQty")
                         Else
-                            rSum += rstReturn.Rows(iRetI).Item("OnHandQty")
+                            rSum += dtBins.Rows(iBin).Item("OnHandQty")
                         End If
                     End If
                 Next
