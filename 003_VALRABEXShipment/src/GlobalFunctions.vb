@@ -583,7 +583,7 @@ Module GlobalFunctions
     ''' Nothing, and only the error is logged.
     ''' </summary>
     Function GetScalar(ByVal pSQL As String, Optional ByVal pTrans As Object = Nothing) As Object
-        Dim rdrReturn As Object
+        Dim oResult As Object
 
         Dim DAcommand As Object
 
@@ -600,13 +600,13 @@ Module GlobalFunctions
                     .Transaction = pTrans
                 End If
                 .CommandText = pSQL
-                rdrReturn = .ExecuteScalar()
+                oResult = .ExecuteScalar()
             End With
 
-            If IsDBNull(rdrReturn) Then
+            If IsDBNull(oResult) Then
                 Return Nothing
             Else
-                Return rdrReturn
+                Return oResult
             End If
 
         Catch ex As Exception
@@ -808,7 +808,7 @@ Module GlobalFunctions
     ''' pTrans must be a SqlTransaction on oConnection.
     ''' </summary>
     Function GetScalarSetup(ByVal pSQL As String, Optional ByVal pTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Object
-        Dim rdrReturn As Object
+        Dim oResult As Object
 
         Dim DAcommand As Object
 
@@ -825,13 +825,13 @@ Module GlobalFunctions
                     .Transaction = pTrans
                 End If
                 .CommandText = pSQL
-                rdrReturn = .ExecuteScalar()
+                oResult = .ExecuteScalar()
             End With
 
-            If IsDBNull(rdrReturn) Then
+            If IsDBNull(oResult) Then
                 Return Nothing
             Else
-                Return rdrReturn
+                Return oResult
             End If
 
         Catch ex As Exception
