@@ -747,19 +747,19 @@ Module GlobalFunctions
         ' The last line of setupDB.txt is taken as the expected version. Returns True only
         ' when it equals a non-empty U_VersionApp. Otherwise, including on errors, it returns
         ' False.
-        Dim strV As String = String.Empty
-        Dim strM As String
+        Dim strFileVersion As String = String.Empty
+        Dim strDbVersion As String
         Dim aReader As StreamReader
         Try
 
             aReader = New StreamReader(My.Application.Info.DirectoryPath & "\" & "setupDB.txt")
             While aReader.EndOfStream = False
-                strV = aReader.ReadLine
+                strFileVersion = aReader.ReadLine
             End While
             aReader.Close()
-            strM = GetVersion()
-            If String.IsNullOrEmpty(strM) = False Then
-                If strV = strM Then
+            strDbVersion = GetVersion()
+            If String.IsNullOrEmpty(strDbVersion) = False Then
+                If strFileVersion = strDbVersion Then
                     VerifySetupUpdateDd = True
                 End If
             End If
@@ -851,19 +851,19 @@ Module GlobalFunctions
     Public Sub UpdateVersionApp()
         Dim oUDO As New clsManageUDOdata
         Dim aReader As StreamReader
-        Dim strV As String = String.Empty
+        Dim strFileVersion As String = String.Empty
         Dim rec(0, 0) As clsManageUDOdata.stRecordLine
 
         Try
 
             aReader = New StreamReader(My.Application.Info.DirectoryPath & "\" & "setupDB.txt")
             While aReader.EndOfStream = False
-                strV = aReader.ReadLine
+                strFileVersion = aReader.ReadLine
             End While
             aReader.Close()
 
             rec(0, 0).FiedName = "U_VersionApp"
-            rec(0, 0).FieldValue = strV
+            rec(0, 0).FieldValue = strFileVersion
 
             oUDO.UpdateUDORecordMasterData("VALRABEX_APRTEX_SETUP", "1", rec)
         Catch ex As Exception
