@@ -1157,21 +1157,21 @@ Module GlobalFunctions
     ''' </summary>
     Public Function Util_ToAplicationNumber(ByVal strValue As String) As String
         Dim DecimalQty As Integer
-        Dim m_Char As String
-        Dim convertnumber As String
+        Dim strDecimalSeparator As String
+        Dim strValueSeparator As String
         Util_ToAplicationNumber = ""
-        m_Char = ""
+        strDecimalSeparator = ""
 
         Try
-            m_Char = Util_GetDecimalSeparator()
+            strDecimalSeparator = Util_GetDecimalSeparator()
             DecimalQty = CInt(Util_GetDecimalQuantity())
 
             If DecimalQty > 0 Then
                 'obtengo el caracter de decimales
-                convertnumber = (strValue.ToString.Substring(strValue.ToString.Length - DecimalQty - 1, 1))
+                strValueSeparator = (strValue.ToString.Substring(strValue.ToString.Length - DecimalQty - 1, 1))
 
-                If m_Char.Trim <> convertnumber.Trim Then
-                    Select Case m_Char.Trim
+                If strDecimalSeparator.Trim <> strValueSeparator.Trim Then
+                    Select Case strDecimalSeparator.Trim
 
                         Case "."
                             strValue = strValue.Replace(".", "")
@@ -1183,7 +1183,7 @@ Module GlobalFunctions
                     End Select
                 End If
             Else
-                Select Case m_Char.Trim
+                Select Case strDecimalSeparator.Trim
 
                     Case "."
                         strValue = strValue.Replace(",", "")
