@@ -428,7 +428,7 @@ Public Class ClsContainerlists
         Dim loopcount As Integer = 0
         Dim oDt As SAPbouiCOM.DataTable
         Dim oColumn As SAPbouiCOM.EditTextColumn = Nothing
-        Dim oMatrix As SAPbouiCOM.Grid
+        Dim oGrid As SAPbouiCOM.Grid
         Dim oRec As Object = Nothing
         Try
             oForm = SBO_Application.Forms.Item(FormUID)
@@ -439,7 +439,7 @@ Public Class ClsContainerlists
             Dim Q1 As String = String.Format(DbRes.GetString("ContainerList00"), oCompany.CompanyDB)
             Dim boSet As SAPbobsCOM.Recordset
             Q1 = Q1 + queryString
-            oMatrix = oForm.Items.Item("grd").Specific
+            oGrid = oForm.Items.Item("grd").Specific
 
             oDt = oForm.DataSources.DataTables.Item("DT_0")
             ' Clear drops the columns as well as the rows, so the columns are added again on
@@ -553,40 +553,40 @@ Public Class ClsContainerlists
             Catch ex As Exception
 
             End Try
-            oMatrix.DataTable = oDt
+            oGrid.DataTable = oDt
 
-            For loopcount = 0 To oMatrix.Columns.Count - 1
-                oMatrix.Columns.Item(loopcount).Editable = False
+            For loopcount = 0 To oGrid.Columns.Count - 1
+                oGrid.Columns.Item(loopcount).Editable = False
                 ' Captions default to the data table column names, so these strings must match
                 ' the names added above. A renamed column loses right justification.
-                If oMatrix.Columns.Item(loopcount).TitleObject.Caption = "Weight" Or oMatrix.Columns.Item(loopcount).TitleObject.Caption = "Color" Or oMatrix.Columns.Item(loopcount).TitleObject.Caption = "Size" Or oMatrix.Columns.Item(loopcount).TitleObject.Caption = "Quantity" Or oMatrix.Columns.Item(loopcount).TitleObject.Caption = "WeightUnit" Then
-                    oMatrix.Columns.Item(loopcount).RightJustified = True
+                If oGrid.Columns.Item(loopcount).TitleObject.Caption = "Weight" Or oGrid.Columns.Item(loopcount).TitleObject.Caption = "Color" Or oGrid.Columns.Item(loopcount).TitleObject.Caption = "Size" Or oGrid.Columns.Item(loopcount).TitleObject.Caption = "Quantity" Or oGrid.Columns.Item(loopcount).TitleObject.Caption = "WeightUnit" Then
+                    oGrid.Columns.Item(loopcount).RightJustified = True
                 End If
             Next
             ' Columns 0 and 1 are addressed by position. They are DocEntry and Shipment # only
             ' because of the Add order above.
-            oMatrix.Columns.Item(0).TextStyle = SAPbouiCOM.BoTextStyle.ts_ITALIC
-            oMatrix.Columns.Item(0).FontSize = 11
-            oMatrix.Columns.Item(1).TextStyle = SAPbouiCOM.BoTextStyle.ts_BOLD
+            oGrid.Columns.Item(0).TextStyle = SAPbouiCOM.BoTextStyle.ts_ITALIC
+            oGrid.Columns.Item(0).FontSize = 11
+            oGrid.Columns.Item(1).TextStyle = SAPbouiCOM.BoTextStyle.ts_BOLD
             ' Grouping by the first three columns (DocEntry, Shipment #, BrokerId) inserts
             ' group rows into the grid. Grid row numbers then no longer match data table rows,
             ' and the link handler depends on this layout.
-            oMatrix.CollapseLevel = 3
-            oMatrix.AutoResizeColumns()
+            oGrid.CollapseLevel = 3
+            oGrid.AutoResizeColumns()
             ' Making DocEntry an edit text column with a linked object type gives it the link
             ' arrow that raises et_MATRIX_LINK_PRESSED, which Event_Stage_MatrixLinkPressed
             ' handles.
-            oMatrix.Columns.Item("DocEntry").Type = SAPbouiCOM.BoGridColumnType.gct_EditText
-            oColumn = oMatrix.Columns.Item("DocEntry")
+            oGrid.Columns.Item("DocEntry").Type = SAPbouiCOM.BoGridColumnType.gct_EditText
+            oColumn = oGrid.Columns.Item("DocEntry")
             oColumn.LinkedObjectType = "VALRABEX_CNTM"
             ' ObjType stays in the data table but is hidden from the grid.
-            oMatrix.Columns.Item("ObjType").Visible = False
+            oGrid.Columns.Item("ObjType").Visible = False
 
         Catch ex As Exception
             oRec.Close()
             Util_GenErrorLog("ShowContainer", ex, Nothing, Nothing, True)
         Finally
-            oMatrix = Nothing
+            oGrid = Nothing
             Util_ReleaseObject(oProgressBar)
             oProgressBar = Nothing
             oForm.Freeze(False)
@@ -622,20 +622,20 @@ Public Class ClsContainerlists
 
             If (pVal.ItemUID = "grd") AndAlso pVal.BeforeAction = True Then
 
-                Dim oMatrix As SAPbouiCOM.Grid = SBO_Application.Forms.Item(FormUID).Items.Item(pVal.ItemUID).Specific
+                Dim oGrid As SAPbouiCOM.Grid = SBO_Application.Forms.Item(FormUID).Items.Item(pVal.ItemUID).Specific
 
                 Select Case pVal.ColUID
 
                     Case "DocEntry"
-                        oDt = oMatrix.DataTable
+                        oDt = oGrid.DataTable
                         ' With the grid grouped, the link can be pressed on a group row. The
                         ' loop walks down to the first leaf at or below it, which belongs to
                         ' that group. GetDataTableRowIndex maps that leaf back to the data
                         ' table row that holds the DocEntry. Pressing on a leaf does nothing
                         ' here.
-                        If oMatrix.Rows.IsLeaf(pVal.Row) = False Then
-                            For r As Integer = pVal.Row To oMatrix.Rows.Count - 1
-                                If oMatrix.Rows.IsLeaf(r) = True Then
+                        If oGrid.Rows.IsLeaf(pVal.Row) = False Then
+                            For r As Integer = pVal.Row To oGrid.Rows.Count - 1
+                                If oGrid.Rows.IsLeaf(r) = True Then
 
                                     SBO_Application.ActivateMenuItem("VALRABEX_CNTM")
                                     oForm1 = SBO_Application.Forms.Item("VALRABEX_CNTM")
@@ -643,7 +643,7 @@ Public Class ClsContainerlists
                                     ' Find mode, the DocEntry in "0_U_E" and a click on "1"
                                     ' make the opened form look up and show that document.
                                     oForm1.Mode = SAPbouiCOM.BoFormMode.fm_FIND_MODE
-                                    oForm1.Items.Item("0_U_E").Specific.Value = Trim(oMatrix.DataTable.GetValue("DocEntry", oMatrix.GetDataTableRowIndex(r)))
+                                    oForm1.Items.Item("0_U_E").Specific.Value = Trim(oGrid.DataTable.GetValue("DocEntry", oGrid.GetDataTableRowIndex(r)))
                                     oForm1.Items.Item("1").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
                                     openfromModel = True
                                     oForm1.Freeze(False)
