@@ -616,7 +616,7 @@ Public Class ClsContainerlists
         Dim sValue As String
         Dim oDt As SAPbouiCOM.DataTable
         Dim oColumn As SAPbouiCOM.EditTextColumn = Nothing
-        Dim oForm1 As SAPbouiCOM.Form
+        Dim oContainerForm As SAPbouiCOM.Form
         Dim oLink As SAPbouiCOM.LinkedButton
         Try
 
@@ -638,15 +638,15 @@ Public Class ClsContainerlists
                                 If oGrid.Rows.IsLeaf(r) = True Then
 
                                     SBO_Application.ActivateMenuItem("VALRABEX_CNTM")
-                                    oForm1 = SBO_Application.Forms.Item("VALRABEX_CNTM")
-                                    oForm1.Freeze(True)
+                                    oContainerForm = SBO_Application.Forms.Item("VALRABEX_CNTM")
+                                    oContainerForm.Freeze(True)
                                     ' Find mode, the DocEntry in "0_U_E" and a click on "1"
                                     ' make the opened form look up and show that document.
-                                    oForm1.Mode = SAPbouiCOM.BoFormMode.fm_FIND_MODE
-                                    oForm1.Items.Item("0_U_E").Specific.Value = Trim(oGrid.DataTable.GetValue("DocEntry", oGrid.GetDataTableRowIndex(r)))
-                                    oForm1.Items.Item("1").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
+                                    oContainerForm.Mode = SAPbouiCOM.BoFormMode.fm_FIND_MODE
+                                    oContainerForm.Items.Item("0_U_E").Specific.Value = Trim(oGrid.DataTable.GetValue("DocEntry", oGrid.GetDataTableRowIndex(r)))
+                                    oContainerForm.Items.Item("1").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
                                     openfromModel = True
-                                    oForm1.Freeze(False)
+                                    oContainerForm.Freeze(False)
                                     Exit For
                                 End If
                             Next
