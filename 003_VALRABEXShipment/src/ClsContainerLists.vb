@@ -246,22 +246,22 @@ Public Class ClsContainerlists
         Dim oForm As SAPbouiCOM.Form = SBO_Application.Forms.Item(FormUID)
         Try
             oForm.Freeze(True)
-            Dim oCARD1 As SAPbouiCOM.EditText
-            Dim oCARD2 As SAPbouiCOM.EditText
+            Dim oCustomerCode As SAPbouiCOM.EditText
+            Dim oSupplierCode As SAPbouiCOM.EditText
 
 
-            oCARD1 = oForm.Items.Item("05").Specific
-            oCARD2 = oForm.Items.Item("012").Specific
+            oCustomerCode = oForm.Items.Item("05").Specific
+            oSupplierCode = oForm.Items.Item("012").Specific
 
             ' Acts only after a user change to the customer or supplier code, not on an inner
             ' event. A cleared code also clears its name field.
             If pVal.BeforeAction = False And (pVal.ItemUID = "05" Or pVal.ItemUID = "012") And pVal.ItemChanged = True And pVal.InnerEvent = False Then
 
-                If String.IsNullOrEmpty(oCARD1.Value.ToString) Then
+                If String.IsNullOrEmpty(oCustomerCode.Value.ToString) Then
                     oForm.DataSources.UserDataSources.Item("06").ValueEx = ""
                 End If
 
-                If String.IsNullOrEmpty(oCARD2.Value.ToString) Then
+                If String.IsNullOrEmpty(oSupplierCode.Value.ToString) Then
                     oForm.DataSources.UserDataSources.Item("013").ValueEx = ""
                 End If
 
