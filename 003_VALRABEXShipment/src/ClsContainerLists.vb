@@ -122,7 +122,7 @@ Public Class ClsContainerlists
     ''' It is called only for a newly loaded form.
     ''' </summary>
     Sub LoadStatus(ByRef pCombo As SAPbouiCOM.ComboBox)
-        Dim Q1 As String = ""
+        Dim strSQL As String = ""
         Dim _Data As New clsComboData
         Dim _Forms As SAPbouiCOM.Form
         Dim vCombobox As SAPbouiCOM.ComboBox
@@ -131,9 +131,9 @@ Public Class ClsContainerlists
             Dim vValues As SAPbouiCOM.ValidValues = pCombo.ValidValues
             _Forms = SBO_Application.Forms.Item("VALRABEX_SHPLIST")
             vCombobox = _Forms.Items.Item("010").Specific
-            Q1 = String.Format(DbRes.GetString("ContainerMgmt02"))
+            strSQL = String.Format(DbRes.GetString("ContainerMgmt02"))
             oRec = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
-            oRec.DoQuery(Q1)
+            oRec.DoQuery(strSQL)
             If oRec.EoF = False Then
                 oRec.MoveFirst()
                 While oRec.EoF = False
@@ -436,9 +436,9 @@ Public Class ClsContainerlists
 
             ' The filter text is appended straight onto this base query with no separator, so
             ' ContainerList00 must end where a condition can follow.
-            Dim Q1 As String = String.Format(DbRes.GetString("ContainerList00"), oCompany.CompanyDB)
+            Dim strSQL As String = String.Format(DbRes.GetString("ContainerList00"), oCompany.CompanyDB)
             Dim boSet As SAPbobsCOM.Recordset
-            Q1 = Q1 + queryString
+            strSQL = strSQL + queryString
             oGrid = oForm.Items.Item("grd").Specific
 
             oDt = oForm.DataSources.DataTables.Item("DT_0")
@@ -468,7 +468,7 @@ Public Class ClsContainerlists
             oDt.Columns.Add("ObjType", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric)
 
             boSet = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
-            boSet.DoQuery(Q1)
+            boSet.DoQuery(strSQL)
             ' The query runs twice. This recordset only supplies RecordCount to size the
             ' progress bar and is released at once, and GetQuery then reads the rows. The
             ' extra 1 keeps the bar maximum above zero when nothing matches, e.g. 0 rows gives
@@ -477,7 +477,7 @@ Public Class ClsContainerlists
             oProgressBar.Value = 0
             Util_ReleaseObject(boSet)
             boSet = Nothing
-            oRec = GetQuery(Q1)
+            oRec = GetQuery(strSQL)
 
             Do While oRec.Read
                 ' Rows.Add(1) appends one row, so Rows.Count - 1 is the index of the row just
