@@ -2016,18 +2016,18 @@ Public Class Menu
             'copy Sale Order to Delivery
             Select Case pVal.MenuUID
                 Case "CopyToShipping"
-                    Dim UId As String
-                    Dim SONo As String
+                    Dim strCardCode As String
+                    Dim strPODocEntry As String
                     Dim oCopyFromSOPO As New ClsCopyFromSOPO
                     Dim oKey As Object = Nothing
 
                     If pVal.BeforeAction = False And pVal.InnerEvent = False Then
                         ' The active form must have an OPOR data source, and DocEntry and CardCode
                         ' are read from its first row. An empty DocEntry skips the copy.
-                        SONo = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPOR").GetValue("DocEntry", 0)
-                        UId = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPOR").GetValue("CardCode", 0)
-                        If Not String.IsNullOrEmpty(SONo) Then
-                            oCopyFromSOPO.Load(SONo, "22", 1, False, "%")
+                        strPODocEntry = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPOR").GetValue("DocEntry", 0)
+                        strCardCode = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPOR").GetValue("CardCode", 0)
+                        If Not String.IsNullOrEmpty(strPODocEntry) Then
+                            oCopyFromSOPO.Load(strPODocEntry, "22", 1, False, "%")
                             oCopyFromSOPO = Nothing
                         End If
                     End If
