@@ -2046,17 +2046,17 @@ Public Class Menu
                     Dim oRs As Object = Nothing
                     Dim oSQLString As String
                     Dim ocardcode As String
-                    Dim oDocNum As String
+                    Dim oDocEntry As String
 
                     If Not pVal.BeforeAction And Not pVal.InnerEvent Then
                         ' The active form must have an OPDN data source. Both values come from its
                         ' first row and are read before menu 2310 changes the active form.
-                        oDocNum = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPDN").GetValue("DocEntry", 0)
+                        oDocEntry = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPDN").GetValue("DocEntry", 0)
                         ocardcode = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPDN").GetValue("CardCode", 0)
                         ' When ContainerLandedCost04 returns zero, the method stops here before
                         ' anything is opened or frozen, so no Freeze(False) is needed on this
                         ' path.
-                        If GetScalar(String.Format(DbRes.GetString("ContainerLandedCost04"), oDocNum), Nothing) = 0 Then
+                        If GetScalar(String.Format(DbRes.GetString("ContainerLandedCost04"), oDocEntry), Nothing) = 0 Then
                             SBO_Application.MessageBox("There is not any Landed Cost Linked for this Good Receipt PO", 1, "OK", "", "")
                             Exit Sub
                         End If
@@ -2075,14 +2075,14 @@ Public Class Menu
 
                             oForm = SBO_Application.Forms.ActiveForm
                             oEdit = oForm.Items.Item("6").Specific
-                            oEdit.Value = GetDocumentNum("OPDN", oDocNum.Trim)
+                            oEdit.Value = GetDocumentNum("OPDN", oDocEntry.Trim)
                             oForm.Items.Item("1").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
 
                             oForm = SBO_Application.Forms.ActiveForm
                             oForm.Items.Item("53").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
 
                             oMatrix = oForm.Items.Item("54").Specific
-                            oSQLString = String.Format(DbRes.GetString("GRPOLandedCost01"), oDocNum)
+                            oSQLString = String.Format(DbRes.GetString("GRPOLandedCost01"), oDocEntry)
                             oRs = GetQuery(oSQLString)
 
                             ' oRs is late bound and must offer Read, Item and Close. Every query
