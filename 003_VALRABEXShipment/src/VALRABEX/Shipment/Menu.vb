@@ -2091,10 +2091,10 @@ Public Class Menu
                             ' lines.
                             Do While oRs.Read
                                 For i As Integer = 1 To oMatrix.RowCount
-                                    Dim otmp As String = oMatrix.GetCellSpecific("1", i).value.ToString.Trim
+                                    Dim oCostName As String = oMatrix.GetCellSpecific("1", i).value.ToString.Trim
                                     ' Only the matrix text is trimmed before this exact,
                                     ' case-sensitive comparison.
-                                    If otmp = oRs.Item("AlcName") Then
+                                    If oCostName = oRs.Item("AlcName") Then
                                         oCol = oMatrix.Columns.Item("2")
                                         oCell = oCol.Cells.Item(i)
                                         oCombo = oCell.Specific
