@@ -161,10 +161,10 @@ Module Module1
             Select Case pVal.FormTypeEx
                 Case "142", "139", "143", "651"
                     'clsSapForms
-                    Dim oLang As clsSapForms
-                    oLang = New clsSapForms
-                    oLang.Main_Events(FormUID, pVal, BubbleEvent)
-                    oLang = Nothing
+                    Dim oSapForms As clsSapForms
+                    oSapForms = New clsSapForms
+                    oSapForms.Main_Events(FormUID, pVal, BubbleEvent)
+                    oSapForms = Nothing
 
                 Case "VALRABEX_APRTEX_SETUP"
                     'clsSetup
