@@ -124,7 +124,7 @@ Module Module1
                     Dim oDBDataSource As SAPbouiCOM.DBDataSource
                     ' This count is not reset for each data source. Rows from every
                     ' @VALRABEX_UPCLABEL source on the form are added together.
-                    Dim sFlag As Integer = 0
+                    Dim iPrintCCount As Integer = 0
                     For i As Integer = 0 To oForm.DataSources.DBDataSources.Count - 1
                         oDBDataSource = oForm.DataSources.DBDataSources.Item(i)
                         ' Item 1 is blocked on any form that carries the style-status table,
@@ -143,8 +143,8 @@ Module Module1
                                 ' the click is blocked at the third row.
                                 For l As Integer = 0 To oDBDataSource.Size - 1
                                     If oDBDataSource.GetValue("U_Print", l).Trim = "C" Then
-                                        sFlag = sFlag + 1
-                                        If sFlag > 1 Then
+                                        iPrintCCount = iPrintCCount + 1
+                                        If iPrintCCount > 1 Then
                                             SAPbouiCOM.Framework.Application.SBO_Application.StatusBar.SetText(package_for_SAP & " - " & "You can't create more then one UPC Labels Types withc Print is Shipment Print Report", SAPbouiCOM.BoMessageTime.bmt_Medium, SAPbouiCOM.BoStatusBarMessageType.smt_Error)
                                             BubbleEvent = False
                                             Return
