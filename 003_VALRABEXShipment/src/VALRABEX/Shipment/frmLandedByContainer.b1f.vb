@@ -104,25 +104,25 @@ Friend Class frmLandedByContainer
         
         
         Dim oDT As SAPbouiCOM.DataTable = Nothing
-        Dim odtTarget As SAPbobsCOM.UserTable = Nothing
+        Dim oUserTable As SAPbobsCOM.UserTable = Nothing
         
         Try
 
             oDT = Me.UIAPIRawForm.DataSources.DataTables.Item("DT_DATA")
-            odtTarget = GlobalCompany.oCompany.UserTables.Item("VALRABEX_LANDEDBYCNTM")
+            oUserTable = GlobalCompany.oCompany.UserTables.Item("VALRABEX_LANDEDBYCNTM")
 
             For i As Integer = 0 To oDT.Rows.Count - 1
 
                 ' Rows whose code has no record in the table are skipped without any message.
-                If odtTarget.GetByKey(CStr(oDT.GetValue("code", i))) = True Then
+                If oUserTable.GetByKey(CStr(oDT.GetValue("code", i))) = True Then
 
-                    odtTarget.UserFields.Fields.Item("U_OhType").Value = oDT.GetValue("type", i)
-                    odtTarget.UserFields.Fields.Item("U_CostSum").Value = oDT.GetValue("cost", i)
-                    odtTarget.UserFields.Fields.Item("U_InCustCalc").Value = oDT.GetValue("customs", i)
+                    oUserTable.UserFields.Fields.Item("U_OhType").Value = oDT.GetValue("type", i)
+                    oUserTable.UserFields.Fields.Item("U_CostSum").Value = oDT.GetValue("cost", i)
+                    oUserTable.UserFields.Fields.Item("U_InCustCalc").Value = oDT.GetValue("customs", i)
 
                     ' The first failed update stops the loop, and rows updated before it stay
                     ' saved.
-                    If odtTarget.Update() <> 0 Then
+                    If oUserTable.Update() <> 0 Then
                         SAPbouiCOM.Framework.Application.SBO_Application.StatusBar.SetText("Apparel and Footwear - " & GlobalCompany.oCompany.GetLastErrorDescription(), SAPbouiCOM.BoMessageTime.bmt_Short, SAPbouiCOM.BoStatusBarMessageType.smt_Error)
                         Return False
                     End If
@@ -136,7 +136,7 @@ Friend Class frmLandedByContainer
         Finally
             ' Runs in Finally so the user table object is released on every exit, including the
             ' early Return False.
-            Call Util_ReleaseObject(odtTarget)
+            Call Util_ReleaseObject(oUserTable)
         End Try
 
         Return True
