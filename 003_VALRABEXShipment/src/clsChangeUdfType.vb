@@ -593,14 +593,14 @@ Public Class clsChangeUdfType
         End Try
     End Sub
 
-    Private Function GetFieldType(ByVal mType As String, ByVal mSubType As String) As SAPbobsCOM.BoFieldTypes
+    Private Function GetFieldType(ByVal pType As String, ByVal pSubType As String) As SAPbobsCOM.BoFieldTypes
         Try
 
-            Select Case mType
+            Select Case pType
                 Case "A"
                     ' Alphanumeric with the Text subtype is stored as a memo field. Every other
                     ' alphanumeric subtype stays db_Alpha.
-                    If mSubType = "T" Then
+                    If pSubType = "T" Then
                         Return SAPbobsCOM.BoFieldTypes.db_Memo
                     Else
                         Return SAPbobsCOM.BoFieldTypes.db_Alpha
@@ -628,24 +628,24 @@ Public Class clsChangeUdfType
     ''' This is the reverse of GetFieldType: a memo field maps back to "G" only for Image or Link
     ''' subtypes and to "A" otherwise. This keeps Text fields under Alphanumeric.
     ''' </summary>
-    Private Function GetInternalType(ByVal mtype As SAPbobsCOM.BoFieldTypes, ByVal mSubType As SAPbobsCOM.BoFldSubTypes) As String
+    Private Function GetInternalType(ByVal pType As SAPbobsCOM.BoFieldTypes, ByVal pSubType As SAPbobsCOM.BoFldSubTypes) As String
         Try
-            If mtype = SAPbobsCOM.BoFieldTypes.db_Alpha Then
+            If pType = SAPbobsCOM.BoFieldTypes.db_Alpha Then
                 Return "A"
             End If
-            If mtype = SAPbobsCOM.BoFieldTypes.db_Numeric Then
+            If pType = SAPbobsCOM.BoFieldTypes.db_Numeric Then
                 Return "N"
             End If
-            If mtype = SAPbobsCOM.BoFieldTypes.db_Date Then
+            If pType = SAPbobsCOM.BoFieldTypes.db_Date Then
                 Return "D"
             End If
-            If mtype = SAPbobsCOM.BoFieldTypes.db_Float Then
+            If pType = SAPbobsCOM.BoFieldTypes.db_Float Then
                 Return "U"
             End If
-            If mtype = SAPbobsCOM.BoFieldTypes.db_Memo Then
+            If pType = SAPbobsCOM.BoFieldTypes.db_Memo Then
                 ' Any memo subtype other than Image or Link falls to "A", matching the Text
                 ' mapping in GetFieldType.
-                If mSubType = SAPbobsCOM.BoFldSubTypes.st_Image Or mSubType = SAPbobsCOM.BoFldSubTypes.st_Link Then
+                If pSubType = SAPbobsCOM.BoFldSubTypes.st_Image Or pSubType = SAPbobsCOM.BoFldSubTypes.st_Link Then
                     Return "G"
                 Else
                     Return "A"
@@ -657,17 +657,17 @@ Public Class clsChangeUdfType
         End Try
     End Function
 
-    Private Function GetFieldSubType(ByVal type As String, ByVal mSubType As String) As SAPbobsCOM.BoFldSubTypes
+    Private Function GetFieldSubType(ByVal type As String, ByVal pSubType As String) As SAPbobsCOM.BoFldSubTypes
         Try
             Select Case type
                 Case "A"
-                    If mSubType = "R" Then
+                    If pSubType = "R" Then
                         Return SAPbobsCOM.BoFldSubTypes.st_None
-                    ElseIf mSubType = "A" Then
+                    ElseIf pSubType = "A" Then
                         Return SAPbobsCOM.BoFldSubTypes.st_Address
-                    ElseIf mSubType = "P" Then
+                    ElseIf pSubType = "P" Then
                         Return SAPbobsCOM.BoFldSubTypes.st_Phone
-                    ElseIf mSubType = "T" Then
+                    ElseIf pSubType = "T" Then
                         Return SAPbobsCOM.BoFldSubTypes.st_None
                     End If
 
@@ -675,31 +675,31 @@ Public Class clsChangeUdfType
                     Return SAPbobsCOM.BoFldSubTypes.st_None
 
                 Case "D"
-                    If mSubType = "D" Then
+                    If pSubType = "D" Then
                         Return SAPbobsCOM.BoFldSubTypes.st_None
-                    ElseIf mSubType = "H" Then
+                    ElseIf pSubType = "H" Then
                         Return SAPbobsCOM.BoFldSubTypes.st_Time
                     End If
 
                 Case "U"
-                    If mSubType = "R" Then
+                    If pSubType = "R" Then
                         Return SAPbobsCOM.BoFldSubTypes.st_Rate
-                    ElseIf mSubType = "A" Then
+                    ElseIf pSubType = "A" Then
                         Return SAPbobsCOM.BoFldSubTypes.st_Sum
-                    ElseIf mSubType = "P" Then
+                    ElseIf pSubType = "P" Then
                         Return SAPbobsCOM.BoFldSubTypes.st_Price
-                    ElseIf mSubType = "Q" Then
+                    ElseIf pSubType = "Q" Then
                         Return SAPbobsCOM.BoFldSubTypes.st_Quantity
-                    ElseIf mSubType = "%" Then
+                    ElseIf pSubType = "%" Then
                         Return SAPbobsCOM.BoFldSubTypes.st_Percentage
-                    ElseIf mSubType = "M" Then
+                    ElseIf pSubType = "M" Then
                         Return SAPbobsCOM.BoFldSubTypes.st_Measurement
                     End If
 
                 Case "G"
-                    If mSubType = "L" Then
+                    If pSubType = "L" Then
                         Return SAPbobsCOM.BoFldSubTypes.st_Link
-                    ElseIf mSubType = "I" Then
+                    ElseIf pSubType = "I" Then
                         Return SAPbobsCOM.BoFldSubTypes.st_Image
                     End If
 
@@ -716,21 +716,21 @@ Public Class clsChangeUdfType
     ''' <summary>
     ''' Display name of a stored type, grouping memo fields the same way GetInternalType does.
     ''' </summary>
-    Private Function LoadFieldType(ByVal mType As SAPbobsCOM.BoFieldTypes, ByVal SubtypeId As SAPbobsCOM.BoFldSubTypes) As String
+    Private Function LoadFieldType(ByVal pType As SAPbobsCOM.BoFieldTypes, ByVal SubtypeId As SAPbobsCOM.BoFldSubTypes) As String
         Try
-            If mType = SAPbobsCOM.BoFieldTypes.db_Alpha Then
+            If pType = SAPbobsCOM.BoFieldTypes.db_Alpha Then
                 Return "Alphanumeric"
             End If
-            If mType = SAPbobsCOM.BoFieldTypes.db_Numeric Then
+            If pType = SAPbobsCOM.BoFieldTypes.db_Numeric Then
                 Return "Numeric"
             End If
-            If mType = SAPbobsCOM.BoFieldTypes.db_Date Then
+            If pType = SAPbobsCOM.BoFieldTypes.db_Date Then
                 Return "Date/Time"
             End If
-            If mType = SAPbobsCOM.BoFieldTypes.db_Float Then
+            If pType = SAPbobsCOM.BoFieldTypes.db_Float Then
                 Return "Units and Totals"
             End If
-            If mType = SAPbobsCOM.BoFieldTypes.db_Memo Then
+            If pType = SAPbobsCOM.BoFieldTypes.db_Memo Then
                 If SubtypeId = SAPbobsCOM.BoFldSubTypes.st_Image Or SubtypeId = SAPbobsCOM.BoFldSubTypes.st_Link Then
                     Return "General"
                 Else
