@@ -188,9 +188,9 @@ Public Class clsChangeUdfType
         Dim oLData As New clsComboData
         Dim oData As System.Data.DataTable = Nothing
         Dim ocomboTable As SAPbouiCOM.ComboBox = Nothing
-        Dim NewTable As SAPbouiCOM.DataTable = Nothing
+        Dim oHeaderTable As SAPbouiCOM.DataTable = Nothing
         Try
-            NewTable = oForm.DataSources.DataTables.Item("DT_Header")
+            oHeaderTable = oForm.DataSources.DataTables.Item("DT_Header")
             ocomboTable = CType(oForm.Items.Item("cmbTable").Specific, SAPbouiCOM.ComboBox)
             oLData.LoadVALRABEXField(CType(oForm.Items.Item("cmbUdf").Specific, SAPbouiCOM.ComboBox), ocomboTable.Selected.Value)
             oLData = Nothing
@@ -202,10 +202,10 @@ Public Class clsChangeUdfType
 
                 'LOADING UDO NAME VALUE SEARCHING IN LINE TABLE AN UDO LINE
                 If oData.Rows.Count > 0 Then
-                    NewTable.SetValue("udoname", 0, oData.Rows(0).Item("UdoName"))
-                    NewTable.SetValue("father", 0, oData.Rows(0).Item("Father"))
-                    NewTable.SetValue("child", 0, oData.Rows(0).Item("Child"))
-                    NewTable.SetValue("udotype", 0, oData.Rows(0).Item("UdoType"))
+                    oHeaderTable.SetValue("udoname", 0, oData.Rows(0).Item("UdoName"))
+                    oHeaderTable.SetValue("father", 0, oData.Rows(0).Item("Father"))
+                    oHeaderTable.SetValue("child", 0, oData.Rows(0).Item("Child"))
+                    oHeaderTable.SetValue("udotype", 0, oData.Rows(0).Item("UdoType"))
                     Exit Sub
                 End If
 
@@ -214,25 +214,25 @@ Public Class clsChangeUdfType
 
                 'LOADING UDO NAME VALUE SEARCHING IN HEADER TABLE AN UDO LINE
                 If oData.Rows.Count > 0 Then
-                    NewTable.SetValue("udoname", 0, oData.Rows(0).Item("UdoName"))
-                    NewTable.SetValue("father", 0, oData.Rows(0).Item("Father"))
-                    NewTable.SetValue("child", 0, "")
-                    NewTable.SetValue("udotype", 0, oData.Rows(0).Item("UdoType"))
+                    oHeaderTable.SetValue("udoname", 0, oData.Rows(0).Item("UdoName"))
+                    oHeaderTable.SetValue("father", 0, oData.Rows(0).Item("Father"))
+                    oHeaderTable.SetValue("child", 0, "")
+                    oHeaderTable.SetValue("udotype", 0, oData.Rows(0).Item("UdoType"))
                 Else
-                    NewTable.SetValue("udoname", 0, "")
-                    NewTable.SetValue("father", 0, "")
-                    NewTable.SetValue("child", 0, "")
-                    NewTable.SetValue("udotype", 0, "")
+                    oHeaderTable.SetValue("udoname", 0, "")
+                    oHeaderTable.SetValue("father", 0, "")
+                    oHeaderTable.SetValue("child", 0, "")
+                    oHeaderTable.SetValue("udotype", 0, "")
                 End If
 
             Else
                 'CLEAR UDO DATA
-                NewTable.SetValue("udoname", 0, "")
-                NewTable.SetValue("father", 0, "")
-                NewTable.SetValue("child", 0, "")
-                NewTable.SetValue("udotype", 0, "")
-                NewTable.SetValue("udfname", 0, "")
-                NewTable.SetValue("type", 0, "")
+                oHeaderTable.SetValue("udoname", 0, "")
+                oHeaderTable.SetValue("father", 0, "")
+                oHeaderTable.SetValue("child", 0, "")
+                oHeaderTable.SetValue("udotype", 0, "")
+                oHeaderTable.SetValue("udfname", 0, "")
+                oHeaderTable.SetValue("type", 0, "")
             End If
 
         Catch ex As Exception
@@ -250,10 +250,10 @@ Public Class clsChangeUdfType
         Dim sUdf, sTable As String
         Dim oData As System.Data.DataTable = Nothing
         Dim oCom As SAPbouiCOM.ComboBox = Nothing
-        Dim oNewTable As SAPbouiCOM.DataTable = Nothing
+        Dim oHeaderTable As SAPbouiCOM.DataTable = Nothing
         Try
             oForm = SBO_Application.Forms.Item("VALRABEX_CHANGETYPE")
-            oNewTable = oForm.DataSources.DataTables.Item("DT_Header")
+            oHeaderTable = oForm.DataSources.DataTables.Item("DT_Header")
             oCom = CType(oForm.Items.Item("cmbUdf").Specific, SAPbouiCOM.ComboBox)
             sUdf = oCom.Selected.Value
             oCom = CType(oForm.Items.Item("cmbTable").Specific, SAPbouiCOM.ComboBox)
@@ -272,9 +272,9 @@ Public Class clsChangeUdfType
 
             ' This "type" value is what ValidateForm checks, so a field has to be picked before
             ' saving is allowed.
-            oNewTable.SetValue("type", 0, GetInternalType(lFieldType, lFieldSubType))
-            oNewTable.SetValue("typeName", 0, LoadFieldType(lFieldType, lFieldSubType))
-            oNewTable.SetValue("sTypeName", 0, LoadFieldSubType(lFieldType, lFieldSubType))
+            oHeaderTable.SetValue("type", 0, GetInternalType(lFieldType, lFieldSubType))
+            oHeaderTable.SetValue("typeName", 0, LoadFieldType(lFieldType, lFieldSubType))
+            oHeaderTable.SetValue("sTypeName", 0, LoadFieldSubType(lFieldType, lFieldSubType))
 
         Catch ex As Exception
             Call GlobalFunctions.Util_GenErrorLog("SelectTypeField", ex, Nothing, Nothing, True)
@@ -410,22 +410,22 @@ Public Class clsChangeUdfType
     Private Function LoadUDOValues(ByVal oData As System.Data.DataTable) As System.Data.DataTable
         Dim sSql As String
         Dim oForm As SAPbouiCOM.Form = Nothing
-        Dim oNewTable As SAPbouiCOM.DataTable = Nothing
+        Dim oHeaderTable As SAPbouiCOM.DataTable = Nothing
         Dim oSelectTable As System.Data.DataTable = Nothing
         Dim sField As String = String.Empty
         Dim cm As String = Chr(34)
         Try
             oForm = SBO_Application.Forms.Item("VALRABEX_CHANGETYPE")
-            oNewTable = oForm.DataSources.DataTables.Item("DT_Header")
+            oHeaderTable = oForm.DataSources.DataTables.Item("DT_Header")
             ' The alias is quoted as a column identifier. For example, an AliasID of "Color" gives
             ' "U_Color" wrapped in double quotes.
             sField = cm & "U_" & oData.Rows(0).Item("AliasID").ToString.Trim & cm
             ' Master data ("1") is keyed by Code and documents ("3") by DocEntry. A non-empty
             ' child adds LineId to the key. For any other udotype no query runs and Nothing is
             ' returned.
-            Select Case oNewTable.GetValue("udotype", 0)
+            Select Case oHeaderTable.GetValue("udotype", 0)
                 Case "1"   'MASTER DATA
-                    If Not String.IsNullOrEmpty(CType(oNewTable.GetValue("child", 0), String)) Then
+                    If Not String.IsNullOrEmpty(CType(oHeaderTable.GetValue("child", 0), String)) Then
                         sSql = String.Format(GlobalObjects.DbRes.GetString("chaneudftype04"), " ""Code"", ""LineId"", " & sField, mTable, oCompany.CompanyDB)
                         oSelectTable = GlobalFunctions.GetQueryDT(sSql)
 
@@ -435,7 +435,7 @@ Public Class clsChangeUdfType
                     End If
 
                 Case "3"    'DOCUMENT
-                    If Not String.IsNullOrEmpty(CType(oNewTable.GetValue("child", 0), String)) Then
+                    If Not String.IsNullOrEmpty(CType(oHeaderTable.GetValue("child", 0), String)) Then
                         sSql = String.Format(GlobalObjects.DbRes.GetString("chaneudftype04"), """DocEntry"", ""LineId"", " & sField, mTable, oCompany.CompanyDB)
                         oSelectTable = GlobalFunctions.GetQueryDT(sSql)
                     Else
@@ -459,14 +459,14 @@ Public Class clsChangeUdfType
     Private Function SaveUDOValues(ByVal oData As System.Data.DataTable, ByRef oSelectTable As System.Data.DataTable) As Boolean
         Dim oClsUDO As New clsManageUDOdata
         Dim oForm As SAPbouiCOM.Form = Nothing
-        Dim oNewTable As SAPbouiCOM.DataTable = Nothing
+        Dim oHeaderTable As SAPbouiCOM.DataTable = Nothing
         Dim rField As clsManageUDOdata.stRecordLine(,) = Nothing
         Try
             oForm = SBO_Application.Forms.Item("VALRABEX_CHANGETYPE")
-            oNewTable = oForm.DataSources.DataTables.Item("DT_Header")
-            Select Case oNewTable.GetValue("udotype", 0)
+            oHeaderTable = oForm.DataSources.DataTables.Item("DT_Header")
+            Select Case oHeaderTable.GetValue("udotype", 0)
                 Case "1"
-                    If Not String.IsNullOrEmpty(CType(oNewTable.GetValue("child", 0), String)) Then
+                    If Not String.IsNullOrEmpty(CType(oHeaderTable.GetValue("child", 0), String)) Then
                         If oSelectTable.Rows.Count > 0 Then
                             ' A single element is reused for every row, because only this one
                             ' field is written back per record.
@@ -480,7 +480,7 @@ Public Class clsChangeUdfType
 
                                 ' The first row that fails stops the loop and returns False, and
                                 ' the caller then rolls back the whole transaction.
-                                If Not oClsUDO.UpdateUDORecordMasterDataLines(CType(oNewTable.GetValue("udoname", 0), String), CStr(oSelectTable.Rows(line).Item("Code")), CType(oNewTable.GetValue("child", 0), String), rField, "Code", CInt(oSelectTable.Rows(line).Item("LineId"))) Then
+                                If Not oClsUDO.UpdateUDORecordMasterDataLines(CType(oHeaderTable.GetValue("udoname", 0), String), CStr(oSelectTable.Rows(line).Item("Code")), CType(oHeaderTable.GetValue("child", 0), String), rField, "Code", CInt(oSelectTable.Rows(line).Item("LineId"))) Then
                                     Return False
                                 End If
                             Next
@@ -491,7 +491,7 @@ Public Class clsChangeUdfType
                             For line As Integer = 0 To oSelectTable.Rows.Count - 1
                                 rField(0, 0).FiedName = "U_" & oData.Rows(0).Item("AliasID").ToString.Trim
                                 rField(0, 0).FieldValue = Convert.ToString(oSelectTable.Rows(line).Item("U_" & oData.Rows(0).Item("AliasID").ToString.Trim), Globalization.CultureInfo.InvariantCulture)
-                                If Not oClsUDO.UpdateUDORecordMasterData(CType(oNewTable.GetValue("udoname", 0), String), CStr(oSelectTable.Rows(line).Item("Code")), rField) Then
+                                If Not oClsUDO.UpdateUDORecordMasterData(CType(oHeaderTable.GetValue("udoname", 0), String), CStr(oSelectTable.Rows(line).Item("Code")), rField) Then
                                     Return False
                                 End If
                             Next
@@ -499,13 +499,13 @@ Public Class clsChangeUdfType
                     End If
 
                 Case "3"
-                    If Not String.IsNullOrEmpty(CType(oNewTable.GetValue("child", 0), String)) Then
+                    If Not String.IsNullOrEmpty(CType(oHeaderTable.GetValue("child", 0), String)) Then
                         If oSelectTable.Rows.Count > 0 Then
                             ReDim rField(0, 0)
                             For line As Integer = 0 To oSelectTable.Rows.Count - 1
                                 rField(0, 0).FiedName = "U_" & oData.Rows(0).Item("AliasID").ToString.Trim
                                 rField(0, 0).FieldValue = Convert.ToString(oSelectTable.Rows(line).Item("U_" & oData.Rows(0).Item("AliasID").ToString.Trim), Globalization.CultureInfo.InvariantCulture)
-                                If Not oClsUDO.UpdateUDORecordDocumentLines(CType(oNewTable.GetValue("udoname", 0), String), CType(oNewTable.GetValue("child", 0), String), rField, CStr(oSelectTable.Rows(line).Item("DocEntry")), CInt(oSelectTable.Rows(line).Item("LineId"))) Then
+                                If Not oClsUDO.UpdateUDORecordDocumentLines(CType(oHeaderTable.GetValue("udoname", 0), String), CType(oHeaderTable.GetValue("child", 0), String), rField, CStr(oSelectTable.Rows(line).Item("DocEntry")), CInt(oSelectTable.Rows(line).Item("LineId"))) Then
                                     Return False
                                 End If
                             Next
@@ -516,7 +516,7 @@ Public Class clsChangeUdfType
                             For line As Integer = 0 To oSelectTable.Rows.Count - 1
                                 rField(0, 0).FiedName = "U_" & oData.Rows(0).Item("AliasID").ToString.Trim
                                 rField(0, 0).FieldValue = Convert.ToString(oSelectTable.Rows(line).Item("U_" & oData.Rows(0).Item("AliasID").ToString.Trim), Globalization.CultureInfo.InvariantCulture)
-                                If Not oClsUDO.UpdateUDORecordDocument(CType(oNewTable.GetValue("udoname", 0), String), CStr(oSelectTable.Rows(line).Item("DocEntry")), rField) Then
+                                If Not oClsUDO.UpdateUDORecordDocument(CType(oHeaderTable.GetValue("udoname", 0), String), CStr(oSelectTable.Rows(line).Item("DocEntry")), rField) Then
                                     Return False
                                 End If
                             Next
