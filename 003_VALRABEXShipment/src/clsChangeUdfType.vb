@@ -413,13 +413,13 @@ Public Class clsChangeUdfType
         Dim oHeaderTable As SAPbouiCOM.DataTable = Nothing
         Dim oSelectTable As System.Data.DataTable = Nothing
         Dim sField As String = String.Empty
-        Dim cm As String = Chr(34)
+        Dim strQuote As String = Chr(34)
         Try
             oForm = SBO_Application.Forms.Item("VALRABEX_CHANGETYPE")
             oHeaderTable = oForm.DataSources.DataTables.Item("DT_Header")
             ' The alias is quoted as a column identifier. For example, an AliasID of "Color" gives
             ' "U_Color" wrapped in double quotes.
-            sField = cm & "U_" & oData.Rows(0).Item("AliasID").ToString.Trim & cm
+            sField = strQuote & "U_" & oData.Rows(0).Item("AliasID").ToString.Trim & strQuote
             ' Master data ("1") is keyed by Code and documents ("3") by DocEntry. A non-empty
             ' child adds LineId to the key. For any other udotype no query runs and Nothing is
             ' returned.
