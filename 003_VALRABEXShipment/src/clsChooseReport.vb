@@ -234,7 +234,7 @@ Public Class clsChooseReport
     Private Sub Event_ItemPressed(ByVal FormUID As String, ByRef pVal As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean)
         Dim oCrystal As New clsCryRepPrinting
         Dim oForm As SAPbouiCOM.Form
-        Dim oDt, oDt2, oDts As SAPbouiCOM.DataTable
+        Dim oDt, oDtDParams, oDtParams As SAPbouiCOM.DataTable
         Dim oMatrix As SAPbouiCOM.Matrix
         Dim v As Integer
         Dim oSParams As New SortedList
@@ -247,8 +247,8 @@ Public Class clsChooseReport
         Try
             oForm = SBO_Application.Forms.Item(FormUID)
             oDt = oForm.DataSources.DataTables.Item("dt")
-            oDts = oForm.DataSources.DataTables.Item("dt_params")
-            oDt2 = oForm.DataSources.DataTables.Item("dt_dparams")
+            oDtParams = oForm.DataSources.DataTables.Item("dt_params")
+            oDtDParams = oForm.DataSources.DataTables.Item("dt_dparams")
             Select Case pVal.ItemUID
                 Case "1"
                     oMatrix = oForm.Items.Item("matrix").Specific
@@ -259,10 +259,10 @@ Public Class clsChooseReport
                     If v < 1 Then
                         Exit Sub
                     End If
-                    For v2 = 0 To oDts.Rows.Count - 1
+                    For v2 = 0 To oDtParams.Rows.Count - 1
                         ' Names come from dt_params, which was filled from a SortedList, so
                         ' they do not repeat here.
-                        oSParams.Add(oDts.GetValue("name", v2), oDts.GetValue("value", v2))
+                        oSParams.Add(oDtParams.GetValue("name", v2), oDtParams.GetValue("value", v2))
                     Next
                     crreport = oForm.Items.Item("tbx_title").Specific.Value
                     oCrystal.OpenCrystal(crreport)
@@ -291,9 +291,9 @@ Public Class clsChooseReport
                     End If
                     ' Only the MenuEvent overload that takes pDParams puts rows in dt_dparams,
                     ' so the other overloads always use the two-argument LoadReport.
-                    If oDt2.Rows.Count > 0 Then
-                        For v2 = 0 To oDt2.Rows.Count - 1
-                            oSDparams.Add(oDt2.GetValue("name", v2), oDt2.GetValue("value", v2))
+                    If oDtDParams.Rows.Count > 0 Then
+                        For v2 = 0 To oDtDParams.Rows.Count - 1
+                            oSDparams.Add(oDtDParams.GetValue("name", v2), oDtDParams.GetValue("value", v2))
                         Next
                         oCrystal.LoadReport(oDt.GetValue("code", v - 1), oSParams, oSDparams)
                     Else
@@ -319,7 +319,7 @@ Public Class clsChooseReport
             oMatrix = Nothing
             oDt = Nothing
             Util_ReleaseObject(oCrystal)
-            oDts = Nothing
+            oDtParams = Nothing
         End Try
     End Sub
 
