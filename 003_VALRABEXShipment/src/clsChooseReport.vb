@@ -236,7 +236,7 @@ Public Class clsChooseReport
         Dim oForm As SAPbouiCOM.Form
         Dim oDt, oDtDParams, oDtParams As SAPbouiCOM.DataTable
         Dim oMatrix As SAPbouiCOM.Matrix
-        Dim v As Integer
+        Dim iSelectedRow As Integer
         Dim oSParams As New SortedList
         Dim v2 As Integer
         Dim oSDparams As New SortedList
@@ -253,10 +253,10 @@ Public Class clsChooseReport
                 Case "1"
                     oMatrix = oForm.Items.Item("matrix").Specific
                     ' Matrix rows are 1-based and a value below 1 means no row is selected.
-                    ' Data table rows are 0-based, so matrix row 3 is data table row 2 (v -
+                    ' Data table rows are 0-based, so matrix row 3 is data table row 2 (iSelectedRow -
                     ' 1).
-                    v = oMatrix.GetNextSelectedRow
-                    If v < 1 Then
+                    iSelectedRow = oMatrix.GetNextSelectedRow
+                    If iSelectedRow < 1 Then
                         Exit Sub
                     End If
                     For v2 = 0 To oDtParams.Rows.Count - 1
@@ -268,7 +268,7 @@ Public Class clsChooseReport
                     oCrystal.OpenCrystal(crreport)
 
                     'This is an ugly fix but in the meantime is necessary
-                    Dim sCode As String = oDt.GetValue("code", v - 1)
+                    Dim sCode As String = oDt.GetValue("code", iSelectedRow - 1)
                     ' On HANA only, and only for the inventory status setup with one of these
                     ' two report files, the company database is passed as the "database"
                     ' parameter.
@@ -295,9 +295,9 @@ Public Class clsChooseReport
                         For v2 = 0 To oDtDParams.Rows.Count - 1
                             oSDparams.Add(oDtDParams.GetValue("name", v2), oDtDParams.GetValue("value", v2))
                         Next
-                        oCrystal.LoadReport(oDt.GetValue("code", v - 1), oSParams, oSDparams)
+                        oCrystal.LoadReport(oDt.GetValue("code", iSelectedRow - 1), oSParams, oSDparams)
                     Else
-                        oCrystal.LoadReport(oDt.GetValue("code", v - 1), oSParams)
+                        oCrystal.LoadReport(oDt.GetValue("code", iSelectedRow - 1), oSParams)
                     End If
                     oCrystal = Nothing
                 Case "matrix"
