@@ -122,7 +122,7 @@ Public Class ClsContainerlists
     ''' It is called only for a newly loaded form.
     ''' </summary>
     Sub LoadStatus(ByRef pCombo As SAPbouiCOM.ComboBox)
-        Dim Q1 As String = ""
+        Dim strSQL As String = ""
         Dim _Data As New clsComboData
         Dim _Forms As SAPbouiCOM.Form
         Dim vCombobox As SAPbouiCOM.ComboBox
@@ -131,9 +131,9 @@ Public Class ClsContainerlists
             Dim vValues As SAPbouiCOM.ValidValues = pCombo.ValidValues
             _Forms = SBO_Application.Forms.Item("VALRABEX_SHPLIST")
             vCombobox = _Forms.Items.Item("010").Specific
-            Q1 = String.Format(DbRes.GetString("ContainerMgmt02"))
+            strSQL = String.Format(DbRes.GetString("ContainerMgmt02"))
             oRec = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
-            oRec.DoQuery(Q1)
+            oRec.DoQuery(strSQL)
             If oRec.EoF = False Then
                 oRec.MoveFirst()
                 While oRec.EoF = False
@@ -246,22 +246,22 @@ Public Class ClsContainerlists
         Dim oForm As SAPbouiCOM.Form = SBO_Application.Forms.Item(FormUID)
         Try
             oForm.Freeze(True)
-            Dim oCARD1 As SAPbouiCOM.EditText
-            Dim oCARD2 As SAPbouiCOM.EditText
+            Dim oCustomerCode As SAPbouiCOM.EditText
+            Dim oSupplierCode As SAPbouiCOM.EditText
 
 
-            oCARD1 = oForm.Items.Item("05").Specific
-            oCARD2 = oForm.Items.Item("012").Specific
+            oCustomerCode = oForm.Items.Item("05").Specific
+            oSupplierCode = oForm.Items.Item("012").Specific
 
             ' Acts only after a user change to the customer or supplier code, not on an inner
             ' event. A cleared code also clears its name field.
             If pVal.BeforeAction = False And (pVal.ItemUID = "05" Or pVal.ItemUID = "012") And pVal.ItemChanged = True And pVal.InnerEvent = False Then
 
-                If String.IsNullOrEmpty(oCARD1.Value.ToString) Then
+                If String.IsNullOrEmpty(oCustomerCode.Value.ToString) Then
                     oForm.DataSources.UserDataSources.Item("06").ValueEx = ""
                 End If
 
-                If String.IsNullOrEmpty(oCARD2.Value.ToString) Then
+                If String.IsNullOrEmpty(oSupplierCode.Value.ToString) Then
                     oForm.DataSources.UserDataSources.Item("013").ValueEx = ""
                 End If
 
@@ -428,7 +428,7 @@ Public Class ClsContainerlists
         Dim loopcount As Integer = 0
         Dim oDt As SAPbouiCOM.DataTable
         Dim oColumn As SAPbouiCOM.EditTextColumn = Nothing
-        Dim oMatrix As SAPbouiCOM.Grid
+        Dim oGrid As SAPbouiCOM.Grid
         Dim oRec As Object = Nothing
         Try
             oForm = SBO_Application.Forms.Item(FormUID)
@@ -436,10 +436,10 @@ Public Class ClsContainerlists
 
             ' The filter text is appended straight onto this base query with no separator, so
             ' ContainerList00 must end where a condition can follow.
-            Dim Q1 As String = String.Format(DbRes.GetString("ContainerList00"), oCompany.CompanyDB)
+            Dim strSQL As String = String.Format(DbRes.GetString("ContainerList00"), oCompany.CompanyDB)
             Dim boSet As SAPbobsCOM.Recordset
-            Q1 = Q1 + queryString
-            oMatrix = oForm.Items.Item("grd").Specific
+            strSQL = strSQL + queryString
+            oGrid = oForm.Items.Item("grd").Specific
 
             oDt = oForm.DataSources.DataTables.Item("DT_0")
             ' Clear drops the columns as well as the rows, so the columns are added again on
@@ -468,7 +468,7 @@ Public Class ClsContainerlists
             oDt.Columns.Add("ObjType", SAPbouiCOM.BoFieldsType.ft_AlphaNumeric)
 
             boSet = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
-            boSet.DoQuery(Q1)
+            boSet.DoQuery(strSQL)
             ' The query runs twice. This recordset only supplies RecordCount to size the
             ' progress bar and is released at once, and GetQuery then reads the rows. The
             ' extra 1 keeps the bar maximum above zero when nothing matches, e.g. 0 rows gives
@@ -477,7 +477,7 @@ Public Class ClsContainerlists
             oProgressBar.Value = 0
             Util_ReleaseObject(boSet)
             boSet = Nothing
-            oRec = GetQuery(Q1)
+            oRec = GetQuery(strSQL)
 
             Do While oRec.Read
                 ' Rows.Add(1) appends one row, so Rows.Count - 1 is the index of the row just
@@ -553,40 +553,40 @@ Public Class ClsContainerlists
             Catch ex As Exception
 
             End Try
-            oMatrix.DataTable = oDt
+            oGrid.DataTable = oDt
 
-            For loopcount = 0 To oMatrix.Columns.Count - 1
-                oMatrix.Columns.Item(loopcount).Editable = False
+            For loopcount = 0 To oGrid.Columns.Count - 1
+                oGrid.Columns.Item(loopcount).Editable = False
                 ' Captions default to the data table column names, so these strings must match
                 ' the names added above. A renamed column loses right justification.
-                If oMatrix.Columns.Item(loopcount).TitleObject.Caption = "Weight" Or oMatrix.Columns.Item(loopcount).TitleObject.Caption = "Color" Or oMatrix.Columns.Item(loopcount).TitleObject.Caption = "Size" Or oMatrix.Columns.Item(loopcount).TitleObject.Caption = "Quantity" Or oMatrix.Columns.Item(loopcount).TitleObject.Caption = "WeightUnit" Then
-                    oMatrix.Columns.Item(loopcount).RightJustified = True
+                If oGrid.Columns.Item(loopcount).TitleObject.Caption = "Weight" Or oGrid.Columns.Item(loopcount).TitleObject.Caption = "Color" Or oGrid.Columns.Item(loopcount).TitleObject.Caption = "Size" Or oGrid.Columns.Item(loopcount).TitleObject.Caption = "Quantity" Or oGrid.Columns.Item(loopcount).TitleObject.Caption = "WeightUnit" Then
+                    oGrid.Columns.Item(loopcount).RightJustified = True
                 End If
             Next
             ' Columns 0 and 1 are addressed by position. They are DocEntry and Shipment # only
             ' because of the Add order above.
-            oMatrix.Columns.Item(0).TextStyle = SAPbouiCOM.BoTextStyle.ts_ITALIC
-            oMatrix.Columns.Item(0).FontSize = 11
-            oMatrix.Columns.Item(1).TextStyle = SAPbouiCOM.BoTextStyle.ts_BOLD
+            oGrid.Columns.Item(0).TextStyle = SAPbouiCOM.BoTextStyle.ts_ITALIC
+            oGrid.Columns.Item(0).FontSize = 11
+            oGrid.Columns.Item(1).TextStyle = SAPbouiCOM.BoTextStyle.ts_BOLD
             ' Grouping by the first three columns (DocEntry, Shipment #, BrokerId) inserts
             ' group rows into the grid. Grid row numbers then no longer match data table rows,
             ' and the link handler depends on this layout.
-            oMatrix.CollapseLevel = 3
-            oMatrix.AutoResizeColumns()
+            oGrid.CollapseLevel = 3
+            oGrid.AutoResizeColumns()
             ' Making DocEntry an edit text column with a linked object type gives it the link
             ' arrow that raises et_MATRIX_LINK_PRESSED, which Event_Stage_MatrixLinkPressed
             ' handles.
-            oMatrix.Columns.Item("DocEntry").Type = SAPbouiCOM.BoGridColumnType.gct_EditText
-            oColumn = oMatrix.Columns.Item("DocEntry")
+            oGrid.Columns.Item("DocEntry").Type = SAPbouiCOM.BoGridColumnType.gct_EditText
+            oColumn = oGrid.Columns.Item("DocEntry")
             oColumn.LinkedObjectType = "VALRABEX_CNTM"
             ' ObjType stays in the data table but is hidden from the grid.
-            oMatrix.Columns.Item("ObjType").Visible = False
+            oGrid.Columns.Item("ObjType").Visible = False
 
         Catch ex As Exception
             oRec.Close()
             Util_GenErrorLog("ShowContainer", ex, Nothing, Nothing, True)
         Finally
-            oMatrix = Nothing
+            oGrid = Nothing
             Util_ReleaseObject(oProgressBar)
             oProgressBar = Nothing
             oForm.Freeze(False)
@@ -616,37 +616,37 @@ Public Class ClsContainerlists
         Dim sValue As String
         Dim oDt As SAPbouiCOM.DataTable
         Dim oColumn As SAPbouiCOM.EditTextColumn = Nothing
-        Dim oForm1 As SAPbouiCOM.Form
+        Dim oContainerForm As SAPbouiCOM.Form
         Dim oLink As SAPbouiCOM.LinkedButton
         Try
 
             If (pVal.ItemUID = "grd") AndAlso pVal.BeforeAction = True Then
 
-                Dim oMatrix As SAPbouiCOM.Grid = SBO_Application.Forms.Item(FormUID).Items.Item(pVal.ItemUID).Specific
+                Dim oGrid As SAPbouiCOM.Grid = SBO_Application.Forms.Item(FormUID).Items.Item(pVal.ItemUID).Specific
 
                 Select Case pVal.ColUID
 
                     Case "DocEntry"
-                        oDt = oMatrix.DataTable
+                        oDt = oGrid.DataTable
                         ' With the grid grouped, the link can be pressed on a group row. The
                         ' loop walks down to the first leaf at or below it, which belongs to
                         ' that group. GetDataTableRowIndex maps that leaf back to the data
                         ' table row that holds the DocEntry. Pressing on a leaf does nothing
                         ' here.
-                        If oMatrix.Rows.IsLeaf(pVal.Row) = False Then
-                            For r As Integer = pVal.Row To oMatrix.Rows.Count - 1
-                                If oMatrix.Rows.IsLeaf(r) = True Then
+                        If oGrid.Rows.IsLeaf(pVal.Row) = False Then
+                            For r As Integer = pVal.Row To oGrid.Rows.Count - 1
+                                If oGrid.Rows.IsLeaf(r) = True Then
 
                                     SBO_Application.ActivateMenuItem("VALRABEX_CNTM")
-                                    oForm1 = SBO_Application.Forms.Item("VALRABEX_CNTM")
-                                    oForm1.Freeze(True)
+                                    oContainerForm = SBO_Application.Forms.Item("VALRABEX_CNTM")
+                                    oContainerForm.Freeze(True)
                                     ' Find mode, the DocEntry in "0_U_E" and a click on "1"
                                     ' make the opened form look up and show that document.
-                                    oForm1.Mode = SAPbouiCOM.BoFormMode.fm_FIND_MODE
-                                    oForm1.Items.Item("0_U_E").Specific.Value = Trim(oMatrix.DataTable.GetValue("DocEntry", oMatrix.GetDataTableRowIndex(r)))
-                                    oForm1.Items.Item("1").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
+                                    oContainerForm.Mode = SAPbouiCOM.BoFormMode.fm_FIND_MODE
+                                    oContainerForm.Items.Item("0_U_E").Specific.Value = Trim(oGrid.DataTable.GetValue("DocEntry", oGrid.GetDataTableRowIndex(r)))
+                                    oContainerForm.Items.Item("1").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
                                     openfromModel = True
-                                    oForm1.Freeze(False)
+                                    oContainerForm.Freeze(False)
                                     Exit For
                                 End If
                             Next

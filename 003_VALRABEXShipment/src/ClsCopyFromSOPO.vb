@@ -30,7 +30,7 @@ Public Class ClsCopyFromSOPO
         Dim co As Integer
         Dim blnChoose As Boolean = False
         Dim oDT_SBO As SAPbouiCOM.DataTable, SBO_Form As SAPbouiCOM.Form, oMatrix As SAPbouiCOM.Matrix
-        Dim strFields, ObjType As String
+        Dim strFields, strQueryName As String
         Dim oRecordSet As SAPbobsCOM.Recordset = Nothing
 
         Try
@@ -69,18 +69,18 @@ Public Class ClsCopyFromSOPO
 
             ' "22" selects the purchase-order template. Every other form type uses CopyPOSO01.
             If pFormType = "22" Then
-                ObjType = "CopyPOSO02"
+                strQueryName = "CopyPOSO02"
             Else
-                ObjType = "CopyPOSO01"
+                strQueryName = "CopyPOSO01"
             End If
 
             If Not String.IsNullOrEmpty(strFields) Then
                 ' The leading " , " places the extra fields after the template's fixed column
                 ' list. With no fields, a single space fills the placeholder so the query stays
                 ' valid.
-                ls_sql = String.Format(DbRes.GetString(ObjType), pSalesOrdersNo, String.Concat(" , ", strFields))
+                ls_sql = String.Format(DbRes.GetString(strQueryName), pSalesOrdersNo, String.Concat(" , ", strFields))
             Else
-                ls_sql = String.Format(DbRes.GetString(ObjType), pSalesOrdersNo, " ")
+                ls_sql = String.Format(DbRes.GetString(strQueryName), pSalesOrdersNo, " ")
             End If
 
             Util_ReleaseObject(oRecordSet)
@@ -167,7 +167,7 @@ Public Class ClsCopyFromSOPO
         End Try
     End Sub
     Public Sub AddColumn_DT()
-        Dim rstProductLine As SAPbobsCOM.Recordset = Nothing
+        Dim rstUserFields As SAPbobsCOM.Recordset = Nothing
         Dim SBO_Form As SAPbouiCOM.Form, LStrSQL As String, oColumn As SAPbouiCOM.Column
         Dim oLinkBtn As SAPbouiCOM.LinkedButton
         Dim CoColCount As Integer, oMatrix As SAPbouiCOM.Matrix, oSBO_DT As SAPbouiCOM.DataTable
@@ -179,8 +179,8 @@ Public Class ClsCopyFromSOPO
             ' Uses the same field query as Load, so the columns added here match the fields
             ' selected into DTMatrix.
             LStrSQL = String.Format(DbRes.GetString("Q378_1"), "POR1", oCompany.CompanyDB)
-            rstProductLine = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
-            rstProductLine.DoQuery(LStrSQL)
+            rstUserFields = oCompany.GetBusinessObject(SAPbobsCOM.BoObjectTypes.BoRecordset)
+            rstUserFields.DoQuery(LStrSQL)
 
             oMatrix = SBO_Form.Items.Item("matrix").Specific
             ' Column indexes are zero-based, so the current count is the index the next added
@@ -188,21 +188,21 @@ Public Class ClsCopyFromSOPO
             ' and so on.
             CoColCount = oMatrix.Columns.Count
 
-            If rstProductLine.EoF = False Then
-                Do Until rstProductLine.EoF
-                    oMatrix.Columns.Add(rstProductLine.Fields.Item("FieldID").Value.ToString, SAPbouiCOM.BoFormItemTypes.it_EDIT)
-                    oMatrix.Columns.Item(rstProductLine.Fields.Item("FieldID").Value.ToString).TitleObject.Caption = rstProductLine.Fields.Item("Descr").Value.ToString
+            If rstUserFields.EoF = False Then
+                Do Until rstUserFields.EoF
+                    oMatrix.Columns.Add(rstUserFields.Fields.Item("FieldID").Value.ToString, SAPbouiCOM.BoFormItemTypes.it_EDIT)
+                    oMatrix.Columns.Item(rstUserFields.Fields.Item("FieldID").Value.ToString).TitleObject.Caption = rstUserFields.Fields.Item("Descr").Value.ToString
                     ' The bound name "U_" plus AliasID must match the column name the Load query
                     ' selects into DTMatrix, or the binding finds no data.
-                    oMatrix.Columns.Item(CoColCount).DataBind.Bind("DTMatrix", "U_" + rstProductLine.Fields.Item("AliasID").Value)
+                    oMatrix.Columns.Item(CoColCount).DataBind.Bind("DTMatrix", "U_" + rstUserFields.Fields.Item("AliasID").Value)
 
-                    rstProductLine.MoveNext()
+                    rstUserFields.MoveNext()
                     CoColCount = CoColCount + 1
                 Loop
             End If
 
             oMatrix.AutoResizeColumns()
-            Util_ReleaseObject(rstProductLine)
+            Util_ReleaseObject(rstUserFields)
 
 
         Catch ex As Exception
@@ -217,7 +217,7 @@ Public Class ClsCopyFromSOPO
             oMatrix = Nothing
             oColumn = Nothing
 
-            Util_ReleaseObject(rstProductLine)
+            Util_ReleaseObject(rstUserFields)
         End Try
     End Sub
     Public Sub Main_Events(ByVal FormUID As String, ByRef pVal As SAPbouiCOM.ItemEvent, ByRef BubbleEvent As Boolean)
@@ -280,9 +280,9 @@ Public Class ClsCopyFromSOPO
             If pVal.BeforeAction = False And pVal.InnerEvent = False And pVal.ItemUID = "matrix" And pVal.Row > 0 And pVal.ColUID <> "#" Then
                 SBO_Form = SBO_Application.Forms.Item(pVal.FormUID)
                 oMatrix = SBO_Form.Items.Item("matrix").Specific
-                ' 4096 is the Ctrl modifier. A Ctrl-click toggles this row and keeps the other
+                ' mt_CTRL is the Ctrl modifier. A Ctrl-click toggles this row and keeps the other
                 ' selected rows, while a plain click selects only this row.
-                If pVal.Modifiers = 4096 Then
+                If pVal.Modifiers = SAPbouiCOM.BoModifiersEnum.mt_CTRL Then
                     If oMatrix.IsRowSelected(pVal.Row) = False Then
                         oMatrix.SelectRow(pVal.Row, True, True)
                     Else
@@ -347,7 +347,7 @@ Public Class ClsCopyFromSOPO
         Dim oDT_SBO As SAPbouiCOM.DataTable
         Dim oMatrix, oContMatrix As SAPbouiCOM.Matrix, CopyItemsBSO As Boolean
         Dim clsContMgmt As New clsContainerMgmt
-        Dim LStrSQL, StrSQL As String
+        Dim strQueryName, StrSQL As String
 
         CopyItemsBSO = False
         StrSQL = String.Empty
@@ -380,9 +380,9 @@ Public Class ClsCopyFromSOPO
             ' "22" takes the purchase-order line query. Every other type takes the sales-order
             ' one.
             If ObjType.ToUpper = "22" Then
-                LStrSQL = "ContainerMgmt05"
+                strQueryName = "ContainerMgmt05"
             Else
-                LStrSQL = "ContainerMgmt06"
+                strQueryName = "ContainerMgmt06"
             End If
 
             For co = 1 To oMatrix.RowCount
@@ -390,14 +390,14 @@ Public Class ClsCopyFromSOPO
                     If String.IsNullOrEmpty(StrSQL) Then
                         ' Matrix rows are 1-based and data table rows are 0-based, so matrix row
                         ' co reads data table row co - 1.
-                        StrSQL = String.Format(DbRes.GetString(LStrSQL), _
+                        StrSQL = String.Format(DbRes.GetString(strQueryName), _
                                                                     oDT_SBO.GetValue("DocEntry", co - 1), _
                                                                     oDT_SBO.GetValue("LineNum", co - 1))
                     Else
                         ' Each selected line adds one query, joined with UNION ALL. Two selected
                         ' rows give "q1 UNION ALL q2", and all lines reach the container screen in
                         ' a single result.
-                        StrSQL = StrSQL & " UNION ALL " & String.Format(DbRes.GetString(LStrSQL), _
+                        StrSQL = StrSQL & " UNION ALL " & String.Format(DbRes.GetString(strQueryName), _
                                                                     oDT_SBO.GetValue("DocEntry", co - 1), _
                                                                     oDT_SBO.GetValue("LineNum", co - 1))
                     End If

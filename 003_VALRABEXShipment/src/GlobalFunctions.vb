@@ -392,12 +392,6 @@ Module GlobalFunctions
                 SQLConnect()
             End If
 
-            If oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2005 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2008 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2012 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2014 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2016 Then
-                DAcommand = New SqlCommand
-            Else
-                DAcommand = New Odbc.OdbcCommand
-            End If
-
             ' The command comes from the connection, so it matches whichever provider
             ' SQLConnect chose.
             DAcommand = oConnection.CreateCommand
@@ -527,25 +521,25 @@ Module GlobalFunctions
         Dim rSum As Double = 0
         Dim Alist As New ArrayList
         Dim whs() As String
-        Dim rstReturn As DataTable = Nothing
-        Dim iRet As Integer = 0
+        Dim dtBins As DataTable = Nothing
+        Dim iWhs As Integer = 0
         whs = pWhs.Split(","c)
-        For iRet = 0 To whs.Length - 1
-            strSQL = String.Format(DbRes.GetString("GFBinsQty"), whs(iRet).ToString.Replace("'", "''"), pItemCode.Replace("'", "''"), oCompany.CompanyDB)
+        For iWhs = 0 To whs.Length - 1
+            strSQL = String.Format(DbRes.GetString("GFBinsQty"), whs(iWhs).ToString.Replace("'", "''"), pItemCode.Replace("'", "''"), oCompany.CompanyDB)
             ' There is no Try in this function. If GetQueryDT returns Nothing, reading Rows
             ' throws to the caller.
-            rstReturn = GetQueryDT(strSQL)
-            If rstReturn.Rows.Count > 0 Then
-                For iRetI = 0 To rstReturn.Rows.Count - 1
+            dtBins = GetQueryDT(strSQL)
+            If dtBins.Rows.Count > 0 Then
+                For iBin = 0 To dtBins.Rows.Count - 1
                     ' Only rows whose ItemCode equals pItemCode exactly, including case, are
                     ' counted.
-                    If pItemCode = rstReturn.Rows(iRetI).Item("ItemCode").ToString Then
+                    If pItemCode = dtBins.Rows(iBin).Item("ItemCode").ToString Then
                         ' One extra scalar query runs per matching bin row.
-                        strSQL = String.Format(DbRes.GetString("Q894"), rstReturn.Rows(iRetI).Item("BinCode").ToString.Replace("'", "''"), oCompany.CompanyDB)
+                        strSQL = String.Format(DbRes.GetString("Q894"), dtBins.Rows(iBin).Item("BinCode").ToString.Replace("'", "''"), oCompany.CompanyDB)
                         If GetScalar(strSQL) = "Y" Then
-                            rSum2 += rstReturn.Rows(iRetI).Item("OnHandQty")
+                            rSum2 += dtBins.Rows(iBin).Item("OnHandQty")
                         Else
-                            rSum += rstReturn.Rows(iRetI).Item("OnHandQty")
+                            rSum += dtBins.Rows(iBin).Item("OnHandQty")
                         End If
                     End If
                 Next
@@ -589,19 +583,13 @@ Module GlobalFunctions
     ''' Nothing, and only the error is logged.
     ''' </summary>
     Function GetScalar(ByVal pSQL As String, Optional ByVal pTrans As Object = Nothing) As Object
-        Dim rdrReturn As Object
+        Dim oResult As Object
 
         Dim DAcommand As Object
 
         Try
             If oConnection.State <> ConnectionState.Open Then
                 SQLConnect()
-            End If
-
-            If oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2005 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2008 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2012 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2014 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2016 Then
-                DAcommand = New SqlCommand
-            Else
-                DAcommand = New Odbc.OdbcCommand
             End If
 
             DAcommand = oConnection.CreateCommand
@@ -612,13 +600,13 @@ Module GlobalFunctions
                     .Transaction = pTrans
                 End If
                 .CommandText = pSQL
-                rdrReturn = .ExecuteScalar()
+                oResult = .ExecuteScalar()
             End With
 
-            If IsDBNull(rdrReturn) Then
+            If IsDBNull(oResult) Then
                 Return Nothing
             Else
-                Return rdrReturn
+                Return oResult
             End If
 
         Catch ex As Exception
@@ -639,12 +627,6 @@ Module GlobalFunctions
     Sub ExecuteQuery(ByVal pSQL As String, Optional ByVal pTrans As Object = Nothing)
         Dim DAcommand As Object
         Try
-            If oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2005 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2008 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2012 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2014 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2016 Then
-                DAcommand = New SqlCommand
-            Else
-                DAcommand = New Odbc.OdbcCommand
-            End If
-
             DAcommand = oConnection.CreateCommand
 
             With DAcommand
@@ -765,19 +747,19 @@ Module GlobalFunctions
         ' The last line of setupDB.txt is taken as the expected version. Returns True only
         ' when it equals a non-empty U_VersionApp. Otherwise, including on errors, it returns
         ' False.
-        Dim strV As String = String.Empty
-        Dim strM As String
+        Dim strFileVersion As String = String.Empty
+        Dim strDbVersion As String
         Dim aReader As StreamReader
         Try
 
             aReader = New StreamReader(My.Application.Info.DirectoryPath & "\" & "setupDB.txt")
             While aReader.EndOfStream = False
-                strV = aReader.ReadLine
+                strFileVersion = aReader.ReadLine
             End While
             aReader.Close()
-            strM = GetVersion()
-            If String.IsNullOrEmpty(strM) = False Then
-                If strV = strM Then
+            strDbVersion = GetVersion()
+            If String.IsNullOrEmpty(strDbVersion) = False Then
+                If strFileVersion = strDbVersion Then
                     VerifySetupUpdateDd = True
                 End If
             End If
@@ -826,19 +808,13 @@ Module GlobalFunctions
     ''' pTrans must be a SqlTransaction on oConnection.
     ''' </summary>
     Function GetScalarSetup(ByVal pSQL As String, Optional ByVal pTrans As System.Data.SqlClient.SqlTransaction = Nothing) As Object
-        Dim rdrReturn As Object
+        Dim oResult As Object
 
         Dim DAcommand As Object
 
         Try
             If oConnection.State <> ConnectionState.Open Then
                 SQLConnect()
-            End If
-
-            If oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2005 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2008 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2012 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2014 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2016 Then
-                DAcommand = New SqlCommand
-            Else
-                DAcommand = New Odbc.OdbcCommand
             End If
 
             DAcommand = oConnection.CreateCommand
@@ -849,13 +825,13 @@ Module GlobalFunctions
                     .Transaction = pTrans
                 End If
                 .CommandText = pSQL
-                rdrReturn = .ExecuteScalar()
+                oResult = .ExecuteScalar()
             End With
 
-            If IsDBNull(rdrReturn) Then
+            If IsDBNull(oResult) Then
                 Return Nothing
             Else
-                Return rdrReturn
+                Return oResult
             End If
 
         Catch ex As Exception
@@ -875,19 +851,19 @@ Module GlobalFunctions
     Public Sub UpdateVersionApp()
         Dim oUDO As New clsManageUDOdata
         Dim aReader As StreamReader
-        Dim strV As String = String.Empty
+        Dim strFileVersion As String = String.Empty
         Dim rec(0, 0) As clsManageUDOdata.stRecordLine
 
         Try
 
             aReader = New StreamReader(My.Application.Info.DirectoryPath & "\" & "setupDB.txt")
             While aReader.EndOfStream = False
-                strV = aReader.ReadLine
+                strFileVersion = aReader.ReadLine
             End While
             aReader.Close()
 
             rec(0, 0).FiedName = "U_VersionApp"
-            rec(0, 0).FieldValue = strV
+            rec(0, 0).FieldValue = strFileVersion
 
             oUDO.UpdateUDORecordMasterData("VALRABEX_APRTEX_SETUP", "1", rec)
         Catch ex As Exception
@@ -1181,21 +1157,21 @@ Module GlobalFunctions
     ''' </summary>
     Public Function Util_ToAplicationNumber(ByVal strValue As String) As String
         Dim DecimalQty As Integer
-        Dim m_Char As String
-        Dim convertnumber As String
+        Dim strDecimalSeparator As String
+        Dim strValueSeparator As String
         Util_ToAplicationNumber = ""
-        m_Char = ""
+        strDecimalSeparator = ""
 
         Try
-            m_Char = Util_GetDecimalSeparator()
+            strDecimalSeparator = Util_GetDecimalSeparator()
             DecimalQty = CInt(Util_GetDecimalQuantity())
 
             If DecimalQty > 0 Then
                 'obtengo el caracter de decimales
-                convertnumber = (strValue.ToString.Substring(strValue.ToString.Length - DecimalQty - 1, 1))
+                strValueSeparator = (strValue.ToString.Substring(strValue.ToString.Length - DecimalQty - 1, 1))
 
-                If m_Char.Trim <> convertnumber.Trim Then
-                    Select Case m_Char.Trim
+                If strDecimalSeparator.Trim <> strValueSeparator.Trim Then
+                    Select Case strDecimalSeparator.Trim
 
                         Case "."
                             strValue = strValue.Replace(".", "")
@@ -1207,7 +1183,7 @@ Module GlobalFunctions
                     End Select
                 End If
             Else
-                Select Case m_Char.Trim
+                Select Case strDecimalSeparator.Trim
 
                     Case "."
                         strValue = strValue.Replace(",", "")

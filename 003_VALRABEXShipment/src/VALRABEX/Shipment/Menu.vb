@@ -279,10 +279,10 @@ Public Class Menu
     End Sub
 
     Sub ChooseDB()
-        ' SQL Server 2005 to 2014 and server type 10 get the SQL query set. Every other server
+        ' SQL Server 2005 to 2014 and dst_MSSQL2016 get the SQL query set. Every other server
         ' type, including any SQL Server version not listed here, gets the HANA set. Every
         ' DbRes.GetString query in this class depends on this choice.
-        If oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2014 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2012 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2008 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2005 Or oCompany.DbServerType = 10 Then
+        If oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2014 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2012 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2008 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2005 Or oCompany.DbServerType = SAPbobsCOM.BoDataServerTypes.dst_MSSQL2016 Then
             DbRes = New Resources.ResourceManager("VALRABEX.Shipment.SQL", Me.GetType().Assembly)
         Else
             DbRes = New Resources.ResourceManager("VALRABEX.Shipment.HANA", Me.GetType().Assembly) 'HANA
@@ -2016,18 +2016,18 @@ Public Class Menu
             'copy Sale Order to Delivery
             Select Case pVal.MenuUID
                 Case "CopyToShipping"
-                    Dim UId As String
-                    Dim SONo As String
+                    Dim strCardCode As String
+                    Dim strPODocEntry As String
                     Dim oCopyFromSOPO As New ClsCopyFromSOPO
                     Dim oKey As Object = Nothing
 
                     If pVal.BeforeAction = False And pVal.InnerEvent = False Then
                         ' The active form must have an OPOR data source, and DocEntry and CardCode
                         ' are read from its first row. An empty DocEntry skips the copy.
-                        SONo = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPOR").GetValue("DocEntry", 0)
-                        UId = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPOR").GetValue("CardCode", 0)
-                        If Not String.IsNullOrEmpty(SONo) Then
-                            oCopyFromSOPO.Load(SONo, "22", 1, False, "%")
+                        strPODocEntry = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPOR").GetValue("DocEntry", 0)
+                        strCardCode = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPOR").GetValue("CardCode", 0)
+                        If Not String.IsNullOrEmpty(strPODocEntry) Then
+                            oCopyFromSOPO.Load(strPODocEntry, "22", 1, False, "%")
                             oCopyFromSOPO = Nothing
                         End If
                     End If
@@ -2046,17 +2046,17 @@ Public Class Menu
                     Dim oRs As Object = Nothing
                     Dim oSQLString As String
                     Dim ocardcode As String
-                    Dim oDocNum As String
+                    Dim oDocEntry As String
 
                     If Not pVal.BeforeAction And Not pVal.InnerEvent Then
                         ' The active form must have an OPDN data source. Both values come from its
                         ' first row and are read before menu 2310 changes the active form.
-                        oDocNum = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPDN").GetValue("DocEntry", 0)
+                        oDocEntry = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPDN").GetValue("DocEntry", 0)
                         ocardcode = SBO_Application.Forms.ActiveForm.DataSources.DBDataSources.Item("OPDN").GetValue("CardCode", 0)
                         ' When ContainerLandedCost04 returns zero, the method stops here before
                         ' anything is opened or frozen, so no Freeze(False) is needed on this
                         ' path.
-                        If GetScalar(String.Format(DbRes.GetString("ContainerLandedCost04"), oDocNum), Nothing) = 0 Then
+                        If GetScalar(String.Format(DbRes.GetString("ContainerLandedCost04"), oDocEntry), Nothing) = 0 Then
                             SBO_Application.MessageBox("There is not any Landed Cost Linked for this Good Receipt PO", 1, "OK", "", "")
                             Exit Sub
                         End If
@@ -2075,14 +2075,14 @@ Public Class Menu
 
                             oForm = SBO_Application.Forms.ActiveForm
                             oEdit = oForm.Items.Item("6").Specific
-                            oEdit.Value = GetDocumentNum("OPDN", oDocNum.Trim)
+                            oEdit.Value = GetDocumentNum("OPDN", oDocEntry.Trim)
                             oForm.Items.Item("1").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
 
                             oForm = SBO_Application.Forms.ActiveForm
                             oForm.Items.Item("53").Click(SAPbouiCOM.BoCellClickType.ct_Regular)
 
                             oMatrix = oForm.Items.Item("54").Specific
-                            oSQLString = String.Format(DbRes.GetString("GRPOLandedCost01"), oDocNum)
+                            oSQLString = String.Format(DbRes.GetString("GRPOLandedCost01"), oDocEntry)
                             oRs = GetQuery(oSQLString)
 
                             ' oRs is late bound and must offer Read, Item and Close. Every query
@@ -2091,10 +2091,10 @@ Public Class Menu
                             ' lines.
                             Do While oRs.Read
                                 For i As Integer = 1 To oMatrix.RowCount
-                                    Dim otmp As String = oMatrix.GetCellSpecific("1", i).value.ToString.Trim
+                                    Dim oCostName As String = oMatrix.GetCellSpecific("1", i).value.ToString.Trim
                                     ' Only the matrix text is trimmed before this exact,
                                     ' case-sensitive comparison.
-                                    If otmp = oRs.Item("AlcName") Then
+                                    If oCostName = oRs.Item("AlcName") Then
                                         oCol = oMatrix.Columns.Item("2")
                                         oCell = oCol.Cells.Item(i)
                                         oCombo = oCell.Specific

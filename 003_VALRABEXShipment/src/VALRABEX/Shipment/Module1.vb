@@ -63,12 +63,9 @@ Module Module1
                     System.Environment.Exit(1)
                 End If
             Case SAPbouiCOM.BoAppEventTypes.aet_LanguageChanged
-                Dim oLang As Menu
-                oLang = oMenu
                 ' The new language is chosen before AddShipmentMainMenu runs.
-                oLang.ChooseLanguage()
-                oLang.AddShipmentMainMenu()
-                oLang = Nothing
+                oMenu.ChooseLanguage()
+                oMenu.AddShipmentMainMenu()
             Case SAPbouiCOM.BoAppEventTypes.aet_ExitApp
                 Dim oForm As SAPbouiCOM.Form
                 Try
@@ -127,7 +124,7 @@ Module Module1
                     Dim oDBDataSource As SAPbouiCOM.DBDataSource
                     ' This count is not reset for each data source. Rows from every
                     ' @VALRABEX_UPCLABEL source on the form are added together.
-                    Dim sFlag As Integer = 0
+                    Dim iPrintCCount As Integer = 0
                     For i As Integer = 0 To oForm.DataSources.DBDataSources.Count - 1
                         oDBDataSource = oForm.DataSources.DBDataSources.Item(i)
                         ' Item 1 is blocked on any form that carries the style-status table,
@@ -146,8 +143,8 @@ Module Module1
                                 ' the click is blocked at the third row.
                                 For l As Integer = 0 To oDBDataSource.Size - 1
                                     If oDBDataSource.GetValue("U_Print", l).Trim = "C" Then
-                                        sFlag = sFlag + 1
-                                        If sFlag > 1 Then
+                                        iPrintCCount = iPrintCCount + 1
+                                        If iPrintCCount > 1 Then
                                             SAPbouiCOM.Framework.Application.SBO_Application.StatusBar.SetText(package_for_SAP & " - " & "You can't create more then one UPC Labels Types withc Print is Shipment Print Report", SAPbouiCOM.BoMessageTime.bmt_Medium, SAPbouiCOM.BoStatusBarMessageType.smt_Error)
                                             BubbleEvent = False
                                             Return
@@ -164,10 +161,10 @@ Module Module1
             Select Case pVal.FormTypeEx
                 Case "142", "139", "143", "651"
                     'clsSapForms
-                    Dim oLang As clsSapForms
-                    oLang = New clsSapForms
-                    oLang.Main_Events(FormUID, pVal, BubbleEvent)
-                    oLang = Nothing
+                    Dim oSapForms As clsSapForms
+                    oSapForms = New clsSapForms
+                    oSapForms.Main_Events(FormUID, pVal, BubbleEvent)
+                    oSapForms = Nothing
 
                 Case "VALRABEX_APRTEX_SETUP"
                     'clsSetup
@@ -361,11 +358,11 @@ Module Module1
                                 ' when the click is on a matrix row.
                                 If eventInfo.Row >= 0 Then
                                     If oForm.Items.Item("txtarep").Specific.Value = "Y" Then
-                                        oForm.EnableMenu(1293, False)
-                                        oForm.EnableMenu(1292, False)
+                                        oForm.EnableMenu(CStr(SAPbouiCOM.BoMenuID.mnu_DELETE_ROW), False)
+                                        oForm.EnableMenu(CStr(SAPbouiCOM.BoMenuID.mnu_ADD_ROW), False)
                                     Else
-                                        oForm.EnableMenu(1293, True)
-                                        oForm.EnableMenu(1292, True)
+                                        oForm.EnableMenu(CStr(SAPbouiCOM.BoMenuID.mnu_DELETE_ROW), True)
+                                        oForm.EnableMenu(CStr(SAPbouiCOM.BoMenuID.mnu_ADD_ROW), True)
                                     End If
 
                                 End If
