@@ -171,7 +171,8 @@ Public Class Menu
     ' Define a handler for the rename event.
     Private Shared Sub OnRenamed(ByVal source As Object, ByVal e As RenamedEventArgs)
         ' Old names are relative to the watched folder. Because IncludeSubdirectories is on, they
-        ' start with the subfolder name, which the lines below split off at the first backslash.
+        ' can start with a subfolder name, which the lines below split off at the first backslash.
+        ' A name with no backslash, from a file directly in the watched folder, is skipped.
         Dim oOldName As String = e.OldName
         ' The check is case-sensitive, so an old name ending in ".AI" is skipped here even though
         ' the watcher's "*.ai" pattern lets it through.
