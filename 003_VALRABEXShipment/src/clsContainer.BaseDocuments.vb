@@ -300,6 +300,18 @@ Partial Public Class clsContainer
         End Try
     End Function
     ''' <summary>
+    ''' Makes the line whose own LineNum is lineNum the current line and returns its position. When
+    ''' no line has that LineNum, the last line stays current and Lines.Count is returned.
+    ''' </summary>
+    Private Function SetCurrentLineByLineNum(ByVal oDoc As SAPbobsCOM.Documents, ByVal lineNum As Integer) As Integer
+        Dim li_i As Integer
+        For li_i = 0 To oDoc.Lines.Count - 1
+            oDoc.Lines.SetCurrentLine(li_i)
+            If oDoc.Lines.LineNum = lineNum Then Exit For
+        Next
+        Return li_i
+    End Function
+    ''' <summary>
     ''' Clears the container number user field on one order line: "17" loads a sales order, and any
     ''' other value a purchase order. Both keys must convert with CInt, and an order that is not
     ''' found yields False.
@@ -317,10 +329,7 @@ Partial Public Class clsContainer
             End If
 
             If lo_doc.GetByKey(CInt(as_docentry)) Then
-                For li_i As Integer = 0 To lo_doc.Lines.Count - 1
-                    lo_doc.Lines.SetCurrentLine(li_i)
-                    If lo_doc.Lines.LineNum = CInt(as_line) Then Exit For
-                Next
+                SetCurrentLineByLineNum(lo_doc, CInt(as_line))
                 lo_doc.Lines.UserFields.Fields.Item("U_VALRABEX_CNTNO").Value = ""
                 lRetCode = lo_doc.Update()
 

@@ -264,10 +264,7 @@ Partial Public Class clsContainer
                     If oOrder.GetByKey(dtBlock.GetValue("DocEntry", rowM)) Then
                         ' The line whose own LineNum equals the block's LineNum is searched for.
                         ' The container number and date are written only when it is found.
-                        For j = 0 To oOrder.Lines.Count - 1
-                            oOrder.Lines.SetCurrentLine(j)
-                            If oOrder.Lines.LineNum = Convert.ToInt32(dtBlock.GetValue("LineNum", rowM)) Then Exit For
-                        Next
+                        j = SetCurrentLineByLineNum(oOrder, Convert.ToInt32(dtBlock.GetValue("LineNum", rowM)))
                         If oOrder.Lines.LineNum = Convert.ToInt32(dtBlock.GetValue("LineNum", rowM)) Then
                             ' The stored value is the shipment id, a dash, then the block's
                             ' container number. For example, shipment "S1" and container "3" give
