@@ -115,17 +115,7 @@ Public Class ContainerTests
         a.Session.Menu("ContainerWizard")
         a.Session.Press("VALRABEX_CNTMWIZ", "btn_next")
         Assert.Contains("StatusBar (Warning): Please, select BP from the list", a.Shown)
-        a.Session.Select("VALRABEX_CNTMWIZ", "grdBPlist", 0)
-        a.Session.Select("VALRABEX_CNTMWIZ", "grdBPlist", 1, True)
-        a.Session.Press("VALRABEX_CNTMWIZ", "btn_next")
-        a.Session.Select("VALRABEX_CNTMWIZ", "8", 0)
-        a.Session.Select("VALRABEX_CNTMWIZ", "8", 1, True)
-        a.Session.Press("VALRABEX_CNTMWIZ", "btn_next")
-        For r As Integer = 0 To 2
-            a.Session.Select("VALRABEX_CNTMWIZ", "9", r, r > 0)
-        Next
-        a.Session.Press("VALRABEX_CNTMWIZ", "btn_next")
-        a.Session.Press("VALRABEX_CNTMWIZ", "btnFinish")
+        FinishContainerWizard(a)
 
         ' 20 units for a 12-unit type: the 10 of the last line fill container 1, the 4 that would
         ' overflow it open container 2, which takes the 6 as well.
@@ -143,6 +133,14 @@ Public Class ContainerTests
         a.Session.Menu("1290")
         a.Session.RightClick("VALRABEX_CNTM")
         a.Session.Menu("ContainerWizard")
+        FinishContainerWizard(a)
+
+        ' The 4 and 6 from warehouse 01 share container 1; the 10 from warehouse 02 gets container 2.
+        Assert.Equal("1:4,1:6,2:10", String.Join(",", a.Rows("SELECT ""U_CntnerNum"" || ':' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_CPK1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
+    End Sub
+
+    ''' <summary>Takes the open container wizard through its panes, choosing the first two rows of grids grdBPlist and 8 and all three rows of grid 9, then finishes it.</summary>
+    Private Shared Sub FinishContainerWizard(ByVal a As AddOn)
         a.Session.Select("VALRABEX_CNTMWIZ", "grdBPlist", 0)
         a.Session.Select("VALRABEX_CNTMWIZ", "grdBPlist", 1, True)
         a.Session.Press("VALRABEX_CNTMWIZ", "btn_next")
@@ -154,9 +152,6 @@ Public Class ContainerTests
         Next
         a.Session.Press("VALRABEX_CNTMWIZ", "btn_next")
         a.Session.Press("VALRABEX_CNTMWIZ", "btnFinish")
-
-        ' The 4 and 6 from warehouse 01 share container 1; the 10 from warehouse 02 gets container 2.
-        Assert.Equal("1:4,1:6,2:10", String.Join(",", a.Rows("SELECT ""U_CntnerNum"" || ':' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_CPK1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
     End Sub
 
     ''' <summary>Opens the packing list of container 1 from the container slip.</summary>
