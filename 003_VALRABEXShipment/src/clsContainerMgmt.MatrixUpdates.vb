@@ -18,7 +18,10 @@ Partial Public Class clsContainerMgmt
 
             LineOb = oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM")
 
-            If oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").GetValue("DocEntry", 0).ToString.Trim = "" Then Exit Sub
+            If oForm.DataSources.DBDataSources.Item("@VALRABEX_CNTM").GetValue("DocEntry", 0).ToString.Trim = "" Then
+                oForm.Freeze(False)
+                Exit Sub
+            End If
 
             For i As Integer = 1 To oActivityMatrix.RowCount
                 oActivityMatrix.Columns.Item("#").Cells.Item(i).Specific.Value = i
