@@ -1197,7 +1197,7 @@ Module GlobalFunctions
             Util_ToAplicationNumber = strValue
 
         Catch ex As Exception
-
+            Util_GenErrorLog("Util_ToAplicationNumber", ex)
         End Try
 
     End Function
