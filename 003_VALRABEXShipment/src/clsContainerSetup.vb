@@ -154,11 +154,11 @@ Exit_Sub:
 
                             oCombo = oForm.Items.Item("11").Specific
                             recLine(5, 0).FiedName = "U_SplitPO"
-                            recLine(5, 0).FieldValue = oCombo.Selected.Value
+                            recLine(5, 0).FieldValue = If(oCombo.Selected Is Nothing, "", oCombo.Selected.Value)
 
                             oCombo = oForm.Items.Item("13").Specific
                             recLine(6, 0).FiedName = "U_LandCost"
-                            recLine(6, 0).FieldValue = oCombo.Selected.Value
+                            recLine(6, 0).FieldValue = If(oCombo.Selected Is Nothing, "", oCombo.Selected.Value)
 
                             oManageUDTables.UpdateUDTNoObjects("VALRABEX_CNTM_SETUP", recLine)
 

@@ -7,6 +7,13 @@ Public Class ShipmentMasterDataTests
     <Fact>
     Public Sub ShipmentSetupLoadsEditsAndSavesItsOneRecord()
         Dim a As New AddOn(licensed:=True)
+        ' The seeded record leaves split PO and landed cost unselected, and a save still stores it.
+        a.Session.Menu("VALRABEX_CNTMS")
+        a.Session.Set("VALRABEX_CNTMS", "4", "P")
+        a.Session.Press("VALRABEX_CNTMS", "1")
+        Assert.Equal("P", a.Scalar("SELECT ""U_RateFrom"" FROM ""@VALRABEX_CNTM_SETUP"""))
+        a.Session.Close("VALRABEX_CNTMS")
+
         a.Execute("UPDATE ""@VALRABEX_CNTM_SETUP"" SET ""U_RateFrom"" = 'D', ""U_Invoice"" = 'Y', ""U_DlvDate"" = 'N' WHERE ""Code"" = '1'")
         a.Session.Menu("VALRABEX_CNTMS")
         Assert.Equal({"D", "Y", "N"}, {a.Value("VALRABEX_CNTMS", "4"), a.Value("VALRABEX_CNTMS", "6"), a.Value("VALRABEX_CNTMS", "8")})
