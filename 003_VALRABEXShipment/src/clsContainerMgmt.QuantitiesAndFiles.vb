@@ -151,7 +151,7 @@ Partial Public Class clsContainerMgmt
         Dim strExt As String = ""
 
         Try
-            strExt = Path.GetExtension(strPath)
+            strExt = Path.GetExtension(strPath).TrimStart("."c)
             Select Case strExt
                 Case "doc" : Return "doc"
                 Case "xls" : Return "xls"

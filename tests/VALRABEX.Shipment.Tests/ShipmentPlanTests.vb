@@ -226,6 +226,8 @@ Public Class ShipmentPlanTests
         Assert.Contains("StatusBar (Error): The file is a duplicate", a.Shown)
         a.Session.Press(Plan, "1")
         Assert.Equal("bol.txt A", a.Scalar("SELECT ""U_File"" || ' ' || ""U_Status"" FROM ""@VALRABEX_CNTM_FILE"""))
+        ' A known extension is stored as its file type.
+        Assert.Equal("txt", a.Scalar("SELECT ""U_FType"" FROM ""@VALRABEX_CNTM_FILE"""))
         Assert.Equal("Bill of lading", IO.File.ReadAllText(IO.Path.Combine(dir, "att", "Container", "bol.txt")))
     End Sub
 
