@@ -668,13 +668,11 @@ Public Class clsWizardPackingSlip
                 ContainerCode = ds09.GetValue("U_CntnerNum", i)
                 PackageType = ds09.GetValue("U_PackageTyp", i)
 
-                ' Existing headers with the same package number and container are dropped, so a
-                ' repeat run replaces them instead of adding them twice. Headers whose numbers are
-                ' not reused stay.
+                ' Existing headers of the same container are dropped, so a repeat run replaces
+                ' them instead of adding them twice, and leaves none that it no longer makes.
                 For v As Integer = mtxPkgType.Size - 1 To 0 Step -1
 
-                    If PackageNumber = mtxPkgType.GetValue("U_PackageNum", v).Trim _
-                    AndAlso ContainerCode = mtxPkgType.GetValue("U_CntnerNum", v).Trim Then
+                    If ContainerCode = mtxPkgType.GetValue("U_CntnerNum", v).Trim Then
                         mtxPkgType.RemoveRecord(v)
                     End If
 
@@ -688,8 +686,7 @@ Public Class clsWizardPackingSlip
                 ContainerCode = ds10.GetValue("U_CntnerNum", i)
 
                 For v As Integer = mtxPkgCont.Size - 1 To 0 Step -1
-                    If PackageNumber = mtxPkgCont.GetValue("U_PackageNum", v).Trim _
-                    AndAlso ContainerCode = mtxPkgCont.GetValue("U_CntnerNum", v).Trim Then
+                    If ContainerCode = mtxPkgCont.GetValue("U_CntnerNum", v).Trim Then
                         mtxPkgCont.RemoveRecord(v)
                     End If
                 Next

@@ -238,6 +238,18 @@ Public Class ContainerTests
         ' Boxes of 5 units: the 10 of A1 fill two boxes, the 4 of A2 a third.
         Assert.Equal("1 A1 5,2 A1 5,3 A2 4", String.Join(",", a.Rows("SELECT ""U_PackageNum"" || ' ' || ""U_ItemCode"" || ' ' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_PKG1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
         Assert.Equal("Box", a.Scalar("SELECT ""U_PackageTyp"" FROM ""@VALRABEX_CNTM_OPKG"" WHERE ""U_PackageNum"" = 1"))
+
+        ' Packing the other order replaces the container's packages: its 6 of A1 fill two boxes,
+        ' and the earlier third box is not left behind.
+        a.Session.Close("VALRABEX_PACKCWIZ")
+        a.Session.RightClick("VALRABEX_CNTM", "grdCntnr", 0)
+        a.Session.Menu("PackingWizard")
+        a.Session.Cell("VALRABEX_PACKCWIZ", "grid1", "Select", 4, "Y")
+        a.Session.Press("VALRABEX_PACKCWIZ", "btn_next")
+        a.Session.ChooseFromList("VALRABEX_PACKCWIZ", "8", "PackageType", 4, "1")
+        a.Session.Press("VALRABEX_PACKCWIZ", "btnFinish")
+        Assert.Equal("1 A1 5,2 A1 1", String.Join(",", a.Rows("SELECT ""U_PackageNum"" || ' ' || ""U_ItemCode"" || ' ' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_PKG1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
+        Assert.Equal(2L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_CNTM_OPKG"""))
     End Sub
 
     <Fact>
