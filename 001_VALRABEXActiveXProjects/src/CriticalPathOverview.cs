@@ -96,8 +96,9 @@ namespace VALRABEX.ActiveXProjects
                     else
                     {
                       arrPhase = dataPhase(hitInfo.Node[hitInfo.Column].ToString().Trim());
-                       // Index 2 of the phase array is the value exposed as p_dataCellAct.
-                       a_dataCellAct = arrPhase[2].ToString().Trim();
+                       // Index 2 of the phase array is the value exposed as p_dataCellAct. Filtered
+                       // text gives nulls, and Convert.ToString turns null into an empty string.
+                       a_dataCellAct = Convert.ToString(arrPhase[2]).Trim();
                     }
                     
                 }

@@ -135,6 +135,7 @@ namespace VALRABEX.ActiveXProjects.Tests
             ds.ReadXml(Path.Combine(TestEnv.Example, "cpo.xml"));
             foreach (DataRow row in ds.Tables[0].Rows)
                 row["image"] = Path.Combine(TestEnv.Example, row["image"].ToString());
+            ds.Tables[0].Rows[2]["descriptions"] = "Fit on the MODEL";   // phase 30's text now holds "MODEL"
             CriticalPathOverview control = new CriticalPathOverview();
             ICriticalPathOverview overview = control;
             using (Form form = UI.Show(control, 1900))
@@ -158,6 +159,12 @@ namespace VALRABEX.ActiveXProjects.Tests
                 Cursor.Position = tree.PointToScreen(new Point(400, 100));
                 UI.Click(tree);
                 Assert.Equal("1001,SO-Sales order", overview.p_dataCellSO);
+                // A phase cell whose text holds "MODEL" has no phase data, so the click leaves both empty.
+                form.Location = Point.Empty;   // so phase 30's cell is on the screen
+                Cursor.Position = tree.PointToScreen(new Point(1150, 100));
+                UI.Click(tree);
+                Assert.Equal("", overview.p_dataCellAct);
+                Assert.Equal("", overview.p_dataCellSO);
             }
         }
 
