@@ -664,7 +664,6 @@ Public Class clsWizardPackingSlip
 
             For i As Integer = 0 To ds09.Rows.Count - 1
 
-                PackageNumber = ds09.GetValue("U_PackageNum", i)
                 ContainerCode = ds09.GetValue("U_CntnerNum", i)
                 PackageType = ds09.GetValue("U_PackageTyp", i)
 
@@ -682,7 +681,6 @@ Public Class clsWizardPackingSlip
 
             For i As Integer = 0 To ds10.Rows.Count - 1
 
-                PackageNumber = ds10.GetValue("U_PackageNum", i)
                 ContainerCode = ds10.GetValue("U_CntnerNum", i)
 
                 For v As Integer = mtxPkgCont.Size - 1 To 0 Step -1
