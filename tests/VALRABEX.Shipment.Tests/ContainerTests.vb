@@ -210,6 +210,21 @@ Public Class ContainerTests
         Assert.Equal("", a.Value("VALRABEX_PACK", "4", "UCC", 1))
     End Sub
 
+    ''' <summary>The container's package contents as "package item quantity", in line order.</summary>
+    Private Shared Function PackageContents(ByVal a As AddOn) As String
+        Return String.Join(",", a.Rows("SELECT ""U_PackageNum"" || ' ' || ""U_ItemCode"" || ' ' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_PKG1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString()))
+    End Function
+
+    ''' <summary>Packs the wizard's first listed line (grid row 4) in boxes, from the plan's first container.</summary>
+    Private Shared Sub PackFirstListedLine(ByVal a As AddOn)
+        a.Session.RightClick("VALRABEX_CNTM", "grdCntnr", 0)
+        a.Session.Menu("PackingWizard")
+        a.Session.Cell("VALRABEX_PACKCWIZ", "grid1", "Select", 4, "Y")
+        a.Session.Press("VALRABEX_PACKCWIZ", "btn_next")
+        a.Session.ChooseFromList("VALRABEX_PACKCWIZ", "8", "PackageType", 4, "1")
+        a.Session.Press("VALRABEX_PACKCWIZ", "btnFinish")
+    End Sub
+
     <Fact>
     Public Sub PackingWizardPacksOneOrderByThePackageUnits()
         Dim a As New AddOn(licensed:=True)
@@ -236,19 +251,14 @@ Public Class ContainerTests
         a.Session.Press("VALRABEX_PACKCWIZ", "btnFinish")
 
         ' Boxes of 5 units: the 10 of A1 fill two boxes, the 4 of A2 a third.
-        Assert.Equal("1 A1 5,2 A1 5,3 A2 4", String.Join(",", a.Rows("SELECT ""U_PackageNum"" || ' ' || ""U_ItemCode"" || ' ' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_PKG1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
+        Assert.Equal("1 A1 5,2 A1 5,3 A2 4", PackageContents(a))
         Assert.Equal("Box", a.Scalar("SELECT ""U_PackageTyp"" FROM ""@VALRABEX_CNTM_OPKG"" WHERE ""U_PackageNum"" = 1"))
 
         ' Packing the other order replaces the container's packages: its 6 of A1 fill two boxes,
         ' and the earlier third box is not left behind.
         a.Session.Close("VALRABEX_PACKCWIZ")
-        a.Session.RightClick("VALRABEX_CNTM", "grdCntnr", 0)
-        a.Session.Menu("PackingWizard")
-        a.Session.Cell("VALRABEX_PACKCWIZ", "grid1", "Select", 4, "Y")
-        a.Session.Press("VALRABEX_PACKCWIZ", "btn_next")
-        a.Session.ChooseFromList("VALRABEX_PACKCWIZ", "8", "PackageType", 4, "1")
-        a.Session.Press("VALRABEX_PACKCWIZ", "btnFinish")
-        Assert.Equal("1 A1 5,2 A1 1", String.Join(",", a.Rows("SELECT ""U_PackageNum"" || ' ' || ""U_ItemCode"" || ' ' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_PKG1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
+        PackFirstListedLine(a)
+        Assert.Equal("1 A1 5,2 A1 1", PackageContents(a))
         Assert.Equal(2L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_CNTM_OPKG"""))
     End Sub
 
@@ -271,7 +281,7 @@ Public Class ContainerTests
 
         ' Boxes of 5 units: the 7 of A1 leave box 2 holding 2, which takes 3 of A2; the last 1 of
         ' A2 goes into box 3.
-        Assert.Equal("1 A1 5,2 A1 2,2 A2 3,3 A2 1", String.Join(",", a.Rows("SELECT ""U_PackageNum"" || ' ' || ""U_ItemCode"" || ' ' || CAST(""U_Quantity"" AS INTEGER) FROM ""@VALRABEX_CNTM_PKG1"" ORDER BY ""LineId""").Rows.Cast(Of System.Data.DataRow)().Select(Function(r) r(0).ToString())))
+        Assert.Equal("1 A1 5,2 A1 2,2 A2 3,3 A2 1", PackageContents(a))
     End Sub
 
     <Fact>
@@ -281,12 +291,7 @@ Public Class ContainerTests
         Container(a)
         a.Session.Menu("VALRABEX_CNTM")
         a.Session.Menu("1290")
-        a.Session.RightClick("VALRABEX_CNTM", "grdCntnr", 0)
-        a.Session.Menu("PackingWizard")
-        a.Session.Cell("VALRABEX_PACKCWIZ", "grid1", "Select", 4, "Y")
-        a.Session.Press("VALRABEX_PACKCWIZ", "btn_next")
-        a.Session.ChooseFromList("VALRABEX_PACKCWIZ", "8", "PackageType", 4, "1")
-        a.Session.Press("VALRABEX_PACKCWIZ", "btnFinish")
+        PackFirstListedLine(a)
         Assert.Equal(1L, a.Scalar("SELECT COUNT(*) FROM ""@VALRABEX_CNTM_OPKG"""))
         Assert.DoesNotContain(a.Shown, Function(s) s.StartsWith("StatusBar (Error): Shipment - Event_ItemPressed."))
     End Sub
